@@ -376,6 +376,7 @@ _cleanup:
       uDef_Preference.Field_value(4) = Format(uApp.App_revision_date, uApp.Sql_date_format_for_insert)
 
       uL.Step_ = "Call Sql builder insert"
+      uMemory.Table_name = "Preference"
       Sql_builder_insert(uMemory, uDef_Preference)
       ' A failed insert is counted and marked Failed, and the step still goes on to the logging
       ' below.

@@ -53,6 +53,134 @@ Partial Module Database_common
         End With
     End Sub
 
+    ''' <summary>
+    ''' Reads this application's Preference row into the variables Preferences_write writes them
+    ''' from. A missing row is inserted first; duplicate rows are fixed. A stored App_revision older
+    ''' than this build's runs the schema migrations. tX is not used.
+    ''' </summary>
+    Public Sub Preferences_load(ByVal tX As Boolean)
+        Dim uDb As New udtDatabase_oledb
+        Dim uLoc As New udtLocals
+        Dim tRow As DataRow
+        Dim tApp_revision As Date
+        Dim tUpgraded As Boolean
+
+        With uLoc
+            .Subr = "Preferences load"
+            .Status = enumStatus.Initiation
+            ' Preferences_write_one keeps the changed flag while called from here.
+            uOp.Subr = .Subr : uOp.Called_from = .Subr
+
+            On Error GoTo Error_trap
+            .Step_ = "Call tDb point to uMemory"
+            Call tDb_point_to_uMemory_fn(uDb)
+            uOp.Success = False
+            .Status = enumStatus.Null_
+
+            .Step_ = "Dataset fill"
+            uDb.Table_name = "Preference"
+            uDb.Cmd_str = "SELECT * FROM " & uDb.Table_name & " WHERE App_name=? ORDER BY Id"
+            Call Sql_write(uDb.Cmd_str)
+            uDb.Data_adapter = New OleDb.OleDbDataAdapter(uDb.Cmd_str, uDb.Conn_str)
+            uDb.Data_adapter.SelectCommand.Parameters.AddWithValue("App_name", uApp.Name_for_preferences)
+            uDb.Dataset = New DataSet
+            uDb.Rows_affected = uDb.Data_adapter.Fill(uDb.Dataset, uDb.Table_name)
+
+            If uDb.Rows_affected = 0 Then
+                .Step_ = "Call Preferences insert first"
+                Call Preferences_insert_first()
+                uOp.Subr = .Subr : uOp.Called_from = .Subr
+                uDb.Dataset = New DataSet
+                uDb.Rows_affected = uDb.Data_adapter.Fill(uDb.Dataset, uDb.Table_name)
+            ElseIf uDb.Rows_affected > 1 Then
+                ' The row with the highest Id is deleted; Rows(0) is the one kept.
+                .Step_ = "Call Preferences duplicate fix"
+                Call Preferences_duplicate_fix(uDb)
+                uOp.Subr = .Subr : uOp.Called_from = .Subr
+            End If
+
+            .Step_ = "Dataset read"
+            tRow = uDb.Dataset.Tables(uDb.Table_name).Rows(0)
+            tApp_revision = Preference_value_fn(tRow, "App_revision", uApp.App_revision_date)
+            uApp.Appdata_emailed = Preference_value_fn(tRow, "Appdata_emailed", uApp.Appdata_emailed)
+            uApp.First_run_completed_date = Preference_value_fn(tRow, "First_run_completed_date", uApp.First_run_completed_date)
+            uApp.Memory_check_completed_date = Preference_value_fn(tRow, "Memory_check_completed_date", uApp.Memory_check_completed_date)
+
+            uActive.Country = Preference_value_fn(tRow, "Country", uActive.Country)
+            uActive.Currency_tla = Preference_value_fn(tRow, "Currency_", uActive.Currency_tla)
+            uActive.Currency_format = Preference_value_fn(tRow, "Currency_format", uActive.Currency_format)
+            uActive.Currency_symbol = Preference_value_fn(tRow, "Currency_symbol", uActive.Currency_symbol)
+            uActive.Corporation_name = Preference_value_fn(tRow, "Corporation", uActive.Corporation_name)
+            uActive.Branch_name = Preference_value_fn(tRow, "Branch", uActive.Branch_name)
+
+            uUser.First_run_wizard = Preference_value_fn(tRow, "First_run_wizard", uUser.First_run_wizard)
+            uUser.First_run_wizard_step = Preference_value_fn(tRow, "First_run_wizard_step", uUser.First_run_wizard_step)
+            uUser.First_run_wizard_completed = Preference_value_fn(tRow, "First_run_wizard_completed", uUser.First_run_wizard_completed)
+            uUser.Main_top = Preference_value_fn(tRow, "Main_top", uUser.Main_top)
+            uUser.Main_left = Preference_value_fn(tRow, "Main_left", uUser.Main_left)
+            uUser.Main_height = Preference_value_fn(tRow, "Main_height", uUser.Main_height)
+            uUser.Main_width = Preference_value_fn(tRow, "Main_width", uUser.Main_width)
+            uUser.Min_sys_tray = Preference_value_fn(tRow, "Min_sys_tray", uUser.Min_sys_tray)
+            uUser.Speech = Preference_value_fn(tRow, "Speech", uUser.Speech)
+            uUser.Start_home_tab = Preference_value_fn(tRow, "Start_home_tab", uUser.Start_home_tab)
+            uUser.Start_maximised = Preference_value_fn(tRow, "Start_maximised", uUser.Start_maximised)
+            uUser.Tab_last = Preference_value_fn(tRow, "Tab_last", uUser.Tab_last)
+            uUser.Theme = Preference_value_fn(tRow, "Theme", uUser.Theme)
+            uUser.Database_loc = Preference_value_fn(tRow, "User_database_loc", uUser.Database_loc)
+            uUser.First_name = Preference_value_fn(tRow, "User_first_name", uUser.First_name)
+
+            uReg.Email_address = Preference_value_fn(tRow, "Reg_email", uReg.Email_address)
+            uReg.Trial_30_day = Preference_value_fn(tRow, "Reg_30_day_trial", uReg.Trial_30_day)
+            uReg.Trial_30_day_from_date = Preference_value_fn(tRow, "Reg_30_day_trial_from_date", uReg.Trial_30_day_from_date)
+            uReg.Trial_30_day_20_days_notified = Preference_value_fn(tRow, "Reg_30_day_trial_20_days_notified", uReg.Trial_30_day_20_days_notified)
+            uReg.Code = Preference_value_fn(tRow, "Reg_code", uReg.Code)
+            uReg.Code_sent = Preference_value_fn(tRow, "Reg_code_sent", uReg.Code_sent)
+            uReg.Registered = Preference_value_fn(tRow, "Registered", uReg.Registered)
+
+            .Step_ = "Call Preferences load local"
+            Call Preferences_load_local(uDb)
+            uOp.Subr = .Subr
+
+            .Step_ = "Call Preferences load environment dump completed date"
+            Call Preferences_load_environment_dump_completed_date(uDb)
+            uOp.Subr = .Subr
+            uUser.Preferences_loaded = True
+
+            If tApp_revision < uApp.App_revision_date Then
+                .Step_ = "Call App revision upgrade"
+                Call App_revision_upgrade(tApp_revision, uDb, tUpgraded)
+                uOp.Subr = .Subr
+                ' The new revision is stored by the next Preferences_write.
+                uUser.Preferences_changed = True
+            End If
+            uOp.Success = False
+            GoTo Finish
+
+Error_trap:
+            Call Error_captured(uLoc, False)
+            .Step_ = "Call Database error handler"
+            Call Database_error_handler(uLoc, uDb)
+            Call Error_clear(uLoc, False)
+            ' The handler repairs what it can (a missing table or column); the read is retried.
+            .Error_count += 1
+            If uOp.Success And .Error_count < 3 Then Resume
+            .Status = enumStatus.Failed
+
+Finish:
+            Call Success_check(uLoc, True)
+            Call Log_write(uLoc, 0, False)
+            uOp.Called_from = ""
+            uOp.Subr = ""
+            If .Success = enumBoolean_extended.True_ Then uOp.Success = True Else uOp.Success = False
+        End With
+    End Sub
+
+    ''' <summary>A Null column leaves the variable at the value it already holds.</summary>
+    Private Function Preference_value_fn(tRow As DataRow, tField As String, tCurrent As Object) As Object
+        If IsDBNull(tRow(tField)) Then Return tCurrent
+        Return tRow(tField)
+    End Function
+
     Public Sub Preferences_write()
         Dim uDb As New udtDatabase_oledb
         Dim uLoc As New udtLocals

@@ -151,6 +151,7 @@ Public Module Declarations_common
         Public Default_tab, Sql_date_format_for_insert, Sql_date_format_for_select, Resources() As String
         Public Shutdown, Progressbar_show As Boolean
         Public Voice_set As Boolean
+        Public Speech_level As Short
         Public tabHome_initialised, tabAbout_initialised, tabDiagnostic_initialised, tabPassword_initialised,
                tabMemory_query_initialised, tabSettings_initialised, tabSystem_information_initialised, Initialised As Boolean
 
@@ -375,6 +376,10 @@ Public Module Declarations_common
         Unrecoverable_error = 9
         Update = 10
         Upgrade = 11
+        Exit_ = 12
+        Resume_ = 13
+        Resume_Exit_path = 14
+        Resume_To_main = 15
     End Enum
 
     Public Enum enumAlert_types As Integer
@@ -401,6 +406,11 @@ Public Module Declarations_common
         Top_right = 3
         Bottom_left = 4
         Bottom_right = 5
+        Centre = 6
+        Below = 7
+        Beside = 8
+        Bottom = 9
+        Over = 10
     End Enum
 
     Public Enum enumDialogue_types As Integer
@@ -410,6 +420,14 @@ Public Module Declarations_common
         Okay_cancel = 3
         Yes_no = 4
         Question = 5
+        Choice = Chooser
+        Combobox_list = Chooser
+        Ok = Okay_only
+        Ok_cancel = Okay_cancel
+        Input = Question
+        Text_entry = Question
+        Yes_no_cancel = 6
+        input_protected = 7
     End Enum
 
     Public Enum enumStandard_off_on As Short
@@ -424,6 +442,7 @@ Public Module Declarations_common
         Cancelled = 2
         Failed = 3
         Completion = 4
+        Termination = 5
     End Enum
 
     ''' Represents the location of the task bar on the screen.

@@ -204,7 +204,7 @@ Finally_:
 
     End Sub
 
-    Public Sub Error_captured(ByRef tLocals As udtLocals, ByVal tStop As Boolean)
+    Public Sub Error_captured(ByRef tLocals As udtLocals, Optional ByVal tStop As Boolean = False)
 
         ' Err is copied first because the calls below can reset it.
         tLocals.Error_number = Err.Number

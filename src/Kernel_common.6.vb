@@ -343,7 +343,7 @@ Err_:
     ''' <summary>
     ''' Ensures that success criteria are met before exiting. Note: No error reporting below here, as it is called from the error reporting sub
     ''' </summary>
-    Sub Success_check(ByRef tLocals As udtLocals, tCompletion As Boolean)
+    Sub Success_check(ByRef tLocals As udtLocals, Optional tCompletion As Boolean = True)
 
         ' Global error state counts only when no error is recorded or the recorded error came from
         ' this same Subr. An error raised in another sub does not fail this one.

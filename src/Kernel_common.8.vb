@@ -7,7 +7,7 @@ Partial Module Kernel_common
     ''' Appends one record to the month's text log and, once startup is far enough along, to the
     ''' database. It can also speak the event. tText_only skips the database and speech.
     ''' </summary>
-    Public Sub Log_write(ByVal tLocals_external As udtLocals, ByVal tSpeech_level As Short, Optional ByVal tText_only As Boolean = False)
+    Public Sub Log_write(ByVal tLocals_external As udtLocals, Optional ByVal tSpeech_level As Short = 0, Optional ByVal tText_only As Boolean = False)
 
         Dim tFile As New udtFile
         Dim tLocals As New udtLocals

@@ -8,13 +8,6 @@ Imports System.IO.Compression
 
 Partial Module Kernel_common
 
-    Declare Auto Function ShellExecute Lib "Shell32" (
-           ByVal hwnd As IntPtr,
-           ByVal lpOperation As String,
-           ByVal lpFile As String,
-           ByVal pParameters As String,
-           ByVal lpDirectory As String,
-           ByVal nShowCmd As Integer) As IntPtr
 
     Public Function Registry_get_value_fn(tKey As String) As String
         Dim L As udtLocals = Nothing

@@ -199,7 +199,7 @@ Partial Public Class frmMain
                                                 uMemory.Cmd_str &= "'" & Replace(gFp.Fp_line.Description, "'", "''") & "'," & vbCr
                                                 uMemory.Cmd_str &= gFp.Fp_line.Amount & "," & vbCr
                                                 uMemory.Cmd_str &= "'Created by F.P. activation.'," & vbCr
-                                                uMemory.Cmd_str &= "'" & Format(Date.Today, uApp.Sql_date_format_for_insert) & "'" & vbCr
+                                                uMemory.Cmd_str &= "'" & Strings.Format(Date.Today, uApp.Sql_date_format_for_insert) & "'" & vbCr
                                                 uMemory.Cmd_str &= ")"
 
                                                 Database_general(uMemory)
@@ -233,7 +233,7 @@ Partial Public Class frmMain
 
                                                 uMemory.Cmd_str = "UPDATE " & gTables.Setaside & " SET" & vbCr
                                                 uMemory.Cmd_str &= "Amount =" & Setaside_amount + gFp.Fp_line.Amount & ", " & vbCr
-                                                uMemory.Cmd_str &= "Updated='" & Format(Date.Today, uApp.Sql_date_format_for_insert) & "' " & vbCr
+                                                uMemory.Cmd_str &= "Updated='" & Strings.Format(Date.Today, uApp.Sql_date_format_for_insert) & "' " & vbCr
                                                 uMemory.Cmd_str &= "WHERE" & vbCr
                                                 uMemory.Cmd_str &= "Bank_accountId=" & gBas.Account_id & " AND" & vbCr
                                                 uMemory.Cmd_str &= "Name          ='" & Replace(gFp.Fp_line.Description, "'", "''") & "'"

@@ -276,5 +276,108 @@ proc_exit:
             uOp.Subr = "" : If .Success = enumBoolean_extended.True_ Then uOp.Success = True Else uOp.Success = False
         End With 'iL
     End Sub
+
+    ''' <summary>
+    ''' Shows the first-run wizard in the top panel for the step in uUser.First_run_wizard_step, on
+    ''' the tab that step is about, or hides it (tOn False, or the wizard neither on nor pending).
+    ''' Step 1 is on Home, 2 to 5 on the sample Financial Plan, 6 to 9 on Set-Asides, and the last
+    ''' step, First_run_wizard_max, back on the Financial Plan, where Start begins the user's plan.
+    ''' Tab changes made here carry Called_from "First run wizard set", so the tab handlers do not
+    ''' call back in.
+    ''' </summary>
+    Public Sub First_run_wizard_set(ByVal tOn As Boolean)
+        Dim iL As New udtLocals
+        Dim tTab As TabPage = tabHome
+        With iL
+            .Subr = "First run wizard set"
+            uOp.Subr = .Subr : uOp.Called_from = .Subr
+            .Step_ = "Main start"
+
+            If tOn And (uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then
+                If Not uUser.First_run_wizard Then uUser.First_run_wizard = True : uUser.Preferences_changed = True
+                If uUser.First_run_wizard_max < 1 Then uUser.First_run_wizard_max = 10
+                If uUser.First_run_wizard_step < 1 Then uUser.First_run_wizard_step = 1
+                If uUser.First_run_wizard_step > uUser.First_run_wizard_max Then uUser.First_run_wizard_step = uUser.First_run_wizard_max
+
+                .Step_ = "Show the wizard"
+                If Not tabControl_top.TabPages.Contains(tabFirst_run_wizard) Then tabControl_top.TabPages.Insert(tabControl_top.TabCount, tabFirst_run_wizard)
+                If Not uDialogue.Active Then
+                    tabControl_top.SelectedTab = tabFirst_run_wizard
+                    top_split_container.Panel1Collapsed = False
+                End If
+                grpFRW.Text = "First Run Wizard:"
+                btnFirst_run_back.Visible = uUser.First_run_wizard_step > 1
+                btnFirst_run_next.Visible = True
+                btnFirst_run_next.Enabled = True
+                btnFirst_run_cancel.Visible = True
+                btnFirst_run_next.Text = "&Next"
+                txtFRW.Text = "Welcome to " & uApp.App_name & ": this wizard shows you round it." & vbNewLine &
+                    "First run wizard step" & Str(uUser.First_run_wizard_step) & " of" & Str(uUser.First_run_wizard_max) & "." & vbNewLine
+
+                .Step_ = "Step " & uUser.First_run_wizard_step
+                Select Case uUser.First_run_wizard_step
+                    Case 1
+                        txtFRW.Text &= uApp.Name_short & " helps you plan each week's money for each of your bank accounts: what comes in, what goes out, and what you set aside for later." & vbNewLine &
+                            "Click Next to look at a sample financial plan."
+                    Case 2
+                        tTab = tabFinPlan
+                        txtFRW.Text &= "This is the Financial Plan tab, showing the sample bank account's plan. A plan covers one week, and is named by the Sunday the week ends on." & vbNewLine &
+                            "Choose the bank account and the week ending at the top."
+                    Case 3
+                        tTab = tabFinPlan
+                        txtFRW.Text &= "Each plan starts from the bank account balance and last week's income, with the money owed to you (receivables) and what you owe (payables)."
+                    Case 4
+                        tTab = tabFinPlan
+                        txtFRW.Text &= "The lines say what the income is spent on: the item, the creditor, a description, the payment type and the amount, beside last plan's amount." & vbNewLine &
+                            "A line paid ""Set-aside"" saves money into the set-aside of that name; ""From set-aside"" spends it from there."
+                    Case 5
+                        tTab = tabFinPlan
+                        txtFRW.Text &= "When the lines add up to the income, the remainder is zero and the plan can be activated: the set-asides are then updated and the plan can no longer be changed."
+                    Case 6
+                        tTab = tabSas
+                        txtFRW.Text &= "This is the Set-Asides tab: the money in a bank account kept for particular purposes. The Reserve takes up whatever of the balance is not set aside elsewhere."
+                    Case 7
+                        tTab = tabSas
+                        txtFRW.Text &= "Now add your own bank account: choose ""Add bank account"" in the bank account list and give it a name."
+                    Case 8
+                        tTab = tabSas
+                        txtFRW.Text &= "Enter your bank account's balance, then click Next."
+                    Case 9
+                        tTab = tabSas
+                        txtFRW.Text &= "Add the set-asides you keep in this account with the navigator's + button, and save them." & vbNewLine &
+                            "Then click Show me to go to your Financial Plan."
+                        btnFirst_run_next.Text = "&Show me"
+                    Case Else
+                        tTab = tabFinPlan
+                        txtFRW.Text &= "You are ready to make your first financial plan." & vbNewLine &
+                            "Click Start: the Financial Plan wizard takes you through it step by step."
+                        btnFirst_run_next.Text = "&Start"
+                End Select
+
+                .Step_ = "Show " & tTab.Name
+                If Not tabControl_main.TabPages.Contains(tTab) Then tabControl_main.TabPages.Insert(tabControl_main.TabCount, tTab)
+                If Not uDialogue.Active And tabControl_main.SelectedTab IsNot tTab Then
+                    tabControl_main.SelectedTab = tTab
+                    uOp.Subr = .Subr : uOp.Called_from = .Subr
+                End If
+                Statuslabel2_set("", Nothing)
+            Else
+                .Step_ = "Hide the wizard"
+                If grpFRW.Text = "First Run Wizard:" Then
+                    tabControl_top.TabPages.Remove(tabFirst_run_wizard)
+                    If Not uDialogue.Active Then top_split_container.Panel1Collapsed = True
+                End If
+            End If
+
+            ' The callers' preparation reserves 44 progress-bar steps for the wizard.
+            If uApp.Progressbar_show And uApp.Progressbar_steps_difference >= 44 Then
+                uApp.Progressbar_step += 43
+                ToolStripProgressBar1_set(False)
+            End If
+
+            Error_process(iL) : Success_check(iL, True)
+            uOp.Subr = "" : If .Success = enumBoolean_extended.True_ Then uOp.Success = True Else uOp.Success = False
+        End With
+    End Sub
 #End Region
 End Class

@@ -134,7 +134,7 @@ Partial Public Class frmMain
                             ' The first letter is upper-cased, and Mid from 2 gives "" for a
                             ' one-character name. The result is written back to the grid at the
                             ' end of this branch.
-                            gFp.Fp_line.Creditor = UCase(Left(gFp.Fp_line.Creditor, 1)) & Mid(gFp.Fp_line.Creditor, 2)
+                            gFp.Fp_line.Creditor = UCase(Strings.Left(gFp.Fp_line.Creditor, 1)) & Mid(gFp.Fp_line.Creditor, 2)
                             If gFp.Fp_line.Payment_type = "Set-aside" Then
                                 gFp.Fp_line.Recommendation = mRecommendations(2)
                                 If gFp.Fp_line.First_recommendation = "" Then gFp.Fp_line.First_recommendation = gFp.Fp_line.Recommendation
@@ -158,7 +158,7 @@ Partial Public Class frmMain
                                 If gFp.Fp_line.First_recommendation = "" Then gFp.Fp_line.First_recommendation = gFp.Fp_line.Recommendation
                                 gFp.Fp_okay_to_activate = False
                             Else
-                                gFp.Fp_line.Description = UCase(Left(gFp.Fp_line.Description, 1)) & Mid(gFp.Fp_line.Description, 2)
+                                gFp.Fp_line.Description = UCase(Strings.Left(gFp.Fp_line.Description, 1)) & Mid(gFp.Fp_line.Description, 2)
 
                                 'Make it easy for the user by changing these to Backbills
                                 If InStr(LCase(gFp.Fp_line.Description), "backbill") > 0 Or InStr(LCase(gFp.Fp_line.Description), "back-bill") > 0 Or InStr(LCase(gFp.Fp_line.Description), "back bill") > 0 Then

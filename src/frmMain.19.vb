@@ -141,7 +141,7 @@ L1:
     ''' <summary>
     ''' With tAsk False the plan is saved without asking the user.
     ''' </summary>
-    Sub Financial_plan_save(ByVal tAsk As Boolean)
+    Sub Financial_plan_save(Optional ByVal tAsk As Boolean = False)
         ''used to save foncial plans
         ''the plan file is not read into memory, it is read if to the main form and then updated and saved from there
         Dim Called_from As String

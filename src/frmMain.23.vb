@@ -57,7 +57,7 @@ Stop
 
     End Sub
 
-    Public Sub Set_asides_save(tAsk As Boolean)
+    Public Sub Set_asides_save(Optional tAsk As Boolean = False)
 
         Dim Local As udtLocals
         Dim Temp_auto_save As Boolean = True

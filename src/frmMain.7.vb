@@ -292,8 +292,8 @@ Exit_dialogue:
         End If
     End Sub
 
-    Public Sub Variable_update(ByVal tClear As Boolean, _
-                                ByVal tLoad As Boolean)
+    Public Sub Variable_update(Optional ByVal tClear As Boolean = True, _
+                                Optional ByVal tLoad As Boolean = False)
         '-----------------------------------------------------------------------
         'Function: selectively clears vars based on name of the active tab
         '          when the tab is changed and updates them from variable names

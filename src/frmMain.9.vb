@@ -8,25 +8,6 @@ Imports System.Management
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents tabControl_main As System.Windows.Forms.TabControl
-    Friend WithEvents EnterRegistrationCodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents tabPassword As System.Windows.Forms.TabPage
-    Friend WithEvents btnPw_okay As System.Windows.Forms.Button
-    Friend WithEvents btnPw_cancel As System.Windows.Forms.Button
-    Friend WithEvents txtPw_password As System.Windows.Forms.TextBox
-    Friend WithEvents txtPw_username As System.Windows.Forms.TextBox
-    Friend WithEvents btnSettings_diagnostic As System.Windows.Forms.Button
-    Friend WithEvents txtCon_help As System.Windows.Forms.TextBox
-    Friend WithEvents tabDiagnostic As System.Windows.Forms.TabPage
-    Friend WithEvents chkDiagnostic_testing_machine As System.Windows.Forms.CheckBox
-    Friend WithEvents chkDiagnostic_development_machine As System.Windows.Forms.CheckBox
-    Friend WithEvents txtDiagnostic_result As System.Windows.Forms.TextBox
-    Friend WithEvents lblDiagnostic_memory_check As System.Windows.Forms.Label
-    Friend WithEvents lblDiagnostic_first_run As System.Windows.Forms.Label
-    Friend WithEvents lblDiagnostic_env_dump As System.Windows.Forms.Label
-    Friend WithEvents lblDiagnostic_run_count As System.Windows.Forms.Label
-    Friend WithEvents lblAbout_support_web_page_link As System.Windows.Forms.LinkLabel
-    Friend WithEvents lblAbout_email_support_link As System.Windows.Forms.LinkLabel
 
 #Region "Regions"
 #Region "About tab"
