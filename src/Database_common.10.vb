@@ -390,7 +390,7 @@ Exit_here:
     ''' dataset rows. With tBefore False it tidies up afterwards by clearing the table name. In both
     ''' cases it closes the connection, drops the adapter and resets the row count.
     ''' </summary>
-    Public Sub Database_clear_partial(ByRef tDb As udtDatabase_oledb, Optional ByVal tBefore As Boolean = False)
+    Public Sub Database_clear_partial(ByRef tDb As udtDatabase_oledb, Optional ByVal tBefore As Boolean = True)
 
         '@Does_what
 

@@ -685,6 +685,13 @@ Public Module Declarations_common
     ''' This returns 0 when the index is unknown or the call fails. Some metrics also legitimately
     ''' return 0, so a zero result cannot by itself be read as an error.
     ''' </summary>
-    Public Declare Function Get_system_metrics_fn Lib "user32" Alias "GetSystemMetrics" (ByVal nIndex As Integer) As Integer
+    Public Function Get_system_metrics_fn(ByVal nIndex As Integer) As Integer
+        ' user32's GetSystemMetrics, done with the framework: the primary screen's width or height.
+        Select Case nIndex
+            Case SystemMetrics.SM_CXSCREEN : Return Screen.PrimaryScreen.Bounds.Width
+            Case SystemMetrics.SM_CYSCREEN : Return Screen.PrimaryScreen.Bounds.Height
+        End Select
+        Return 0
+    End Function
 
 End Module

@@ -66,13 +66,13 @@ Module Kernel
         Dim tVerbose_level As Short = 10
         uUser_populate(tVerbose_level)
         
+        l.Step_ = "Set local table names"
+        gTables_populate()
+        
         l.Step_ = "Set per application, as desired"
         gBas_populate()
         gFp_populate()
         gSas_populate()
-        
-        l.Step_ = "Set local table names"
-        gTables_populate()
         
         l.Step_ = "Set context sensitive help"
         uCon_help.Brought = uApp.App_name & ", the Financial Planning programme, has been brought to you by Brightfield Software." & vbNewLine

@@ -6,7 +6,15 @@ Partial Module Kernel_common
 #End Region
 
 #Region "APIs"
-    Public Declare Auto Function ShellExecute Lib "Shell32" (ByVal hwnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal pParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
+    ''' <summary>
+    ''' Shell32's ShellExecute, done with the framework: opens the file through the desktop, and
+    ''' gives back a value above 32 when it started.
+    ''' </summary>
+    Public Function ShellExecute(ByVal hwnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal pParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
+        Dim tFile As String = IO.Path.Combine(lpDirectory, lpFile).Replace("\"c, IO.Path.DirectorySeparatorChar)
+        If Process.Start(New ProcessStartInfo(tFile) With {.UseShellExecute = True}) Is Nothing Then Return New IntPtr(2)
+        Return New IntPtr(33)
+    End Function
 #End Region
 
 #Region "Variables"

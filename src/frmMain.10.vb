@@ -273,26 +273,26 @@ Partial Public Class frmMain
     ''' Each MouseHover in this region writes txtCon_help, and its MouseLeave calls
     ''' Context_sensitive_help_set. The name label and name box share the same message.
     ''' </summary>
-    Private Sub lblSettings_first_name_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblSettings_first_name_MouseHover(sender As Object, e As EventArgs) Handles lblSettings_first_name.MouseHover
         'Event handler - activated - mouse hover - label - name.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " will address you by name. Enter your desired name here."
     End Sub
-    Private Sub lblSettings_first_name_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblSettings_first_name_MouseLeave(sender As Object, e As EventArgs) Handles lblSettings_first_name.MouseLeave
         'Event handler - activated - mouse leave - label - name.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub txtSettings_first_name_MouseHover(sender As Object, e As EventArgs)
+    Private Sub txtSettings_first_name_MouseHover(sender As Object, e As EventArgs) Handles txtSettings_first_name.MouseHover
         'Event handler - activated - mouse hover - text box - name.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " will address you by name. Enter your desired name here."
     End Sub
-    Private Sub txtSettings_first_name_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub txtSettings_first_name_MouseLeave(sender As Object, e As EventArgs) Handles txtSettings_first_name.MouseLeave
         'Event handler - activated - mouse leave - text box - name.
         'Context sensitive help message.
         '-------------------------------
@@ -302,7 +302,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Colour only; the preference itself is saved only by the Okay handler.
     ''' </summary>
-    Private Sub chkSettings_min_sys_tray_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSettings_min_sys_tray_CheckedChanged(sender As Object, e As EventArgs) Handles chkSettings_min_sys_tray.CheckedChanged
         'No internal event processing.
         '-----------------------------
 
@@ -314,14 +314,14 @@ Partial Public Class frmMain
             chkSettings_min_sys_tray.ForeColor = uApp.Colours.Off_
         End If
     End Sub
-    Private Sub chkSettings_min_sys_tray_MouseHover(sender As Object, e As EventArgs)
+    Private Sub chkSettings_min_sys_tray_MouseHover(sender As Object, e As EventArgs) Handles chkSettings_min_sys_tray.MouseHover
         'Event handler - activated - mouse hover - checkbox - minimise system tray.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = "When this is selected, and you click or tap the application minimise button (in the top right corner), " & uApp.App_name & " will minimise to the System Tray (next to the clock)." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "When this is not selected, and you click or tap the application minimise button " & uApp.App_name & " will minimise to the Task Bar." & vbCrLf
     End Sub
-    Private Sub chkSettings_min_sys_tray_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkSettings_min_sys_tray_MouseLeave(sender As Object, e As EventArgs) Handles chkSettings_min_sys_tray.MouseLeave
         'Event handler - activated - mouse leave - checkbox - minimise system tray.
         'Context sensitive help message.
         '-------------------------------
@@ -331,28 +331,28 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Maximum + 1 is the number of levels: with levels 0 to 2, Maximum is 2 and this gives 3.
     ''' </summary>
-    Private Sub grpSettings_speech_level_MouseHover(sender As Object, e As EventArgs)
+    Private Sub grpSettings_speech_level_MouseHover(sender As Object, e As EventArgs) Handles grpSettings_speech_level.MouseHover
         'Event handler - activated - mouse hover - group - speech level.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
-    Private Sub grpSettings_speech_level_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub grpSettings_speech_level_MouseLeave(sender As Object, e As EventArgs) Handles grpSettings_speech_level.MouseLeave
         'Event handler - activated - mouse leave - group - speech level.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub scrolSettings_speech_MouseHover(sender As Object, e As EventArgs)
+    Private Sub scrolSettings_speech_MouseHover(sender As Object, e As EventArgs) Handles scrolSettings_speech.MouseHover
         'Event handler - activated - mouse hover - scroll bar - speech.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
-    Private Sub scrolSettings_speech_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub scrolSettings_speech_MouseLeave(sender As Object, e As EventArgs) Handles scrolSettings_speech.MouseLeave
         'Event handler - activated - mouse leave - scroll bar - speech.
         'Context sensitive help message.
         '-------------------------------
@@ -364,7 +364,7 @@ Partial Public Class frmMain
     ''' assignment never falls outside the bar's range. For example, at value 2 with Maximum 2 and
     ''' delta 120, Min(2, 3) keeps it at 2.
     ''' </summary>
-    Private Sub scrolSettings_speech_MouseWheel(sender As Object, e As MouseEventArgs)
+    Private Sub scrolSettings_speech_MouseWheel(sender As Object, e As MouseEventArgs) Handles scrolSettings_speech.MouseWheel
         'Even handler - activated - mouse wheel - scroll bar - speech.
         'Increment or decrement scroll bar - speech.
         '-------------------------------------------
@@ -375,7 +375,7 @@ Partial Public Class frmMain
     ''' Maps speech levels 0, 1 and 2 to the result label. It is called directly with Nothing for
     ''' both arguments, so it must never read sender or e. Any value outside 0 to 2 reaches Stop.
     ''' </summary>
-    Private Sub scrolSettings_speech_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub scrolSettings_speech_Scroll(sender As Object, e As ScrollEventArgs) Handles scrolSettings_speech.Scroll
         'No recursive event processing.
         '------------------------------
 
@@ -399,33 +399,33 @@ Partial Public Class frmMain
     ''' Scroll fires only for user drags, so this handler routes programmatic Value changes, from
     ''' the wheel handler and from preparation, through the same label update.
     ''' </summary>
-    Private Sub scrolSettings_speech_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub scrolSettings_speech_ValueChanged(sender As Object, e As EventArgs) Handles scrolSettings_speech.ValueChanged
         'Event handler - activated - value changed - scrollbar - speech level.
         'Cascade redirection.
         '--------------------
         scrolSettings_speech_Scroll(Nothing, Nothing)
     End Sub
-    Private Sub lblSettings_speech_level_result_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblSettings_speech_level_result_MouseHover(sender As Object, e As EventArgs) Handles lblSettings_speech_level_result.MouseHover
         'Event handler - activated - mouse hover - label - speech level result.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
-    Private Sub lblSettings_speech_level_result_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblSettings_speech_level_result_MouseLeave(sender As Object, e As EventArgs) Handles lblSettings_speech_level_result.MouseLeave
         'Event handler - activated - mouse leave - label - speech level result.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub grpSettings_start_home_MouseHover(sender As Object, e As EventArgs)
+    Private Sub grpSettings_start_home_MouseHover(sender As Object, e As EventArgs) Handles grpSettings_start_home.MouseHover
         'Event handler - activated - mouse hover - group - start home.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = "When " & uApp.Name_short & " runs, I can start with the Home tab displayed, or I can return you to the last tab you used."
     End Sub
-    Private Sub grpSettings_start_home_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub grpSettings_start_home_MouseLeave(sender As Object, e As EventArgs) Handles grpSettings_start_home.MouseLeave
         'Event handler - activated - mouse leave - group - start home.
         'Context sensitive help message.
         '-------------------------------
@@ -435,7 +435,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Colour only; the connection flag changes only when Okay is pressed.
     ''' </summary>
-    Private Sub chkSettings_error_reporting_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSettings_error_reporting_CheckedChanged(sender As Object, e As EventArgs) Handles chkSettings_error_reporting.CheckedChanged
         'No internal event processing.
         '-----------------------------
 
@@ -447,20 +447,20 @@ Partial Public Class frmMain
             chkSettings_error_reporting.ForeColor = uApp.Colours.Off_
         End If
     End Sub
-    Private Sub chkSettings_error_reporting_MouseHover(sender As Object, e As EventArgs)
+    Private Sub chkSettings_error_reporting_MouseHover(sender As Object, e As EventArgs) Handles chkSettings_error_reporting.MouseHover
         'Event handler - activated - mouse hover - checkbox - error reporting.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = "If an programme error occurs, it can be reported to GalnoTor Systems Limited, at your discretion."
     End Sub
-    Private Sub chkSettings_error_reporting_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkSettings_error_reporting_MouseLeave(sender As Object, e As EventArgs) Handles chkSettings_error_reporting.MouseLeave
         'Event handler - activated - mouse leave - checkbox - error reporting. 
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub grpSettings_new_fp_copy_previous_MouseHover(sender As Object, e As EventArgs)
+    Private Sub grpSettings_new_fp_copy_previous_MouseHover(sender As Object, e As EventArgs) Handles grpSettings_new_fp_copy_previous.MouseHover
         'Even handler - activated - mouse hover - group - copy previous budget to new budget.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
@@ -468,20 +468,20 @@ Partial Public Class frmMain
             "but this would mean re-entering each of the lines each time, which is extra work. " &
             "You can have the complete financial plan copied from last week to the new financial plan (recommended)."
     End Sub
-    Private Sub grpSettings_new_fp_copy_previous_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub grpSettings_new_fp_copy_previous_MouseLeave(sender As Object, e As EventArgs) Handles grpSettings_new_fp_copy_previous.MouseLeave
         'Even handler - activated - mouse leave - group - copy previous budget to new budget.
         'Remove context sensitive help message.
         '--------------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub grpSettings_personal_MouseHover(sender As Object, e As EventArgs)
+    Private Sub grpSettings_personal_MouseHover(sender As Object, e As EventArgs) Handles grpSettings_personal.MouseHover
         'Event handler - activated - mouse hover - group - personal.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " can be used for personal use, or for a small business; and the suggestions for each are slightly different. Choose between the two options here."
     End Sub
-    Private Sub grpSettings_personal_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub grpSettings_personal_MouseLeave(sender As Object, e As EventArgs) Handles grpSettings_personal.MouseLeave
         'Event handler - activated - mouse leave - group - personal.
         'Context sensitive help message.
         '-------------------------------
@@ -492,7 +492,7 @@ Partial Public Class frmMain
     ''' Preferences are written immediately, before the wizard tab is prepared, so the wizard flag
     ''' and step 1 are saved even if settings Okay is never pressed.
     ''' </summary>
-    Private Sub btnSettings_first_run_wizard_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_first_run_wizard_Click(sender As Object, e As EventArgs) Handles btnSettings_first_run_wizard.Click
         'Event handler - activated - click - button - first run wizard.
         'Run first run wizard.
         '---------------------
@@ -511,20 +511,20 @@ Partial Public Class frmMain
         uOp.Subr = ""
         uOp.Event_ = ""
     End Sub
-    Private Sub btnSettings_first_run_wizard_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_first_run_wizard_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_first_run_wizard.MouseHover
         'Event handler - activated - mouse hover - button - first run wizard.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = "You can run the First Run Wizard again to review the theory given there, and how to use " & uApp.Name_short & "." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "Running the First Run Wizard again will not change any of the information you have entered into " & uApp.Name_short & "."
     End Sub
-    Private Sub btnSettings_first_run_wizard_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_first_run_wizard_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_first_run_wizard.MouseLeave
         'Event handler - activated - mouse leave - button - first run wizard.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
-    Private Sub btnSettings_request_registration_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_request_registration_Click(sender As Object, e As EventArgs) Handles btnSettings_request_registration.Click
         'Event handler - activated - click - button - settings - request registration code.
         'Get a registration code.
         '------------------------
@@ -537,19 +537,19 @@ Partial Public Class frmMain
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnSettings_request_registration_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_request_registration_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_request_registration.MouseHover
         'Event handler - activated - mouse hover - button - settings - request registration code.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = "You may request a registration code from GalnoTor Systems Limited."
     End Sub
-    Private Sub btnSettings_request_registration_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_request_registration_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_request_registration.MouseLeave
         'Event handler - activated - mouse leave - button - request registration code.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
-    Private Sub btnSettings_enter_registration_code_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_enter_registration_code_Click(sender As Object, e As EventArgs) Handles btnSettings_enter_registration_code.Click
         'Event handler - activated - click - button - register.
 
         'Local declarations.
@@ -577,19 +577,19 @@ Partial Public Class frmMain
         End If
         uOp.Event_ = ""
     End Sub
-    Private Sub btnSettings_enter_registration_code_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_enter_registration_code_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_enter_registration_code.MouseHover
         'Event handler - activated - mouse hover - button - settings - register.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = "When you receive a registration code back from GalnoTor Systems Limited by email, enter it here."
     End Sub
-    Private Sub btnSettings_enter_registration_code_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_enter_registration_code_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_enter_registration_code.MouseLeave
         'Event handler - activated - mouse leave - button - enter registration code.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
-    Private Sub btnSettings_update_me_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_update_me_Click(sender As Object, e As EventArgs) Handles btnSettings_update_me.Click
         'Event handler - activated - click - button - settings - get me.
         'Update to the the latest version.
         '---------------------------------
@@ -602,19 +602,19 @@ Partial Public Class frmMain
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnSettings_update_me_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_update_me_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_update_me.MouseHover
         'Event handler - activated - mouse hover - button - settings - get me.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = "Live updates are not implemented yet."
     End Sub
-    Private Sub btnSettings_update_me_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_update_me_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_update_me.MouseLeave
         'Event handler - activated - mouse leave - button - update me.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
-    Private Sub btnSettings_diagnostic_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_diagnostic_Click(sender As Object, e As EventArgs) Handles btnSettings_diagnostic.Click
         'Event handler - activated - click - button - settings - tab diagnostics.
         'Diagnostic tab to do my diagnostics.
         '------------------------------------
@@ -632,20 +632,20 @@ Partial Public Class frmMain
         Statuslabel1_set("", False)
         uOp.Event_ = ""
     End Sub
-    Private Sub btnSettings_diagnostic_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_diagnostic_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_diagnostic.MouseHover
         'Event handler - activated - mouse hover - button - diagnostic.
         'Context sensitive help label - sets the help message.
         '-----------------------------------------------------
         txtCon_help.Text = uApp.Name_short & " can check a number of internal things, in particular, do a detailed check of my own memory. This will open a new tab."
     End Sub
-    Private Sub btnSettings_diagnostic_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_diagnostic_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_diagnostic.MouseLeave
         'Event handler - activated - mouse leave - button - diagnostic.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnSettings_repeat_last_announcement_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_repeat_last_announcement_Click(sender As Object, e As EventArgs) Handles btnSettings_repeat_last_announcement.Click
         'Event handler - activated - click - button - settings - repeat last announcement.
         '------------------------------------------------
         'Local declarations.
@@ -671,7 +671,7 @@ Partial Public Class frmMain
     ''' routine never clears Preferences_changed, so a True left from earlier, such as the first run
     ''' wizard, also causes a write.
     ''' </summary>
-    Private Sub btnSettings_okay_click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_okay_click(sender As Object, e As EventArgs) Handles btnSettings_okay.Click
         'Event handler - activated - click - button - settings - okay.
         'Set user values, okay, and return to previous tab.
         '--------------------------------------------------
@@ -832,19 +832,19 @@ Partial Public Class frmMain
         Statuslabel1_set("", False)
         uOp.Event_ = ""
     End Sub
-    Private Sub btnSettings_okay_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_okay_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_okay.MouseHover
         'Event handler - activated - mouse hover - button - settings - okay.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = "Click the Okay button when you are happy with the settings, and they will be saved; then you will be returned to the tab you came from."
     End Sub
-    Private Sub btnSettings_okay_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_okay_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_okay.MouseLeave
         'Event handler - activated - mouse leave - button - settings - okay.
         'Context sensitive help message.
         '-------------------------------
         Context_sensitive_help_set()
     End Sub
-    Private Sub btnSettings_cancel_click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_cancel_click(sender As Object, e As EventArgs) Handles btnSettings_cancel.Click
         'Event handler - activated - click - button - settings - cancel.
         '---------------------------------------------------------------
         DialogResult = Windows.Forms.DialogResult.Cancel
@@ -856,13 +856,13 @@ Partial Public Class frmMain
         '-----------------------
         If uUser.Tab_last <> "" Then tabControl_main.SelectTab(uUser.Tab_last)
     End Sub
-    Private Sub btnSettings_cancel_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSettings_cancel_MouseHover(sender As Object, e As EventArgs) Handles btnSettings_cancel.MouseHover
         'Event handler - activated - mouse hover - button - settings - cancel.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
         txtCon_help.Text = "Click the Cancel button to not save any changes to the settings; you will be returned to the tab you came from."
     End Sub
-    Private Sub btnSettings_cancel_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSettings_cancel_MouseLeave(sender As Object, e As EventArgs) Handles btnSettings_cancel.MouseLeave
         'Event handler - activated - mouse leave - button - settings - cancel.
         'Context sensitive help message.
         '-------------------------------

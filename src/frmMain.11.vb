@@ -622,7 +622,7 @@ Finished:
 
 #Region "Tab Financial plan, lost focus"
 
-    Private Sub tabFinPlan_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabFinPlan_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabFinPlan.LostFocus
 
         System.Diagnostics.Debugger.Break()
 
@@ -632,7 +632,7 @@ Finished:
 
 #Region "Tab Financial plan, Account events"
 
-    Private Sub lblFp_bank_account_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblFp_bank_account_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFP_bank_account.MouseHover
 
 The_main_event:
 
@@ -640,7 +640,7 @@ The_main_event:
 
     End Sub
 
-    Private Sub lblFp_bank_account_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblFp_bank_account_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFP_bank_account.MouseLeave
 
 The_main_event:
 
@@ -648,7 +648,7 @@ The_main_event:
 
     End Sub
 
-    Private Sub cboFp_bank_accounts_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboFp_bank_accounts_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboFP_bank_accounts.MouseHover
 
 The_main_event:
 
@@ -656,7 +656,7 @@ The_main_event:
 
     End Sub
 
-    Private Sub cboFp_bank_accounts_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboFp_bank_accounts_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboFP_bank_accounts.MouseLeave
 
 The_main_event:
 

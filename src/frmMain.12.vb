@@ -12,7 +12,7 @@ Partial Public Class frmMain
     ''' clears the remembered week endings, updates variables and reloads the account list for the
     ''' current tab.
     ''' </summary>
-    Private Sub cboFp_bank_accounts_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboFp_bank_accounts_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboFP_bank_accounts.SelectedIndexChanged
 
         Dim calledFrom As String = uOp.Called_from
 
@@ -94,7 +94,7 @@ Error_handler_exit:
     ''' Saves any pending plan changes, then switches the tab to new-plan mode at wizard step
     ''' S1_Date.
     ''' </summary>
-    Private Sub btnFp_new_fp_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnFp_new_fp_Click(sender As System.Object, e As System.EventArgs) Handles btnFp_new_fp.Click
 
         Dim mudtLocals As New udtLocals
 
@@ -177,10 +177,10 @@ AllDone:
         uOp.Event_ = ""
 
     End Sub
-    Private Sub btnFp_new_fp_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub btnFp_new_fp_MouseHover(sender As Object, e As System.EventArgs) Handles btnFp_new_fp.MouseHover
         txtCon_help.Text = "Click me to create a new financial plan."
     End Sub
-    Private Sub btnFp_new_fp_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub btnFp_new_fp_MouseLeave(sender As Object, e As System.EventArgs) Handles btnFp_new_fp.MouseLeave
         Context_sensitive_help_set()                                                                    ' Reset the context sensitive help textbox.
     End Sub
 
@@ -499,11 +499,11 @@ Error_handler_exit:
     ''' <summary>
     ''' The help text stays until MouseLeave restores the default context help.
     ''' </summary>
-    Private Sub cboFp_week_ending_MouseHover(sender As System.Object, e As System.EventArgs)
+    Private Sub cboFp_week_ending_MouseHover(sender As System.Object, e As System.EventArgs) Handles cboFp_week_ending.MouseHover
         txtCon_help.Text = "This shows the week ending of the financial plan." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "Click to choose another week ending; or click the 'New Financial Plan' button."
     End Sub
-    Private Sub cboFp_week_ending_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub cboFp_week_ending_MouseLeave(sender As Object, e As System.EventArgs) Handles cboFp_week_ending.MouseLeave
         Context_sensitive_help_set()                                                                    ' Reset the context sensitive help textbox.
     End Sub
 

@@ -9,7 +9,7 @@ Imports System.Runtime.InteropServices
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub cboFp_week_ending_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboFp_week_ending_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFp_week_ending.SelectedIndexChanged
 
         Dim uLoc As New udtLocals
         Dim uD As New udtDate

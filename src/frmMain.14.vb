@@ -11,7 +11,7 @@ Partial Public Class frmMain
     ''' Starts a new weekly plan: aligns the date to Sunday, saves, optionally copies the previous
     ''' plan's figures and lines into the saved plan, then resets the form to the bank balance step.
     ''' </summary>
-    Private Sub btnFp_start_Click(sender As Object, e As EventArgs)
+    Private Sub btnFp_start_Click(sender As Object, e As EventArgs) Handles btnFp_start.Click
 
         ' uOp.Event_ names this routine for its whole run; the focus handlers leave it unchanged
         ' while it is set.
@@ -436,32 +436,32 @@ Error__:
 
     End Sub
 
-    Private Sub btnFP_start_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnFP_start_MouseHover(sender As Object, e As EventArgs) Handles btnFp_start.MouseHover
 
         txtCon_help.Text = "Click the Start button when you're ready to start a financial btnFp_startis date."
 
     End Sub
 
-    Private Sub btnFP_start_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnFP_start_MouseLeave(sender As Object, e As EventArgs) Handles btnFp_start.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub grpFP_MouseHover(sender As Object, e As EventArgs)
+    Private Sub grpFP_MouseHover(sender As Object, e As EventArgs) Handles grpFp.MouseHover
 
         txtCon_help.Text = "This section shows the details of the current financial plan, for this bank account, for this week." & vbNewLine
         txtCon_help.Text &= "That means, where and how you will spend or save money earned last week." & vbNewLine
 
     End Sub
 
-    Private Sub grpFP_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub grpFP_MouseLeave(sender As Object, e As EventArgs) Handles grpFp.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub lblFP_Bank_account_balance_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblFP_Bank_account_balance_MouseHover(sender As Object, e As EventArgs) Handles lblFp_bank_account_balance.MouseHover
 
         ' The current help text is kept in Tag before the hover text replaces it.
         txtCon_help.Tag = txtCon_help.Text
@@ -474,13 +474,13 @@ Error__:
 
     End Sub
 
-    Private Sub lblFp_Bank_account_balance_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblFp_Bank_account_balance_MouseLeave(sender As Object, e As EventArgs) Handles lblFp_bank_account_balance.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub txtFp_bank_account_balance_GotFocus(sender As Object, e As EventArgs)
+    Private Sub txtFp_bank_account_balance_GotFocus(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.GotFocus
 
         Dim ua As Color
 
@@ -518,7 +518,7 @@ Error__:
 
     End Sub
 
-    Private Sub txtFp_bank_account_balance_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txtFp_bank_account_balance_LostFocus(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.LostFocus
 
         Dim ua As Color
         If uOp.Form_initialising Or uOp.Form_updating Then
@@ -559,20 +559,20 @@ Error__:
 
     End Sub
 
-    Private Sub txtFp_bank_account_balance_MouseHover(sender As Object, e As EventArgs)
+    Private Sub txtFp_bank_account_balance_MouseHover(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.MouseHover
 
         txtCon_help.Tag = txtCon_help.Text
         txtCon_help.Text = "Enter the current cash balance for this bank account."
 
     End Sub
 
-    Private Sub txtFp_bank_account_balance_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub txtFp_bank_account_balance_MouseLeave(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub lblFp_income_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblFp_income_MouseHover(sender As Object, e As EventArgs) Handles lblFp_income.MouseHover
 
         txtCon_help.Tag = txtCon_help.Text
 
@@ -584,13 +584,13 @@ Error__:
 
     End Sub
 
-    Private Sub lblFp_income_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblFp_income_MouseLeave(sender As Object, e As EventArgs) Handles lblFp_income.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub txtFp_income_GotFocus(sender As Object, e As EventArgs)
+    Private Sub txtFp_income_GotFocus(sender As Object, e As EventArgs) Handles txtFp_income.GotFocus
 
         Dim ua As Color
 
@@ -616,7 +616,7 @@ Error__:
 
     End Sub
 
-    Private Sub txtFp_income_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txtFp_income_LostFocus(sender As Object, e As EventArgs) Handles txtFp_income.LostFocus
 
         Dim ua As Color
 
@@ -652,7 +652,7 @@ Error__:
 
     End Sub
 
-    Private Sub txtFp_income_MouseHover(sender As Object, e As EventArgs)
+    Private Sub txtFp_income_MouseHover(sender As Object, e As EventArgs) Handles txtFp_income.MouseHover
 
         txtCon_help.Tag = txtCon_help.Text
         If gFp.Fp_activated Then
@@ -665,13 +665,13 @@ Error__:
 
     End Sub
 
-    Private Sub txtFp_income_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub txtFp_income_MouseLeave(sender As Object, e As EventArgs) Handles txtFp_income.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub
 
-    Private Sub lblFp_accrec_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblFp_accrec_MouseHover(sender As Object, e As EventArgs) Handles lblFp_accrec.MouseHover
 
         txtCon_help.Tag = txtCon_help.Text
 
@@ -683,7 +683,7 @@ Error__:
 
     End Sub
 
-    Private Sub lblFp_accrec_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblFp_accrec_MouseLeave(sender As Object, e As EventArgs) Handles lblFp_accrec.MouseLeave
 
         Context_sensitive_help_set()
 

@@ -2,7 +2,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub txtFp_accrec_GotFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtFp_accrec_GotFocus(sender As System.Object, e As System.EventArgs) Handles txtFp_accrec.GotFocus
 
         With uOp
             ' A focus change made by the new-plan button or by a form update neither shades the
@@ -36,7 +36,7 @@ Partial Public Class frmMain
         End With
     End Sub
 
-    Private Sub txtFp_accrec_LostFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtFp_accrec_LostFocus(sender As System.Object, e As System.EventArgs) Handles txtFp_accrec.LostFocus
         With uOp
             If .Form_initialising Or .Form_updating Then
             Else
@@ -70,7 +70,7 @@ Partial Public Class frmMain
         End With
     End Sub
 
-    Private Sub txtFp_accrec_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_accrec_MouseHover(sender As Object, e As System.EventArgs) Handles txtFp_accrec.MouseHover
         ' The current help text is kept in Tag before it is overwritten.
         txtCon_help.Tag = txtCon_help.Text
         ' An activated plan is only being viewed, so the wording changes from asking for input to
@@ -81,11 +81,11 @@ Partial Public Class frmMain
             txtCon_help.Text = "Enter the total amount of money owed to you."
         End If
     End Sub
-    Private Sub txtFp_accrec_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_accrec_MouseLeave(sender As Object, e As System.EventArgs) Handles txtFp_accrec.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub lblFp_accpay_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_accpay_MouseHover(sender As Object, e As System.EventArgs) Handles lblFp_accpay.MouseHover
         txtCon_help.Tag = txtCon_help.Text
         If gFp.Fp_activated Then
             txtCon_help.Text = "This shows the total amount of money that you owed that week."
@@ -93,11 +93,11 @@ Partial Public Class frmMain
             txtCon_help.Text = "Enter the total amount of money that you owe."
         End If
     End Sub
-    Private Sub lblFp_accpay_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_accpay_MouseLeave(sender As Object, e As System.EventArgs) Handles lblFp_accpay.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub txtFp_accpay_GotFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtFp_accpay_GotFocus(sender As System.Object, e As System.EventArgs) Handles txtFp_accpay.GotFocus
         With uOp
             If .Called_from = "btnFp_new_fp_Click" Or .Form_updating Then
             Else
@@ -123,7 +123,7 @@ Partial Public Class frmMain
         End With
     End Sub
 
-    Private Sub txtFp_accpay_LostFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtFp_accpay_LostFocus(sender As System.Object, e As System.EventArgs) Handles txtFp_accpay.LostFocus
         With uOp
             If .Form_initialising Or .Form_updating Then
             Else
@@ -152,7 +152,7 @@ Partial Public Class frmMain
             End If
         End With
     End Sub
-    Private Sub txtFp_accpay_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_accpay_MouseHover(sender As Object, e As System.EventArgs) Handles txtFp_accpay.MouseHover
         txtCon_help.Tag = txtCon_help.Text
         If gFp.Fp_activated Then
             txtCon_help.Text = "This shows the total amount of money that you owed that week."
@@ -160,15 +160,15 @@ Partial Public Class frmMain
             txtCon_help.Text = "Enter the total amount of money that you owe."
         End If
     End Sub
-    Private Sub txtFp_accpay_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_accpay_MouseLeave(sender As Object, e As System.EventArgs) Handles txtFp_accpay.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub BindingNavigator_FP_AddNewItem_Click()
+    Private Sub BindingNavigator_FP_AddNewItem_Click() Handles BindingNavigator_FP_AddNewItem.Click
         dgvFP.Focus()
     End Sub
 
-    Private Sub BindingNavigator_FP_DeleteItem_Click()
+    Private Sub BindingNavigator_FP_DeleteItem_Click() Handles BindingNavigator_FP_DeleteItem.Click
         ' Deleting a line only counts as a change while the plan is not activated.
         If Not gFp.Fp_activated Then
             gFp.Fp_changed = True
@@ -177,7 +177,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub dgvFP_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvFP_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFP.CellEndEdit
         Dim Lcl As udtLocals = Nothing, Amount As Double = 0
 
         Lcl.Subr = "dgvFP_CellEndEdit"
@@ -220,7 +220,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub dgvFP_CellLeave(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvFP_CellLeave(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFP.CellLeave
 
         'Using the TextBox1_Leave Handles TextBox1.Leave would prove better, but it did not work; therefore the CellLeave is used.
         With dgvFP
@@ -236,7 +236,7 @@ Partial Public Class frmMain
 
         End With
     End Sub
-    Private Sub dgvFP_CellStateChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellStateChangedEventArgs)
+    Private Sub dgvFP_CellStateChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellStateChangedEventArgs) Handles dgvFP.CellStateChanged
         ' Cell state changes raised while the form is being built are ignored.
         If uOp.Form_initialising Then Exit Sub
 
@@ -251,7 +251,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub dgvFP_CellValidating(sender As Object, e As System.Windows.Forms.DataGridViewCellValidatingEventArgs)
+    Private Sub dgvFP_CellValidating(sender As Object, e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles dgvFP.CellValidating
         '--https://msdn.microsoft.com/en-us/library/system.windows.forms.datagridview.cellvalidating(v=vs.110).aspx
         '--https://msdn.microsoft.com/en-us/library/system.windows.forms.dataerror.aspx
 
@@ -278,7 +278,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub dgvFP_GotFocus(sender As Object, e As System.EventArgs)
+    Private Sub dgvFP_GotFocus(sender As Object, e As System.EventArgs) Handles dgvFP.GotFocus
         If uOp.Called_from = "btnFp_new_fp_Click" Or uOp.Form_updating Then
         Else
             ' The caller is read before Called_from is overwritten, because the check further down
@@ -317,7 +317,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub dgvFP_KeyPress(sender As Object, kp As KeyPressEventArgs)
+    Private Sub dgvFP_KeyPress(sender As Object, kp As KeyPressEventArgs) Handles dgvFP.KeyPress
         Select Case Control.ModifierKeys
             Case Keys.Control, Keys.ControlKey
                 Select Case kp.KeyChar
@@ -332,13 +332,13 @@ Partial Public Class frmMain
         kp.Handled = True
     End Sub
 
-    Private Sub dgvFP_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub dgvFP_MouseHover(sender As Object, e As System.EventArgs) Handles dgvFP.MouseHover
         txtCon_help.Text = "In this grid you can edit the details of your financial plan." & vbNewLine
         txtCon_help.Text = txtCon_help.Text & "Enter a line for each item." & vbNewLine
         txtCon_help.Text = txtCon_help.Text & "Include items for each of your important expenses; and items that you're saving up for." & vbNewLine
         txtCon_help.Text = txtCon_help.Text & "The F2 key is a handy keyboard short-cut to edit a cell." & vbNewLine
     End Sub
-    Private Sub dgvFP_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub dgvFP_MouseLeave(sender As Object, e As System.EventArgs) Handles dgvFP.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
@@ -440,19 +440,19 @@ Partial Public Class frmMain
         uOp.Subr = ""
     End Sub
 
-    Private Sub lblFp_total_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_total_MouseHover(sender As Object, e As System.EventArgs) Handles lblFp_total.MouseHover
         txtCon_help.Text = "The Financial Plan Total shows you the total of your financial plan for this week." & vbNewLine
         txtCon_help.Text = txtCon_help.Text & "Note that amounts from set-asides are not added into the total."
     End Sub
-    Private Sub lblFp_total_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_total_MouseLeave(sender As Object, e As System.EventArgs) Handles lblFp_total.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub txtFp_total_value_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_total_value_MouseHover(sender As Object, e As System.EventArgs) Handles txtFp_total_value.MouseHover
         txtCon_help.Text = "The Financial Plan Total shows you the total of your financial plan for this week." & vbNewLine
         txtCon_help.Text = txtCon_help.Text & "Note that amounts from set-asides are not added into the total."
     End Sub
-    Private Sub txtFp_total_value_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub txtFp_total_value_MouseLeave(sender As Object, e As System.EventArgs) Handles txtFp_total_value.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
@@ -475,7 +475,7 @@ Partial Public Class frmMain
         Context_sensitive_help_set()
     End Sub
 
-    Public Sub btnFp_save_Click(sender As System.Object, e As System.EventArgs)
+    Public Sub btnFp_save_Click(sender As System.Object, e As System.EventArgs) Handles btnFp_save.Click
         ' The save button always takes ownership of Event_ and clears it afterwards, even if
         ' another event was open.
         uOp.Event_ = "btnFp_save_Click"
@@ -487,18 +487,18 @@ Partial Public Class frmMain
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnFp_save_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub btnFp_save_MouseHover(sender As Object, e As System.EventArgs) Handles btnFp_save.MouseHover
         txtCon_help.Text = "You can save your changes to a financial plan at any time. You can change it later if you want to (until you activate it, then it is finalised)."
     End Sub
-    Private Sub btnFp_save_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub btnFp_save_MouseLeave(sender As Object, e As System.EventArgs) Handles btnFp_save.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
 
-    Private Sub lblFp_save_status_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_save_status_MouseHover(sender As Object, e As System.EventArgs) Handles lblFp_save_status.MouseHover
         txtCon_help.Text = "You can save a financial plan at any time. You can change it later if you want to (until you activate it, then it is finalised)."
     End Sub
-    Private Sub lblFp_save_status_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub lblFp_save_status_MouseLeave(sender As Object, e As System.EventArgs) Handles lblFp_save_status.MouseLeave
         Context_sensitive_help_set()
     End Sub
 

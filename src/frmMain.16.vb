@@ -21,7 +21,7 @@ Partial Public Class frmMain
     ''' or "From set-aside" row is added to or taken from the matching pot for the current bank
     ''' account. Finally the plan is marked activated, saved and relabelled in the week list.
     ''' </summary>
-    Private Sub btnFp_activate_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnFp_activate_Click(sender As System.Object, e As System.EventArgs) Handles btnFp_activate.Click
         'Activate the financial plan so it will be a historical record.
 
         Dim Locals As New udtLocals
@@ -365,7 +365,7 @@ Catch_exit:
     ''' <summary>
     ''' Hover help for the activate button, restored to the general help on leave.
     ''' </summary>
-    Private Sub btnFp_activate_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnFp_activate_MouseHover(sender As Object, e As EventArgs) Handles btnFp_activate.MouseHover
         'Show context-sensitive help
         txtCon_help.Text = "Once you are happy with your financial plan, activate it. This means: " & vbNewLine
         txtCon_help.Text &= "- Spending the money allocated for spending; " & vbNewLine
@@ -374,7 +374,7 @@ Catch_exit:
         txtCon_help.Text &= "Make these changes in the physical universe and with your bank." & vbNewLine
         txtCon_help.Text &= "Once a financial plan is activated, it can't be changed; so that it remains a record of what occured in the physical universe."
     End Sub
-    Private Sub btnFp_activate_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnFp_activate_MouseLeave(sender As Object, e As EventArgs) Handles btnFp_activate.MouseLeave
         'Show context-sensitive help
         Context_sensitive_help_set()
     End Sub
@@ -382,14 +382,14 @@ Catch_exit:
     ''' Shorter version of the activate help, without the note that an activated plan can't be
     ''' changed.
     ''' </summary>
-    Private Sub lblFp_activation_status_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblFp_activation_status_MouseHover(sender As Object, e As EventArgs) Handles lblFp_activation_status.MouseHover
         'Show context-sensitive help
         txtCon_help.Text = "Once you are happy with your financial plan, activate it. This means: " & vbNewLine
         txtCon_help.Text &= "- Spending the money allocated for spending; " & vbNewLine
         txtCon_help.Text &= "- Setting aside the money towards the items that you're saving up for." & vbNewLine
         txtCon_help.Text &= "- Any spending from set-asides."
     End Sub
-    Private Sub lblFp_activation_status_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblFp_activation_status_MouseLeave(sender As Object, e As EventArgs) Handles lblFp_activation_status.MouseLeave
         'Show context-sensitive help
         Context_sensitive_help_set()
     End Sub
@@ -397,21 +397,21 @@ Catch_exit:
     ''' <summary>
     ''' Releasing any key while the button has focus opens the same confirmation as a click.
     ''' </summary>
-    Private Sub btnFp_cancel_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub btnFp_cancel_KeyUp(sender As Object, e As KeyEventArgs) Handles btnFp_cancel.KeyUp
         'Cancel any changes to this financial plan and let the user load another financial plan to review
         btnFp_cancel_handler()
     End Sub
-    Private Sub btnFp_cancel_Click(sender As Object, e As EventArgs)
+    Private Sub btnFp_cancel_Click(sender As Object, e As EventArgs) Handles btnFp_cancel.Click
         'Cancel any changes to this financial plan and let the user load another financial plan to review
         uOp.Event_ = "btnFp_cancel_Click"
         btnFp_cancel_handler()
         uOp.Event_ = ""
     End Sub
-    Private Sub btnFp_cancel_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnFp_cancel_MouseHover(sender As Object, e As EventArgs) Handles btnFp_cancel.MouseHover
         'Show context-sensitive help
         txtCon_help.Text = "Click me if you don't like this financial plan, and want to throw away any changes."
     End Sub
-    Private Sub btnFp_cancel_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnFp_cancel_MouseLeave(sender As Object, e As EventArgs) Handles btnFp_cancel.MouseLeave
         'Show context-sensitive help
         Context_sensitive_help_set()
     End Sub
@@ -445,13 +445,13 @@ Catch_exit:
 
         uOp.Subr = ""
     End Sub
-    Private Sub txtFp_recommendations_MouseHover(sender As Object, e As EventArgs)
+    Private Sub txtFp_recommendations_MouseHover(sender As Object, e As EventArgs) Handles txtFp_recommendations.MouseHover
         'Show context-sensitive help
         txtCon_help.Text = "The Recommendations text box shows more detailed recommendations, based on your settings, such as if you selected to use " & _
         uApp.Name_short & " as for personal use, or for small business use; and customised to your current financial plan."
 
     End Sub
-    Private Sub txtFp_recommendations_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub txtFp_recommendations_MouseLeave(sender As Object, e As EventArgs) Handles txtFp_recommendations.MouseLeave
         'Show context-sensitive help
         Context_sensitive_help_set()
     End Sub
@@ -459,7 +459,7 @@ Catch_exit:
     ''' Ctrl+wheel changes the font by one point per wheel event, however far the wheel turned, and
     ''' drops any fraction, so 9.75 scrolled up becomes 10.
     ''' </summary>
-    Private Sub txtFp_recommendations__MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtFp_recommendations__MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles txtFp_recommendations.MouseWheel
         'Increase or decrease the font size
         If (System.Windows.Forms.Control.ModifierKeys = Windows.Forms.Keys.Control) Then
             Try

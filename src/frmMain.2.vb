@@ -232,7 +232,7 @@ CleanExit:
     Sub frmMain_Load_part_02()
         Dim locals As New udtLocals : Dim Message As String = "" : Dim defaultColor As New Color
         ' Once startup has finished, a later call does nothing.
-        If uApp.Initialising = False And uApp.Startup_sequence >= 38 Then
+        If uApp.Initialising = False And uApp.Startup_sequence >= 37 Then
             Exit Sub
         End If
 
@@ -523,19 +523,19 @@ CallEndGame:
 
 
     'MENU BAR
-    Private Sub MainMenu1_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MainMenu1_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainMenu1.MouseHover
         txtCon_help.Text = "This is the Menu Bar." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "Most of the functions of " & uApp.App_name & " are in the tabs you see below me." &
             " Some additional functions are available in the menus." &
             " One useful example is Settings, in the Edit Menu, where you can select your preferences."
     End Sub
-    Private Sub MainMenu1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MainMenu1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainMenu1.MouseLeave
         ' This restores the help text for the current context.
         Call Context_sensitive_help_set()
     End Sub
 
     'FILE MENU
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         uOp.Subr = "ExitToolStripMenuItem_Click"
 
         Me.Close()
@@ -543,7 +543,7 @@ CallEndGame:
 
 
     'EDIT MENU
-    Sub SettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub SettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem.Click
         If tabControl_main.TabPages.Contains(tabSettings) = False Then
             ' The Settings tab is appended only once. Adding it marks the preferences as changed.
             tabControl_main.TabPages.Insert(tabControl_main.TabPages.Count, tabSettings)
@@ -554,19 +554,19 @@ CallEndGame:
     End Sub
 
     'VIEW MENU
-    Private Sub RefreshToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RefreshToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshToolStripMenuItem.Click
         uOp.Event_ = "RefreshToolStripMenuItem_Click"
         Form_refresh(True)
 
         uOp.Event_ = ""
     End Sub
-    Private Sub FirstRunWizardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FirstRunWizardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FirstRunWizardToolStripMenuItem.Click
         btnSettings_first_run_wizard_Click(Nothing, Nothing)
     End Sub
     'HELP MENU
-    Private Sub SearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchToolStripMenuItem.Click
     End Sub
-    Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
         uOp.Subr = "AboutToolStripMenuItem_Click"
         If tabControl_main.TabPages.Contains(tabAbout) = False Then
             ' The About tab is appended only once, in the same way as Settings.
@@ -578,7 +578,7 @@ CallEndGame:
         uOp.Subr = ""
     End Sub
 
-    Private Sub EnterRegistrationCodeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EnterRegistrationCodeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnterRegistrationCodeToolStripMenuItem.Click
         uOp.Subr = "EnterRegistrationCodeToolStripMenuItem_Click"
 
         Call Enter_registration_code()
@@ -597,7 +597,7 @@ CallEndGame:
         ' The shared operation state is cleared so the next operation starts empty.
         uOp.Result = Nothing : uOp.Subr = "" : uOp.Event_ = ""
     End Sub
-    Private Sub AdministratorLoginToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub AdministratorLoginToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles AdministratorLoginToolStripMenuItem.Click
         'Passcode to enter into system: Ensure that necessary developer tabs are set visible.
         If tabControl_main.TabPages.Contains(tabPassword) = False Then tabControl_main.TabPages.Insert(tabControl_main.TabCount, tabPassword)
         ' The password tab is added at the end only if it is absent, then selected.
@@ -605,7 +605,7 @@ CallEndGame:
 
     End Sub
 
-    Private Sub NotifyIcon1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub NotifyIcon1_Click(sender As System.Object, e As System.EventArgs) Handles NotifyIcon1.Click
         ' A single click is handled the same way as a double click.
         NotifyIcon1_DoubleClick(sender, e)
     End Sub

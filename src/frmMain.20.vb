@@ -512,7 +512,7 @@ Exit_sub_cleanup:
 		End If
 	End Sub
 
-	Private Sub tabSas_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub tabSas_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabSas.LostFocus
 		Debugger.Break()
 
 		uOp.Subr = "tabSas_LostFocus"
@@ -523,19 +523,19 @@ Exit_sub_cleanup:
 		uOp.Subr = ""
 	End Sub
 
-	Private Sub tabSas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub tabSas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabSas.MouseLeave
 		Call Context_sensitive_help_set()
 	End Sub
 
-	Private Sub grpSas_bas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub grpSas_bas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles grpSas_bas.MouseHover
 		txtCon_help.Text = "This section show bank account name(s), bank account balance, and when it was last updated."
 	End Sub
 
-	Private Sub grpSas_bas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub grpSas_bas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grpSas_bas.MouseLeave
 		Call Context_sensitive_help_set()
 	End Sub
 
-	Private Sub cboSas_bank_accounts_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cboSas_bank_accounts_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSas_bank_accounts.GotFocus
 		Dim sActualColour As System.Drawing.Color
 
 		' Highlights the bank account group while the list has focus.
@@ -543,12 +543,12 @@ Exit_sub_cleanup:
 		grpSas.ForeColor = Color.Black
 	End Sub
 
-	Private Sub cboSas_bank_accounts_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cboSas_bank_accounts_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSas_bank_accounts.MouseHover
 		txtCon_help.Text = "This is your list of bank accounts."
 		txtCon_help.Text &= vbCrLf & "Update these when needed by using 'Add bank account' option in the drop-down box, or the 'Edit account name' button."
 	End Sub
 
-	Private Sub cboSas_bank_accounts_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cboSas_bank_accounts_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSas_bank_accounts.MouseLeave
 		Call Context_sensitive_help_set()
 	End Sub
 End Class

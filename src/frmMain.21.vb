@@ -17,7 +17,7 @@ Partial Public Class frmMain
     ''' a new account (and, at wizard step 7, copies the sample set-asides into it). Any other item
     ''' switches to that account. Both paths reload the set-asides and refresh the balance and date.
     ''' </summary>
-    Private Sub cboSas_bank_accounts_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboSas_bank_accounts_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboSas_bank_accounts.SelectedIndexChanged
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     Dim Caller As String = uOp.Called_from
     Dim l As Integer
@@ -352,12 +352,12 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub txtSas_bank_account_balance_Click(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_Click(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.Click
     '-------------------------------------------------------------------------------------------------------------------------
         txtSas_bank_account_balance.SelectAll()
     End Sub
 
-    Private Sub txtSas_bank_account_balance_GotFocus(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_GotFocus(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.GotFocus
     '---------------------------------------------------------------------------------------------------------------------------
         txtSas_bank_account_balance.SelectAll()
 
@@ -370,7 +370,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub txtSas_bank_account_balance_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtSas_bank_account_balance_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSas_bank_account_balance.KeyPress
     '-------------------------------------------------------------------------------------------------------------------------------------
     '-- Prevent the sound the ENTER key makes.
         If e.KeyChar = ChrW(Keys.Enter) Or _
@@ -383,7 +383,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub txtSas_bank_account_balance_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtSas_bank_account_balance_KeyUp(sender As Object, e As KeyEventArgs) Handles txtSas_bank_account_balance.KeyUp
     '-------------------------------------------------------------------------------------------------------------------------
     Dim Locals As New udtLocals
         Locals.Subr = "txtSas_bank_account_balance_KeyUp"
@@ -409,7 +409,7 @@ Finish_no_console_append:
     ''' Applies the typed balance. The account and preferences are flagged as changed only when the
     ''' value differs, but the text is always reformatted.
     ''' </summary>
-    Private Sub txtSas_bank_account_balance_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_LostFocus(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.LostFocus
     '--------------------------------------------------------------------------------------------------------------------------------
     Dim Locals As New udtLocals
     Dim Value As Decimal = 0
@@ -452,14 +452,14 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub txtSas_bank_account_balance_MouseHover(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_MouseHover(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.MouseHover
     '------------------------------------------------------------------------------------------------------------------------------------
         txtCon_help.Text = "This is your bank account balance. Update this figure when needed." & vbNewLine
         txtCon_help.Text &= uApp.Name_short & " can handle amounts up to 12 significant figures."
 
     End Sub
 
-    Private Sub txtSas_bank_account_balance_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_MouseLeave(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.MouseLeave
     '-------------------------------------------------------------------------------------------------------------------------------
         Context_sensitive_help_set()
     End Sub
@@ -468,7 +468,7 @@ Finish_no_console_append:
     ''' Any edit enables Save and Cancel. This is skipped during form initialisation so that filling
     ''' the box at load does not count as an edit.
     ''' </summary>
-    Private Sub txtSas_bank_account_balance_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtSas_bank_account_balance_TextChanged(sender As Object, e As EventArgs) Handles txtSas_bank_account_balance.TextChanged
     '-------------------------------------------------------------------------------------------------------------------------------------
         If uOp.Form_initialising Then Exit Sub
 
@@ -483,7 +483,7 @@ Finish_no_console_append:
     ''' Renames the current bank account in the database and in the preferences, then rebuilds the
     ''' account list under the new name.
     ''' </summary>
-    Private Sub btnSas_edit_bank_account_name_Click(sender As Object, e As EventArgs)
+    Private Sub btnSas_edit_bank_account_name_Click(sender As Object, e As EventArgs) Handles btnSas_edit_bank_account_name.Click
     '------------------------------------------------------------------------------------------------------------------------------
     Dim Locals As New udtLocals
     Dim File_ As New udtFile
@@ -567,7 +567,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub btnSas_edit_bank_account_name_GotFocus(sender As Object, e As EventArgs)
+    Private Sub btnSas_edit_bank_account_name_GotFocus(sender As Object, e As EventArgs) Handles btnSas_edit_bank_account_name.GotFocus
     '----------------------------------------------------------------------------------------------------------------------------------
         If uUser.First_run_wizard_step = 7 Then Exit Sub
 
@@ -576,12 +576,12 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub btnSas_edit_bank_account_name_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnSas_edit_bank_account_name_MouseHover(sender As Object, e As EventArgs) Handles btnSas_edit_bank_account_name.MouseHover
     '------------------------------------------------------------------------------------------------------------------------------------
         txtCon_help.Text = "Click this to edit the name of the bank account shown in the drop-down box."
     End Sub
 
-    Private Sub btnSas_edit_bank_account_name_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnSas_edit_bank_account_name_MouseLeave(sender As Object, e As EventArgs) Handles btnSas_edit_bank_account_name.MouseLeave
     '-----------------------------------------------------------------------------------------------------------------------------------
         '-- Context sensitive help.
 
@@ -597,12 +597,12 @@ Finish_no_console_append:
 
 #Region "Code - label - lblSas_updated"
 
-    Private Sub lblSas_updated_MouseHover(sender As Object, e As EventArgs)
+    Private Sub lblSas_updated_MouseHover(sender As Object, e As EventArgs) Handles lblSas_updated.MouseHover
     '--------------------------------------------------------------------------
         txtCon_help.Text = "This shows the date the last time a bank account balance was changed, or the set-asides in it were updated." & vbNewLine
     End Sub
 
-    Private Sub lblSas_updated_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lblSas_updated_MouseLeave(sender As Object, e As EventArgs) Handles lblSas_updated.MouseLeave
     '-----------------------------------------------------------------------------
         Context_sensitive_help_set()
     End Sub
@@ -618,25 +618,25 @@ Finish_no_console_append:
 
 #Region "Code - dgv - dgvSas"
 
-    Private Sub BindingNavigator_Sas_GotFocus(sender As Object, e As EventArgs)
+    Private Sub BindingNavigator_Sas_GotFocus(sender As Object, e As EventArgs) Handles BindingNavigator_Sas.GotFocus
     '----------------------------------------------------------------------------------------------------------------------------------
         grpSas_bas.ForeColor = Color.Black
         grpSas.ForeColor = Color.Blue
     End Sub
 
-    Private Sub BindingNavigator_Sas_MouseHover(sender As Object, e As EventArgs)
+    Private Sub BindingNavigator_Sas_MouseHover(sender As Object, e As EventArgs) Handles BindingNavigator_Sas.MouseHover
     '--------------------------------------------------------------------------------------------------------------------------------------
     '-- Show help for 'Sas' BindingNavigator.
 
         txtCon_help.Text = "Click one of these buttons to select which set-aside you want to look at; add a new record; or delete one."
     End Sub
 
-    Private Sub BindingNavigator_Sas_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub BindingNavigator_Sas_MouseLeave(sender As Object, e As EventArgs) Handles BindingNavigator_Sas.MouseLeave
     '-----------------------------------------------------------------------------------------------------------------------------------
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub BindingNavigator_Sas_DeleteItem_Click(sender As Object, e As EventArgs)
+    Private Sub BindingNavigator_Sas_DeleteItem_Click(sender As Object, e As EventArgs) Handles BindingNavigator_Sas_DeleteItem.Click
     '-----------------------------------------------------------------------------------------------------------------------------
     '-- Delete the current Sas data grid view record.
     Dim Color_ As Color
@@ -670,7 +670,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub dgvSas_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvSas_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvSas.CellEndEdit
     '-------------------------------------------------------------------------------------------------------
     '-- Edit the most recently edited cell.
     '-- Called from:     MAIN
@@ -689,7 +689,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub dgvSas_GotFocus(sender As Object, e As EventArgs)
+    Private Sub dgvSas_GotFocus(sender As Object, e As EventArgs) Handles dgvSas.GotFocus
     '-----------------------------------------------------------------------------------------------------------------------------------
 
         grpSas_bas.ForeColor = Color.Black
@@ -697,7 +697,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub dgvSas_KeyPress(sender As Object, kp As KeyPressEventArgs)
+    Private Sub dgvSas_KeyPress(sender As Object, kp As KeyPressEventArgs) Handles dgvSas.KeyPress
     '---------------------------------------------------------------------------------------------
         Select Case Control.ModifierKeys
             Case Keys.ControlKey, Keys.Control
@@ -714,7 +714,7 @@ Finish_no_console_append:
 
     End Sub
 
-    Private Sub dgvSas_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub dgvSas_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles dgvSas.KeyUp
     '---------------------------------------------------------------------------------------------------------
     '-- Move the focus back to the bank account balance text box if arrow up is pressed on the first row of the dataview grid.
 

@@ -10,25 +10,25 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Restores the normal caption colour of both groups when the grid loses focus.
     ''' </summary>
-    Private Sub dgvSas_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgvSas_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvSas.LostFocus
         grpSas_bas.ForeColor = Color.Black
         grpSas.ForeColor = Color.Black
     End Sub
 
 #Region "Help procedures"
-    Private Sub dgvSas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgvSas_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvSas.MouseHover
         txtCon_help.Text = "Here you can edit your set-asides, the items that you're saving up for." & vbCrLf
         txtCon_help.Text &= "Use the navigation keys to move the current cell." & vbCrLf
         txtCon_help.Text &= "To edit any cell, click it, or navigate to it, and just start typing." & vbCrLf
         txtCon_help.Text &= "Start editing the last line to add a new row."
     End Sub
 
-    Private Sub dgvSas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgvSas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvSas.MouseLeave
         Context_sensitive_help_set()
     End Sub
 #End Region
 
-    Public Sub dgvSas_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Public Sub dgvSas_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvSas.RowsRemoved
         ' Removals made while loading, showing tabs, during first-run setup or by dgvSas_clear are
         ' not user edits and must not shrink the arrays.
         If uApp.App_name = "" Or uApp.Initialising Or
@@ -271,7 +271,7 @@ CaptureError:
 
 #Region "Buttons"
 #Region "Save"
-    Public Sub btnSas_save_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub btnSas_save_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSas_save.Click
 
         uOp.Event_ = "btnSas_save_Click"
         uOp.Subr = uOp.Subr
@@ -281,15 +281,15 @@ CaptureError:
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnSas_save_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSas_save_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSas_save.MouseHover
         txtCon_help.Text = "Click me to save changes to the bank account balance or set-asides."
     End Sub
 
-    Private Sub btnSas_save_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSas_save_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSas_save.MouseLeave
         Context_sensitive_help_set()
     End Sub
 #End Region
-    Private Sub btnSas_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSas_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSas_cancel.Click
         uOp.Event_ = "btnSas_cancel_Click"
         uOp.Subr = uOp.Event_
         Stop
@@ -299,11 +299,11 @@ CaptureError:
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnSas_cancel_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSas_cancel_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSas_cancel.MouseHover
         txtCon_help.Text = "Click me to ignore any changes made, and re-load the bank account and set-asides data."
     End Sub
 
-    Private Sub btnSas_cancel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSas_cancel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSas_cancel.MouseLeave
         Call Context_sensitive_help_set()
     End Sub
 #End Region

@@ -2,7 +2,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 #Region "NotifyIcon1"
-    Private Sub NotifyIcon1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NotifyIcon1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyIcon1.DoubleClick
         ' While uOp.Subr is set, Statuslabel1_set can show it as "working...", so it is cleared on
         ' the way out.
         uOp.Subr = "NotifyIcon1_DoubleClick"
@@ -358,15 +358,15 @@ Partial Public Class frmMain
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub ToolStripStatusLabel2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabel2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel2.MouseHover
         txtCon_help.Text = "This section of the status bar shows the version of " & uApp.App_name & ", or something about the contents of the current tab."
     End Sub
 
-    Private Sub ToolStripStatusLabel2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabel2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel2.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub ToolStripStatusLabel3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabel3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel3.Click
         uOp.Subr = "ToolStripStatusLabel3_Click"
 
         Link_clicked(ToolStripStatusLabel3.Text)
@@ -376,11 +376,11 @@ Partial Public Class frmMain
         uOp.Subr = ""
     End Sub
 
-    Private Sub ToolStripStatusLabel3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabel3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel3.MouseHover
         txtCon_help.Text = "Click here to jump to the GalnoTor Systems web site."
     End Sub
 
-    Private Sub ToolStripStatusLabel3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabel3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel3.MouseLeave
         Context_sensitive_help_set()
     End Sub
 

@@ -227,7 +227,7 @@ Exit_sub:
         Al.Subr = "TabControl_top tabs hide"
 
 
-        tabControl_main.TabPages.Remove(tabFirst_run_wizard)                ' Hide wizard
+        tabControl_top.TabPages.Remove(tabFirst_run_wizard)                ' Hide wizard
 
         ' Exit
         uOp.Success = True
@@ -323,7 +323,7 @@ Exit_sub:
         End If
     End Sub
 
-    Private Sub tabControl_top_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabControl_top_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabControl_top.SelectedIndexChanged
 
         Const ksubr = "TabControl_top_SelectedIndexChanged"
 
@@ -572,7 +572,7 @@ Exit_reset:
         Exit Sub
     End Sub
 
-    Private Sub Top_dialogue_PictureBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_PictureBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_PictureBox1.MouseHover
 
         ' Set the Tooltip help to the default, based upon the currently active form
         txtCon_help.Text = "This is the type of dialogue; it can be Critical, Exclamation, or Information."
@@ -583,13 +583,13 @@ Exit_reset:
     ''' <summary>
     ''' Leaving any dialogue control restores the help text for the current context.
     ''' </summary>
-    Private Sub Top_dialogue_PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_PictureBox1.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub  'Top_dialogue_PictureBox1_MouseLeave
 
-    Private Sub Top_dialogue_txtPrompt_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_txtPrompt_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_txtPrompt.MouseHover
 
         ' Set the Tooltip help to the cycled value, based upon the currently active form
         txtCon_help.Text = "This is asking you a question."
@@ -597,13 +597,13 @@ Exit_reset:
     End Sub  'Top_dialogue_txtPrompt_MouseHover
 
 
-    Private Sub Top_dialogue_txtPrompt_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_txtPrompt_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_txtPrompt.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub  'Top_dialogue_txtPrompt_MouseLeave
 
-    Private Sub Top_dialogue_txtResponse_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_txtResponse_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_txtResponse.MouseHover
 
         ' Set the Tooltip help to the cycled value, based upon the currently active form
         If uDialogue.Response_str = "" Then
@@ -614,32 +614,32 @@ Exit_reset:
 
     End Sub  'Top_dialogue_txtResponse_MouseHover
 
-    Private Sub Top_dialogue_txtResponse_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_txtResponse_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_txtResponse.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub  'Top_dialogue_txtResponse_MouseLeave
 
-    Private Sub Top_dialogue_cboResponse_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_cboResponse_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_cboResponse.MouseHover
 
         ' Set the Tooltip help to the cycled value, based upon the currently active form
         txtCon_help.Text = "Select from one of the available options."
 
     End Sub  'Top_dialogue_cboResponse_MouseHover
 
-    Private Sub Top_dialogue_cboResponse_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_cboResponse_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_cboResponse.MouseLeave
 
         Context_sensitive_help_set()
 
     End Sub  'Top_dialogue_cboResponse_MouseLeave
 
-    Private Sub Top_dialogue_cboResponse_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_cboResponse_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_cboResponse.SelectedIndexChanged
 
         Stop
 
     End Sub
 
-    Private Sub Top_dialogue_okay_button_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_okay_button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_okay_button.Click
 
         ' The event name is held for the length of the handler, so the subs it calls do not claim
         ' it. It is cleared afterwards whatever the outcome.
@@ -649,14 +649,14 @@ Exit_reset:
 
     End Sub  'Top_dialogue_okay_button_Click
 
-    Private Sub Top_dialogue_okay_button_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_okay_button_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_okay_button.MouseHover
 
         ' Set the Tooltip help to the default, based upon the currently active form
         txtCon_help.Text = "Click the Okay button when you are happy with your response."
 
     End Sub  'Top_dialogue_okay_button_MouseHover
 
-    Private Sub Top_dialogue_okay_button_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Top_dialogue_okay_button_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Top_dialogue_okay_button.MouseLeave
 
         Context_sensitive_help_set()
 

@@ -152,7 +152,7 @@ Sub_exit:
   ''' <summary>
   ''' Unlike the OK handler, an unknown caller here closes the form rather than halting.
   ''' </summary>
-  Public Sub Top_dialogue_cancel_button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Public Sub Top_dialogue_cancel_button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Top_dialogue_cancel_button.Click
     'In order to pass back the reesponse to the dialogue the following needs to be set up:
     '   uDialogue.Dialogue_result = System.Windows.Forms.DialogResult.Cancel
     '   uDialogue.Response_str = Nothing
@@ -212,27 +212,27 @@ Sub_exit:
     uOp.Event_ = ""
   End Sub
 
-  Private Sub Top_dialogue_cancel_button_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Top_dialogue_cancel_button_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Top_dialogue_cancel_button.MouseHover
     txtCon_help.Text = "Click the Cancel button to cancel this choice."
   End Sub
 
-  Private Sub Top_dialogue_cancel_button_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Top_dialogue_cancel_button_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Top_dialogue_cancel_button.MouseLeave
     Context_sensitive_help_set()
   End Sub
 
-  Private Sub grpCon_help_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub grpCon_help_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grpCon_help.MouseHover
     txtCon_help.Text = uCon_help.Default_
   End Sub
 
-  Private Sub grpCon_help_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub grpCon_help_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grpCon_help.MouseLeave
     Context_sensitive_help_set()
   End Sub
 
-  Private Sub txtCon_help_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub txtCon_help_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCon_help.MouseHover
     txtCon_help.Text = uCon_help.Default_
   End Sub
 
-  Private Sub txtCon_help_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub txtCon_help_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCon_help.MouseLeave
     Context_sensitive_help_set()
   End Sub
 
@@ -241,7 +241,7 @@ Sub_exit:
   ''' fraction, so 9.75 scrolled up becomes 10. A size of 1 scrolled down gives 0, which the Font
   ''' constructor rejects. The exception is swallowed and the font stays as it was.
   ''' </summary>
-  Private Sub txtCon_help_MouseWheel(sender As Object, e As MouseEventArgs)
+  Private Sub txtCon_help_MouseWheel(sender As Object, e As MouseEventArgs) Handles txtCon_help.MouseWheel
     'Fonts.
     If Control.ModifierKeys = Keys.Control Then
       Try

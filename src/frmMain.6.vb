@@ -4,7 +4,7 @@ Partial Public Class frmMain
 #Region "Form maintenance"
 
 
-    Private Sub grpFRW_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub grpFRW_MouseHover(sender As Object, e As System.EventArgs) Handles grpFRW.MouseHover
         ' The same control describes whichever guide is active, chosen by the First_run_wizard
         ' flag.
         If uUser.First_run_wizard = True Then
@@ -17,11 +17,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Leaving the control restores the default help text for the current state.
     ''' </summary>
-    Private Sub grpFRW_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub grpFRW_MouseLeave(sender As Object, e As System.EventArgs) Handles grpFRW.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub txtFRW_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub txtFRW_MouseHover(sender As Object, e As System.EventArgs) Handles txtFRW.MouseHover
         If uUser.First_run_wizard = True Then
             txtCon_help.Text = $"That text box shows the First Run Wizard guide. Stepping through the guide lets you learn how to use {uApp.App_name}."
         Else
@@ -29,11 +29,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub txtFRW_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub txtFRW_MouseLeave(sender As Object, e As System.EventArgs) Handles txtFRW.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub txtFRW_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtFRW_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles txtFRW.MouseWheel
         ' This needs Ctrl alone; Ctrl+Shift with the wheel leaves the font unchanged.
         If Control.ModifierKeys = Keys.Control Then
             Try
@@ -49,7 +49,7 @@ Partial Public Class frmMain
 
 #End Region
 #Region "Button Click"
-    Private Sub btnFirst_run_back_Click(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_back_Click(sender As Object, e As System.EventArgs) Handles btnFirst_run_back.Click
         Dim mLocals As New udtLocals
 
         uOp.Event_ = "btnFirst_run_back_Click"
@@ -79,15 +79,15 @@ Partial Public Class frmMain
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnFirst_run_back_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_back_MouseHover(sender As Object, e As System.EventArgs) Handles btnFirst_run_back.MouseHover
         txtCon_help.Text = "Move back to the previous step of the first run wizard."
     End Sub
 
-    Private Sub btnFirst_run_back_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_back_MouseLeave(sender As Object, e As System.EventArgs) Handles btnFirst_run_back.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnFirst_run_next_Click(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_next_Click(sender As Object, e As System.EventArgs) Handles btnFirst_run_next.Click
         Dim mLocals As New udtLocals
 
         uOp.Event_ = "btnFirst_run_next_Click"
@@ -273,17 +273,17 @@ Exit_Sub:
         uOp.Event_ = ""
     End Sub
 
-    Private Sub btnFirst_run_next_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_next_MouseHover(sender As Object, e As System.EventArgs) Handles btnFirst_run_next.MouseHover
         txtCon_help.Text = "Move to the next step of the first run wizard." & vbNewLine
         ' The shortcut hint appears only when the Shift/Ctrl path in the Next handler can apply.
         If uUser.First_run_wizard_completed Then txtCon_help.Text &= "Since you have completed the First Run Wizard at least once, you may shift-click, or control-click the Next button, to complete the wizard and return to normal."
     End Sub
 
-    Private Sub btnFirst_run_next_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_next_MouseLeave(sender As Object, e As System.EventArgs) Handles btnFirst_run_next.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnFirst_run_cancel_Click(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_cancel_Click(sender As Object, e As System.EventArgs) Handles btnFirst_run_cancel.Click
         uOp.Event_ = "btnFirst_run_cancel_Click"
 
         ' Before the first completion, Cancel closes the main window, which matches the "Quit"
@@ -299,11 +299,11 @@ Exit_Sub:
         End If
     End Sub
 
-    Private Sub btnFirst_run_cancel_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_cancel_MouseHover(sender As Object, e As System.EventArgs) Handles btnFirst_run_cancel.MouseHover
         txtCon_help.Text = "Quit " & uApp.App_name & "."
     End Sub
 
-    Private Sub btnFirst_run_cancel_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub btnFirst_run_cancel_MouseLeave(sender As Object, e As System.EventArgs) Handles btnFirst_run_cancel.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
@@ -547,7 +547,7 @@ Exit_Dialogue:
             uOp.Success = False
         End If
     End Sub
-    Private Sub tabControl_main_MouseHover(sender As Object, e As System.EventArgs)
+    Private Sub tabControl_main_MouseHover(sender As Object, e As System.EventArgs) Handles tabControl_main.MouseHover
         Dim mLocals As New udtLocals
 
         mLocals.Subr = "tabControl_main_MouseHover"
@@ -559,7 +559,7 @@ Exit_Dialogue:
         uOp.Subr = ""
     End Sub
 
-    Private Sub tabControl_main_MouseLeave(sender As Object, e As System.EventArgs)
+    Private Sub tabControl_main_MouseLeave(sender As Object, e As System.EventArgs) Handles tabControl_main.MouseLeave
         Context_sensitive_help_set()
     End Sub
 #End Region

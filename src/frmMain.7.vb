@@ -20,7 +20,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub tabControl_main_SelectedIndexChanged(sender As System.Object, _
-                                                    e As System.EventArgs)
+                                                    e As System.EventArgs) Handles tabControl_main.SelectedIndexChanged
         '--------------------------------------------------------------------
         ' When the user selects a tab set the global variable for the form
         '    then call the preparation subrutine

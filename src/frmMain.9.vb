@@ -43,7 +43,7 @@ Partial Public Class frmMain
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnAbout_okay_click(sender As Object, e As EventArgs)
+    Private Sub btnAbout_okay_click(sender As Object, e As EventArgs) Handles btnAbout_okay.Click
         ' An empty Tab_last leaves the current tab selected.
         If uUser.Tab_last <> "" Then tabControl_main.SelectTab(uUser.Tab_last)
     End Sub
@@ -111,7 +111,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub btnDiagnostic_environment_dump_Click(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_environment_dump_Click(sender As Object, e As EventArgs) Handles btnDiagnostic_environment_dump.Click
         Dim uLocals As New udtLocals()
 
         ' Only the outermost handler claims Event_. When "check all" calls this handler, Event_ is
@@ -207,15 +207,15 @@ Skip_ahead:
 
     End Sub
 
-    Private Sub btnDiagnostic_environment_dump_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_environment_dump_MouseHover(sender As Object, e As EventArgs) Handles btnDiagnostic_environment_dump.MouseHover
         txtCon_help.Text = "The Windows operating system contains a lot of variables, some of which can be useful in diagnosing any problem of the operation of " & uApp.Name_short & ". This button will detect and display them all."
     End Sub
 
-    Private Sub btnDiagnostic_environment_dump_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_environment_dump_MouseLeave(sender As Object, e As EventArgs) Handles btnDiagnostic_environment_dump.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnDiagnostic_first_run_Click(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_first_run_Click(sender As Object, e As EventArgs) Handles btnDiagnostic_first_run.Click
         Dim uLocals As New udtLocals
 
         If uOp.Event_ = "" Then
@@ -297,15 +297,15 @@ Skip_ahead:
 
     End Sub
 
-    Private Sub btnDiagnostic_first_run_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_first_run_MouseHover(sender As Object, e As EventArgs) Handles btnDiagnostic_first_run.MouseHover
         txtCon_help.Text = "When " & uApp.Name_short & " first runs, I will check that I am fully installed, such as, that files needed exist, and in the right place. You can re-check this here."
     End Sub
 
-    Private Sub btnDiagnostic_first_run_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_first_run_MouseLeave(sender As Object, e As EventArgs) Handles btnDiagnostic_first_run.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnDiagnostic_check_memory_structure_Click(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_memory_structure_Click(sender As Object, e As EventArgs) Handles btnDiagnostic_check_memory_structure.Click
         Dim uLocals As New udtLocals
 
         If uOp.Event_ = "" Then
@@ -402,15 +402,15 @@ Skip_ahead:
 
     End Sub
 
-    Private Sub btnDiagnostic_check_memory_structure_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_memory_structure_MouseHover(sender As Object, e As EventArgs) Handles btnDiagnostic_check_memory_structure.MouseHover
         txtCon_help.Text = uApp.Name_short & " can do a detailed check of my own memory; the structure, and the contents, such as the sample data; and repair these."
     End Sub
 
-    Private Sub btnDiagnostic_check_memory_structure_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_memory_structure_MouseLeave(sender As Object, e As EventArgs) Handles btnDiagnostic_check_memory_structure.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnDiagnostic_check_all_Click(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_all_Click(sender As Object, e As EventArgs) Handles btnDiagnostic_check_all.Click
         Dim uLocals As New udtLocals
 
         If uOp.Event_ = "" Then
@@ -518,23 +518,23 @@ Skip_ahead:
 
     End Sub
 
-    Private Sub btnDiagnostic_check_all_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_all_MouseHover(sender As Object, e As EventArgs) Handles btnDiagnostic_check_all.MouseHover
         txtCon_help.Text = uApp.Name_short & " will each of the three above checks."
     End Sub
 
-    Private Sub btnDiagnostic_check_all_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_check_all_MouseLeave(sender As Object, e As EventArgs) Handles btnDiagnostic_check_all.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
-    Private Sub btnDiagnostic_clear_results_Click(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_clear_results_Click(sender As Object, e As EventArgs) Handles btnDiagnostic_clear_results.Click
         txtDiagnostic_result.Clear()
     End Sub
 
-    Private Sub btnDiagnostic_clear_results_MouseHover(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_clear_results_MouseHover(sender As Object, e As EventArgs) Handles btnDiagnostic_clear_results.MouseHover
         txtCon_help.Text = "Clear the results box."
     End Sub
 
-    Private Sub btnDiagnostic_clear_results_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnDiagnostic_clear_results_MouseLeave(sender As Object, e As EventArgs) Handles btnDiagnostic_clear_results.MouseLeave
         Context_sensitive_help_set()
     End Sub
 
@@ -606,7 +606,7 @@ Skip_ahead:
         If uLocals.Success = enumBoolean_extended.True_ Then uOp.Success = True Else uOp.Success = False
     End Sub
 
-    Private Sub txtPw_username_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txtPw_username_LostFocus(sender As Object, e As EventArgs) Handles txtPw_username.LostFocus
 
         If txtPw_username.Text <> "" Then
             txtPw_password.Enabled = True
@@ -626,7 +626,7 @@ Skip_ahead:
     ''' OK becomes usable once any password has been typed. The actual comparison happens only in
     ''' the click handler.
     ''' </summary>
-    Private Sub txtPw_password_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txtPw_password_LostFocus(sender As Object, e As EventArgs) Handles txtPw_password.LostFocus
         'Show the administrator can login.
         If txtPw_password.Text <> "" Then
             btnPw_okay.BackColor = uApp.Colours.Okay
@@ -635,7 +635,7 @@ Skip_ahead:
         End If
     End Sub
 
-    Private Sub btnPw_okay_Click(sender As Object, e As EventArgs)
+    Private Sub btnPw_okay_Click(sender As Object, e As EventArgs) Handles btnPw_okay.Click
         Dim uLocals As New udtLocals With {
             .Subr = "btnPw_okay_Click"
             }
@@ -738,7 +738,7 @@ Skip_ahead:
         End If
     End Sub
 
-    Private Sub btnPw_cancel_Click(sender As Object, e As EventArgs)
+    Private Sub btnPw_cancel_Click(sender As Object, e As EventArgs) Handles btnPw_cancel.Click
         ' Cancel only sets the flag and clears the fields. Administrator state is left unchanged.
         uUser.Cancel = True
         txtPw_username.Text = ""
