@@ -12,6 +12,8 @@ export USERPROFILE="${USERPROFILE:-$HOME}"
 export USERNAME="${USERNAME:-$(id -un)}"
 export COMPUTERNAME="${COMPUTERNAME:-$(hostname)}"
 export MONO_IOMAP=all
+# No sound card: ALSA's null device stands in for it (stubs/asound.conf).
+[ -e /dev/snd ] || export ALSA_CONFIG_PATH="/usr/share/alsa/alsa.conf:$(cd "$(dirname "$0")" && pwd)/stubs/asound.conf"
 # The program reads its resources from GetFolderPath(ProgramFilesX86)\GalnoTor Systems\Resources,
 # which is /GalnoTor Systems/Resources under Mono.
 resources="/GalnoTor Systems/Resources"

@@ -43,14 +43,16 @@ Module Email_smtp
             .From_address = "sender@mail.example"
             uCrypt.Plaintext = "<ENCRYPTED_SMTP_PASSWORD>"
             .From_password = Crypt_rc4.Crypt_rc4_fn(uCrypt.Plaintext, uCrypt.Private_key, False)
-            .Smtp_server = "smtp-mail.outlook.com"
+            ' Financier.exe.config (App.config) may point the server elsewhere with the appSettings
+            ' Smtp_server, Smtp_port and Smtp_ssl; without them these literals are used.
+            .Smtp_server = If(System.Configuration.ConfigurationManager.AppSettings("Smtp_server"), "smtp-mail.outlook.com")
             .Smtp_client = New System.Net.Mail.SmtpClient
             With .Smtp_client
                 .Host = uEmail_connection.Smtp_server
-                .EnableSsl = True
+                .EnableSsl = CBool(If(System.Configuration.ConfigurationManager.AppSettings("Smtp_ssl"), "True"))
                 .Credentials = New System.Net.NetworkCredential(uEmail_connection.From_address, uEmail_connection.From_password)
                 ' With EnableSsl, SmtpClient upgrades to TLS via STARTTLS on port 587.
-                .Port = 587
+                .Port = CInt(If(System.Configuration.ConfigurationManager.AppSettings("Smtp_port"), "587"))
             End With
             uEmail_connection.Initialised = True
         End With

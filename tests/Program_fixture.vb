@@ -1,0 +1,99 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Financier
+
+''' <summary>
+''' Starts the program once for all tests, as its start script and a new user do: a fresh profile
+''' folder, the Resources folder installed where the program looks for it, the main window run on
+''' its own UI thread (its Load runs start-up), and the registration prompt of a new user answered.
+''' Tests act on the program through Run, on that thread, as the program's own handlers do.
+''' </summary>
+Public Class Program_fixture
+    Implements IDisposable
+
+    Private ReadOnly mUi As Threading.Thread
+    Private mContext As ApplicationContext
+    Public ReadOnly Profile As String = Path.Combine(Path.GetTempPath(), "financier-test-" & Guid.NewGuid.ToString("N"))
+    Public ReadOnly Start_sequence_reached As Integer
+    Public Main As frmMain
+
+    Public Sub New()
+        Directory.CreateDirectory(Profile)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Profile)
+        Environment.SetEnvironmentVariable("APPDATA", Profile)
+        Environment.SetEnvironmentVariable("USERPROFILE", Profile)
+        Environment.SetEnvironmentVariable("USERNAME", "tester")
+        Environment.SetEnvironmentVariable("COMPUTERNAME", "testpc")
+        Dim tResources As String = "/GalnoTor Systems/Resources"
+        If Not Directory.Exists(tResources) Then
+            Directory.CreateDirectory(tResources)
+            For Each f As String In Directory.GetFiles(Path.Combine(Repo_root, "src/bin/Debug/net48/Resources"))
+                File.Copy(f, Path.Combine(tResources, Path.GetFileName(f)))
+            Next
+        End If
+
+        mUi = New Threading.Thread(Sub()
+                                       Main = Global.Financier.My.MyProject.Forms.frmMain
+                                       mContext = New ApplicationContext(Main)
+                                       Application.Run(mContext)
+                                   End Sub)
+        mUi.SetApartmentState(Threading.ApartmentState.STA)
+        mUi.IsBackground = True
+        mUi.Start()
+        ' A new user is asked for an e-mail address to register with.
+        Wait_until(Function() uDialogue.Active)
+        Answer_top_prompt("tester@mail.example")
+        ' Start-up resumed by a prompt ends with part 2 of the Load, stage 33.
+        Wait_until(Function() (uApp.Startup_sequence >= 33 And Not uApp.Initialising) Or uApp.Terminating > 0)
+        Start_sequence_reached = uApp.Startup_sequence
+    End Sub
+
+    ''' <summary>
+    ''' Ends the program's message loop without closing its window: closing ends the process (End,
+    ''' in frmMain_FormClosing), and the test run with it.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mUi.IsAlive Then Main.BeginInvoke(Sub() mContext.ExitThread())
+        mUi.Join(TimeSpan.FromSeconds(30))
+    End Sub
+
+    Public Shared ReadOnly Property Repo_root As String
+        Get
+            Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            Do Until File.Exists(Path.Combine(d.FullName, "test.sh"))
+                d = d.Parent
+            Loop
+            Return d.FullName
+        End Get
+    End Property
+
+    ''' <summary>Runs the action on the program's UI thread and waits for it.</summary>
+    Public Sub Run(tAction As Action)
+        Main.Invoke(tAction)
+    End Sub
+
+    ''' <summary>Reads a value on the program's UI thread.</summary>
+    Public Function Read(Of T)(tValue As Func(Of T)) As T
+        Return CType(Main.Invoke(tValue), T)
+    End Function
+
+    ''' <summary>Types into the top prompt and presses its Okay, as a user does.</summary>
+    Public Sub Answer_top_prompt(tText As String)
+        Run(Sub()
+                Main.Top_dialogue_txtResponse.Text = tText
+                Main.Top_dialogue_okay_button.PerformClick()
+            End Sub)
+    End Sub
+
+    Public Shared Sub Wait_until(tCondition As Func(Of Boolean), Optional tSeconds As Integer = 60)
+        Dim tEnd As Date = Now.AddSeconds(tSeconds)
+        Do Until tCondition() Or Now > tEnd
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+End Class
+
+<CollectionDefinition("Program")>
+Public Class Program_collection
+    Implements ICollectionFixture(Of Program_fixture)
+End Class

@@ -1,0 +1,19 @@
+Imports Financier
+
+<Collection("Program")>
+Public Class Start_tests
+    Private ReadOnly P As Program_fixture
+
+    Public Sub New(tProgram As Program_fixture)
+        P = tProgram
+    End Sub
+
+    <Fact>
+    Public Sub Start_on_a_fresh_profile_reaches_its_last_stage()
+        Assert.Equal(33, P.Start_sequence_reached)
+        Assert.Equal(0, uApp.Terminating)
+        Assert.Contains("Ready.", P.Read(Function() P.Main.ToolStripStatusLabel1.Text))
+        Assert.True(IO.File.Exists(IO.Path.Combine(P.Profile, "GalnoTor Systems", "OBTELIO_memory.mdb")))
+        Assert.Contains("session begin", IO.File.ReadAllText(uApp.Log_loc))
+    End Sub
+End Class
