@@ -212,6 +212,7 @@ Finally_:
         uError.Source = Err.Source
 
         If Err.Number <> 0 Then
+            uError.Description = Err.Description
             tLocals.Success = enumBoolean_extended.False_
             uError.Count = uError.Count + 1
             If tStop = True Then Stop
