@@ -15,6 +15,7 @@ Public Class Program_fixture
     Private mContext As ApplicationContext
     Public ReadOnly Profile As String = Path.Combine(Path.GetTempPath(), "financier-test-" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Start_sequence_reached As Integer
+    Public ReadOnly Start_status As String
     Public Main As frmMain
 
     Public Sub New()
@@ -46,6 +47,7 @@ Public Class Program_fixture
         ' Start-up resumed by a prompt ends with part 2 of the Load, stage 33.
         Wait_until(Function() (uApp.Startup_sequence >= 33 And Not uApp.Initialising) Or uApp.Terminating > 0)
         Start_sequence_reached = uApp.Startup_sequence
+        Start_status = Read(Function() Main.ToolStripStatusLabel1.Text)
     End Sub
 
     ''' <summary>

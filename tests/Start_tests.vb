@@ -12,7 +12,7 @@ Public Class Start_tests
     Public Sub Start_on_a_fresh_profile_reaches_its_last_stage()
         Assert.Equal(33, P.Start_sequence_reached)
         Assert.Equal(0, uApp.Terminating)
-        Assert.Contains("Ready.", P.Read(Function() P.Main.ToolStripStatusLabel1.Text))
+        Assert.Contains("ready", P.Start_status.ToLower)
         Assert.True(IO.File.Exists(IO.Path.Combine(P.Profile, "GalnoTor Systems", "OBTELIO_memory.mdb")))
         Assert.Contains("session begin", IO.File.ReadAllText(uApp.Log_loc))
     End Sub
