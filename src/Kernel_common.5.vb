@@ -316,7 +316,7 @@ Finish:
         If tText = "" Then
         Else
             If uUser.Speech = 0 Or tSpeech_level = 0 Or tSpeech_level < uUser.Speech Then
-                GoTo Finish
+                uLocal.Success = enumBoolean_extended.True_ : GoTo Finish
             End If
             On Error GoTo Error_handler
             uLocal.Step_ = "Set statusbar"
