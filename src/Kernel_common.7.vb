@@ -48,9 +48,9 @@ Partial Module Kernel_common
         If frmDialogue.Visible Then
             uDialogue.Active = True
         Else        ' Case: dialogue closed itself
-            ' None and Cancel both leave the result as DialogResult.None, so callers cannot tell
-            ' cancel from no answer.
-            If (uDialogue.Dialogue_result = DialogResult.None) Or (uDialogue.Dialogue_result = DialogResult.Cancel) Then
+            ' No is the Cancel button of a Yes_no dialogue, so it comes back as DialogResult.No.
+            If (uDialogue.Dialogue_result = DialogResult.Cancel) And (tType = enumDialogue_types.Yes_no) Then
+                Msgbox_OBTELIO = DialogResult.No
             Else
                 Msgbox_OBTELIO = uDialogue.Dialogue_result
             End If

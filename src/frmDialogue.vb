@@ -143,7 +143,7 @@ Public Class frmDialogue
                     GroupBox1.Width = Me.Width - 3
                     GroupBox1.Height = Me.Height - 3
 
-                Case enumDialogue_position.Below
+                Case enumDialogue_position.Below, enumDialogue_position.Top_left
                     ' Position below the last made dialogue. This will be usually when a dialogue has to be clicked and removed before some additional onscreen element can be notified. 
                     Me.Top = uDialogue.Parent.Top - 10
 
@@ -183,7 +183,7 @@ Public Class frmDialogue
                     ' give 100 + 20 + 4 = 124.
                     Me.Left = frmMain.Left + uDialogue.Parent.Left + 4
 
-                Case enumDialogue_position.Beside
+                Case enumDialogue_position.Beside, enumDialogue_position.Top_right
                     ' Position beside the last made dialogue. This will be usually when a dialogue has to be clicked and removed before some additional onscreen element will be displayed with a subsequent dialogue. 
 
                     'Beside. Position to right hand side of the parent.
@@ -258,7 +258,7 @@ Public Class frmDialogue
 
                     Me.Left = frmMain.Left + uDialogue.Parent.Left + 8
 
-                Case enumDialogue_position.Over
+                Case enumDialogue_position.Over, enumDialogue_position.Bottom_right
                     ' Position over the last made dialogue. This will be usually when the main form is in the process of being loaded up and we can't quite predict where the parent element will be as it hasn't loaded yet.
                     If uApp.Debug Then udtLocals.Msg = uDialogue.Parent.Top
                     If uApp.Debug Then udtLocals.Msg = uDialogue.Parent.Height

@@ -85,6 +85,32 @@ Public Class Program_fixture
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Starts on the UI thread an action that raises the modal frmDialogue, answers it as a user
+    ''' does (types tText into its text box when given, presses the button whose caption is tButton,
+    ''' e.g. "Yes", "No", "Okay", "Cancel") and waits for the action to finish. The modal loop still
+    ''' serves Invoke, so the dialogue is read and answered through Run.
+    ''' </summary>
+    Public Sub Answer_dialogue(tAction As Action, tButton As String, Optional tText As String = Nothing)
+        Dim tDone As IAsyncResult = Main.BeginInvoke(tAction)
+        Dim tDialogue As frmDialogue = Nothing
+        Wait_until(Function()
+                       tDialogue = Read(Function() Application.OpenForms.OfType(Of frmDialogue)().FirstOrDefault(Function(f) f.Visible))
+                       Return tDialogue IsNot Nothing Or tDone.IsCompleted
+                   End Function)
+        If tDialogue Is Nothing Then
+            Main.EndInvoke(tDone)
+            Throw New InvalidOperationException("The action raised no dialogue.")
+        End If
+        Run(Sub()
+                If tText IsNot Nothing Then tDialogue.txtDialogue_response.Text = tText
+                Dim tPress As Button = {tDialogue.btnDialogue_okay_button, tDialogue.btnDialogue_cancel_button}.
+                    First(Function(b) b.Visible And b.Text.Replace("&", "") = tButton)
+                tPress.PerformClick()
+            End Sub)
+        Main.EndInvoke(tDone)
+    End Sub
+
     Public Shared Sub Wait_until(tCondition As Func(Of Boolean), Optional tSeconds As Integer = 60)
         Dim tEnd As Date = Now.AddSeconds(tSeconds)
         Do Until tCondition() Or Now > tEnd
