@@ -38,7 +38,7 @@ Partial Public Class frmMain
         uDialogue.Response_str = Trim$(Top_dialogue_cboResponse.Text)
         uDialogue.Response_num = Top_dialogue_cboResponse.SelectedIndex
         If uDialogue.Response_str = "" Or uDialogue.Response_num = (-1) Then Stop
-      Case enumDialogue_types.Ok
+      Case enumDialogue_types.Ok, enumDialogue_types.Yes_no
         uDialogue.Response_str = Nothing
       Case enumDialogue_types.Ok_cancel
         uDialogue.Response_str = Nothing
@@ -63,7 +63,7 @@ Partial Public Class frmMain
     ' Each case is the follow-up for the method that raised the dialogue. Cases with no statement
     ' just fall through to the common clean-up below.
     Select Case uDialogue.Called_from
-      Case "uApp initialise"
+      Case "uApp initialise", "Sql date format for insert set"
         ' Do nothing for the moment.
       Case "Detect operating system" : uApp.Terminating += 1
       Case "App_revision upgrade" : Stop

@@ -48,4 +48,34 @@ Public Class Prompt_tests
         Assert.Equal("Holiday account", Input("Okay", "Holiday account"))
         Assert.Equal("", Input("Cancel", "Holiday account"))
     End Sub
+
+    ' The top prompt as start-up raises it: shown by Msgbox_OBTELIO_top, answered by its buttons.
+    Private Sub Answer_top(tPrompt As String, tType As enumDialogue_types, tCalled_from As String, tButton As Button)
+        P.Run(Sub()
+                  uOp.Event_ = "Prompt test"
+                  Msgbox_OBTELIO_top(tPrompt, enumAlert_types.Information, tType, tCalled_from)
+                  uOp.Event_ = ""
+              End Sub)
+        Assert.True(uDialogue.Active)
+        P.Run(Sub() tButton.PerformClick())
+        Assert.False(uDialogue.Active)
+        Assert.True(P.Read(Function() P.Main.top_split_container.Panel1Collapsed))
+    End Sub
+
+    <Fact>
+    Public Sub Okay_on_the_date_format_notice_at_start_up_goes_on()
+        Answer_top("GalnoTor Systems recommends not using a date format of 'd.M.yyyy' for your computer.", enumDialogue_types.Okay_only, "Sql date format for insert set", P.Main.Top_dialogue_okay_button)
+        Assert.Equal(0, uApp.Terminating)
+        Assert.True(P.Read(Function() P.Main.tabControl_main.Enabled))
+    End Sub
+
+    <Theory>
+    <InlineData(True, enumStandard_off_on.On_)>
+    <InlineData(False, enumStandard_off_on.Off)>
+    Public Sub The_run_count_question_on_the_top_prompt_takes_the_answer(tYes As Boolean, tExpected As enumStandard_off_on)
+        Answer_top(uApp.Run_count.Iteration_message(1), enumDialogue_types.Yes_no, "Check run count",
+                   If(tYes, P.Main.Top_dialogue_okay_button, P.Main.Top_dialogue_cancel_button))
+        Assert.Equal(tExpected, uUser.Start_home_tab)
+        Assert.Equal(0, uApp.Terminating)
+    End Sub
 End Class
