@@ -28,7 +28,7 @@ Public Class Prompt_tests
         Dim tResult As String = Nothing
         P.Answer_dialogue(Sub()
                               uOp.Event_ = "Prompt test"
-                              tResult = Inputbox_OBTELIO("Please enter the name.", "", P.Main.tabSettings, enumDialogue_position.Bottom_right)
+                              tResult = Inputbox_OBTELIO("Please enter the name.", "Savings", P.Main.tabSettings, enumDialogue_position.Bottom_right)
                               uOp.Event_ = ""
                           End Sub, tButton, tText)
         Return tResult
@@ -43,9 +43,11 @@ Public Class Prompt_tests
         Assert.True(P.Read(Function() P.Main.tabControl_main.Enabled))
     End Sub
 
+    ' The box opens with the caller's suggestion ("Savings"), as renaming a bank account uses it.
     <Fact>
-    Public Sub An_input_box_gives_back_the_typed_text_and_nothing_on_cancel()
+    Public Sub An_input_box_gives_back_the_typed_text_the_suggestion_or_nothing_on_cancel()
         Assert.Equal("Holiday account", Input("Okay", "Holiday account"))
+        Assert.Equal("Savings", Input("Okay"))
         Assert.Equal("", Input("Cancel", "Holiday account"))
     End Sub
 
