@@ -25,13 +25,12 @@ Public Class Program_fixture
         Environment.SetEnvironmentVariable("USERPROFILE", Profile)
         Environment.SetEnvironmentVariable("USERNAME", "tester")
         Environment.SetEnvironmentVariable("COMPUTERNAME", "testpc")
+        ' Installed afresh each run: the structure check writes to the template database there.
         Dim tResources As String = "/GalnoTor Systems/Resources"
-        If Not Directory.Exists(tResources) Then
-            Directory.CreateDirectory(tResources)
-            For Each f As String In Directory.GetFiles(Path.Combine(Repo_root, "src/bin/Debug/net48/Resources"))
-                File.Copy(f, Path.Combine(tResources, Path.GetFileName(f)))
-            Next
-        End If
+        Directory.CreateDirectory(tResources)
+        For Each f As String In Directory.GetFiles(Path.Combine(Repo_root, "src/bin/Debug/net48/Resources"))
+            File.Copy(f, Path.Combine(tResources, Path.GetFileName(f)), True)
+        Next
 
         mUi = New Threading.Thread(Sub()
                                        Main = Global.Financier.My.MyProject.Forms.frmMain
