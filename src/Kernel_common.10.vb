@@ -113,7 +113,7 @@ Partial Module Kernel_common
                     uLocals.Msg = "Registration submission failed. Your 30 day trial ended " & DateDiff(DateInterval.Day, uReg.Trial_30_day_from_date, Today) & " days ago." & vbNewLine
                     uLocals.Msg &= "You may request a new registration code by clicking the Request Registration button in " & frmMain.tabSettings.Name & "."
                     uLocals.Step_ = "Call Msgbox OBTELIO top"
-                    Msgbox_OBTELIO_top(uLocals.Msg, enumAlert_types.Critical, enumDialogue_types.Okay_only, uOp.Subr)
+                    Msgbox_OBTELIO_top(uLocals.Msg, enumAlert_types.Critical, enumDialogue_types.Okay_only, uLocals.Subr)
                     If Not uOp.Success Then
                         Stop
                         uLocals.Error_count = uLocals.Error_count + 1

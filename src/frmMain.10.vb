@@ -564,7 +564,7 @@ Partial Public Class frmMain
 
         'Main start.
         '-----------
-        uOp.Event_ = "btnSettings_register_Click"
+        uOp.Event_ = "btnSettings_enter_registration_code_Click"
         uLoc_common.Subr = uOp.Event_
 
         uLoc_common.Msg = "Please enter a registration code."
