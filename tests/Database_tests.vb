@@ -8,7 +8,7 @@ Public Class Database_tests
     Private ReadOnly P As Program_fixture
 
     Public Sub New(tProgram As Program_fixture)
-        P = tProgram
+        P = tProgram : P.Reset()
     End Sub
 
     Private Function Scalar(tSql As String) As Object

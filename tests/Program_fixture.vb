@@ -68,6 +68,19 @@ Public Class Program_fixture
         End Get
     End Property
 
+    ''' <summary>
+    ''' Clears what an earlier test left, through the program's own routines: errors and the
+    ''' termination count (Error_clear with initialise, whose count of 20 ends the program as a
+    ''' probable infinite loop) and an open top prompt.
+    ''' </summary>
+    Public Sub Reset()
+        Run(Sub()
+                Error_clear(New udtLocals, True)
+                If uDialogue.Active Then Dialogue_clear()
+                uOp.Event_ = ""
+            End Sub)
+    End Sub
+
     ''' <summary>Runs the action on the program's UI thread and waits for it.</summary>
     Public Sub Run(tAction As Action)
         Main.Invoke(tAction)

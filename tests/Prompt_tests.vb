@@ -10,7 +10,7 @@ Public Class Prompt_tests
     Private ReadOnly P As Program_fixture
 
     Public Sub New(tProgram As Program_fixture)
-        P = tProgram
+        P = tProgram : P.Reset()
     End Sub
 
     ' Callers set uOp.Event_ before asking, as the key handler does ("Key handle").

@@ -13,7 +13,7 @@ Public Class Registration_tests
     Private ReadOnly P As Program_fixture
 
     Public Sub New(tProgram As Program_fixture)
-        P = tProgram
+        P = tProgram : P.Reset()
     End Sub
 
     ''' <summary>Help › Enter Registration Code…, answered in the top prompt.</summary>

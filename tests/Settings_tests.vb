@@ -5,7 +5,7 @@ Public Class Settings_tests
     Private ReadOnly P As Program_fixture
 
     Public Sub New(tProgram As Program_fixture)
-        P = tProgram
+        P = tProgram : P.Reset()
     End Sub
 
     <Fact>
