@@ -724,8 +724,8 @@ Finish_no_console_append:
 
         If (e.Control Or e.Modifiers = Keys.Control Or e.Modifiers = Keys.ControlKey) And (e.KeyCode = Keys.D Or e.KeyCode = Keys.Delete) Then '-- delete record.
             Stop
-            dgvFP.Rows.Remove(dgvFP.CurrentRow)
-            BindingNavigator_FP_DeleteItem_Click()
+            BindingNavigator_Sas_DeleteItem_Click(Nothing, Nothing)
+            dgvSas.Rows.Remove(dgvSas.CurrentRow)
         End If
 
     End Sub

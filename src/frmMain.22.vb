@@ -229,7 +229,7 @@ CaptureError:
         uOp.Called_from = udtLocals.Subr
         udtLocals.Step_ = "Main start"
 
-        OBTELIO_memoryDataSet.Clear()
+        OBTELIO_memoryDataSet.Financier_Setaside.Clear()
         udtLocals.Msg = dgvSas.RowCount
         gSas.Db.Dataset.Tables.Clear()
         udtLocals.Msg = dgvSas.RowCount
@@ -239,7 +239,7 @@ CaptureError:
             If dgvSas.CurrentRow.IsNewRow Then
                 ' The uncommitted new row cannot be removed from the grid, so its data row's
                 ' changes are rejected instead.
-                Me.OBTELIO_memoryDataSet.Tables(0).Rows(dgvSas.CurrentRow.Index).RejectChanges()
+                Me.OBTELIO_memoryDataSet.Financier_Setaside.Rows(dgvSas.CurrentRow.Index).RejectChanges()
             Else
                 dgvSas.Rows.Remove(dgvSas.CurrentRow)
             End If
@@ -413,7 +413,7 @@ CaptureError:
                         Stop
                         uMemory.Cmd_str = "UPDATE " & uMemory.Table_name & " SET Reserve=true WHERE Bank_accountId=" & gBas.Account_id
                         Call Database_general(uMemory)
-                        gSas.Sas_reserve_id = gSas.Sas_id(0)
+                        gSas.Sas_reserve_id = 0
                         udtLocals.Step_ = "Call Set setasides total difference"
                         Set_Sas_total_diff()
                         uOp.Subr = udtLocals.Subr

@@ -79,7 +79,7 @@ Stop
 
 
                 If gBas.Account_balance <> Val(Replace(txtSas_bank_account_balance.Text, ",", "")) Then
-                    gBas.Account_balance = txtSas_bank_account_balance.Text
+                    gBas.Account_balance = Val(Replace(txtSas_bank_account_balance.Text, ",", ""))
                     Set_Sas_total_diff()
                     gBas.Accounts_changed = True
                 End If
@@ -94,7 +94,7 @@ Stop
 
                     Local.Msg = cboSas_bank_accounts.Text
                     Local.Msg = cboSas_bank_accounts.SelectedIndex
-                    gSas.Sas_reserve_id = gSas.Sas_id(cboSas_bank_accounts.SelectedIndex)
+                    gSas.Sas_reserve_id = Array.IndexOf(gSas.Sas_name, "Reserve")
 Stop
                     uOp.Called_from = ""
                     gSas.Sas_changed = True
@@ -168,7 +168,7 @@ Stop
                             If gSas.Sas_name(Idx) = "" And gSas.Sas_balance(Idx) = 0 And gSas.Sas_note(Idx) = "" Then
                                 If gSas.Sas_id(Idx) <> 0 Then
 Stop
-                                    uMemory.Cmd_str = "DELETE FROM " & uMemory.Table_name & " WHERE Id=" & gSas.Sas_id(Idx) & "AND Bank_accountId=" & gBas.Account_id
+                                    uMemory.Cmd_str = "DELETE FROM " & uMemory.Table_name & " WHERE Id=" & gSas.Sas_id(Idx) & " AND Bank_accountId=" & gBas.Account_id
                                 End If
                             Else
                                 If gSas.Sas_id(Idx) = 0 Then
