@@ -553,6 +553,7 @@ Final_path:
 
             Catch ex As Exception
                 Stop
+                FileClose(1)
                 uLocal.Error_description = ex.Message
                 Call Error_handler_for_text_file(uLocal)
                 ' The handler asks for a retry by setting Step_ to "Resume". The retry passes

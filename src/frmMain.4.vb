@@ -81,15 +81,15 @@ Partial Public Class frmMain
                 ' Ctrl+Page Up moves one tab to the right, and Ctrl+Page Down moves one to the
                 ' left. The wrap goes to index 1, not 0.
                 Case 33                                                     ' CTRL-PAGE UP
-                    If tabControl_main.SelectedIndex = tabControl_main.TabCount Then
+                    If tabControl_main.SelectedIndex = tabControl_main.TabCount - 1 Then
                         tabControl_main.SelectedIndex = 1                   ' Incusion of 1 is deliberate
                     Else
                         tabControl_main.SelectedIndex += 1
                     End If
                     k.Handled = True
                 Case 34                                                     ' CTRL-PAGE DOWN
-                    If tabControl_main.SelectedIndex = 1 Then               ' Incusion of 1 is deliberate
-                        tabControl_main.SelectedIndex = tabControl_main.TabCount
+                    If tabControl_main.SelectedIndex <= 1 Then              ' Incusion of 1 is deliberate
+                        tabControl_main.SelectedIndex = tabControl_main.TabCount - 1
                     Else
                         tabControl_main.SelectedIndex -= 1
                     End If
