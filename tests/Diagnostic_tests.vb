@@ -6,7 +6,7 @@ Public Class Diagnostic_tests
     Private ReadOnly P As Program_fixture
 
     Public Sub New(tProgram As Program_fixture)
-        P = tProgram
+        P = tProgram : P.Reset()
     End Sub
 
     ''' <summary>Edit › Settings…, then Run Diagnostic, as a user opens the Diagnostic tab.</summary>
