@@ -37,6 +37,7 @@ Module Database_
         gBas.Db.Cmd.Connection = uMemory.Cmd.Connection
         gBas.Db.Conn = uMemory.Conn
         gBas.Db.Dataset = New DataSet
+        gBas.Db.Rows_affected = 0
         gBas.Db.Indent = uMemory.Indent
 
         gFp.Db.Database_loc = uMemory.Database_loc
@@ -46,6 +47,7 @@ Module Database_
         gFp.Db.Cmd.Connection = uMemory.Cmd.Connection
         gFp.Db.Conn = uMemory.Conn
         gFp.Db.Dataset = New DataSet
+        gFp.Db.Rows_affected = 0
         gFp.Db.Indent = uMemory.Indent
 
         gSas.Db.Database_loc = uMemory.Database_loc

@@ -305,7 +305,6 @@ Finished:
                     oLocals.Step_ = "Set cboFp_week_ending"
                     cboFp_week_ending_fill(False)
                     uOp.Subr = oLocals.Subr
-                    uOp.Success = False
                 End If
 
                 ' A call counts as failed when no event is recorded, uOp.Success is False, an

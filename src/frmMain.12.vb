@@ -217,7 +217,7 @@ AllDone:
         cboFp_week_ending.Visible = Not gFp.Fp_new_fp
         ' The text is set even when the combo is hidden, so it already holds Fp_date when shown
         ' again.
-        cboFp_week_ending.Text = gFp.Fp_date
+        cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd")
 
         btnFp_start.BackColor = uApp.Colours.Okay
         btnFp_start.Visible = gFp.Fp_new_fp
@@ -387,7 +387,7 @@ Error_handler_exit:
                         If uApp.Debug Then mudtLocals.Msg = dgvFP.RowCount
                         ' Remove associated grid rows.
                         Dim RemoveRow As DataGridViewRow
-                        For Each RemoveRow In dgvFP.Rows
+                        For Each RemoveRow In dgvFP.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
                             dgvFP.Rows.Remove(RemoveRow)
                             If uApp.Debug Then mudtLocals.Msg = dgvFP.RowCount
                         Next RemoveRow
@@ -400,7 +400,7 @@ Error_handler_exit:
 
                         If dgvFP.Rows.Count > 1 Then
                             ' Remove associated grid rows.
-                            For Each RemoveRow In dgvFP.Rows
+                            For Each RemoveRow In dgvFP.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
                                 dgvFP.Rows.Remove(RemoveRow)
                                 If uApp.Debug Then mudtLocals.Msg = dgvFP.RowCount
                             Next RemoveRow
@@ -442,9 +442,9 @@ Error_handler_exit:
                 Or gFp.Fp_date = Nothing Then
                     cboFp_week_ending.SelectedIndex = (cboFp_week_ending.Items.Count - 1)
                 Else
-                    cboFp_week_ending.Text = gFp.Fp_date
+                    cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd")
                     If gFp.Fp_activated Then
-                        cboFp_week_ending.Text = gFp.Fp_date & " (Activated)."
+                        cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd") & " (Activated)."
                     End If
                 End If
             Else

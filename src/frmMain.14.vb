@@ -341,7 +341,7 @@ Partial Public Class frmMain
             '                                 copy the previous week ending field into the available box
             '------------------------------------------------------------------------------
 
-            cboFp_week_ending.Text = gFp.Fp_date
+            cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd")
 
             uOp.Subr = u.Subr
 

@@ -63,8 +63,8 @@ Partial Public Class frmMain
 
                 txtFp_accrec.BackColor = SystemColors.Window
 
-                .Subr = ""
                 If .Event_ = .Subr Then .Event_ = ""
+                .Subr = ""
 
             End If
         End With
@@ -324,12 +324,11 @@ Partial Public Class frmMain
                     Case Chr(Keys.D), Chr(Keys.Delete)
                         Stop
                         BindingNavigator_FP_DeleteItem_Click()
+                        kp.Handled = True
                     Case Else
                 End Select
             Case Else
         End Select
-        ' Every key press is marked handled, whatever modifier is held.
-        kp.Handled = True
     End Sub
 
     Private Sub dgvFP_MouseHover(sender As Object, e As System.EventArgs) Handles dgvFP.MouseHover

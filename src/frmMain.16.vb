@@ -73,18 +73,18 @@ Partial Public Class frmMain
                         .Step_ = "Check that the f.p. line description and amount are valid"
                         'Catch errors caused by a blank last row
                         Try
-                            If uApp.Debug Then .Msg = IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i))
+                            If uApp.Debug Then .Msg = IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i).Value)
                         Catch ex As Exception
                             Exit For
                         End Try
-                        If IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i)) Then
+                        If IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i).Value) Then
                             Stop
                             Exit For
                         End If
-                        If uApp.Debug Then .Msg = IsDBNull(dgvFP.Item(FP_AmountDataGridViewTextBoxColumn.Index, i))
+                        If uApp.Debug Then .Msg = IsDBNull(dgvFP.Item(FP_AmountDataGridViewTextBoxColumn.Index, i).Value)
 
-                        If IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i)) Or _
-                        IsDBNull(dgvFP.Item(FP_AmountDataGridViewTextBoxColumn.Index, i)) Then
+                        If IsDBNull(dgvFP.Item(FP_DescriptionDataGridViewTextBoxColumn.Index, i).Value) Or _
+                        IsDBNull(dgvFP.Item(FP_AmountDataGridViewTextBoxColumn.Index, i).Value) Then
                             'Don't process
                             'blank last row
                         Else

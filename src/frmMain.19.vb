@@ -79,7 +79,7 @@ L1:
         uOp.Subr = "Financial plan remainder set"
 
         '' Add to total and remainder fields
-        txtFp_total_value.Text = Format(gFp.Fp_income, uActive.Currency_format)
+        txtFp_total_value.Text = Format(gFp.Fp_total, uActive.Currency_format)
         ' The remainder is income less total, e.g. 1000 - 580.46 shows 419.54.
         txtFp_remainder_value.Text = Format(gFp.Fp_income - gFp.Fp_total, uActive.Currency_format)
 
@@ -201,7 +201,7 @@ L1:
             '' This tests for all procedures from which this evet procedure is called, with the 
             '' exception of two which do not trigger on their own - 'btnFp_cancel_Click' and 'First_run_next' - and 
             '' select customer therefore deliberately do not test for these
-            If (Not tAsk) Or uDialogue.Dialogue_result = Windows.Forms.DialogResult.OK Or uDialogue.Dialogue_result = Windows.Forms.DialogResult.OK Then
+            If (Not tAsk) Or uDialogue.Dialogue_result = Windows.Forms.DialogResult.OK Or uDialogue.Dialogue_result = Windows.Forms.DialogResult.Yes Then
                 udtLocals.Step_ = "Save financial plan"
                 Statuslabel1_set(uApp.Name_short & ": Saving financial plan...", Color.Blue)
                 Me.ToolStripStatusLabel2.Text = ""

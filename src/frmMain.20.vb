@@ -114,7 +114,7 @@ Partial Public Class frmMain
 						gFp.Fp_okay_to_activate = False
 						gFp.Fp_saving_ip = False
 
-						cboFp_week_ending.Text = CStr(gFp.Fp_date)
+						cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd")
 
 						' The week list is refilled only when uOp.Subr names this routine.
 						If uOp.Subr = uL.Subr Then Call cboFp_week_ending_fill(False)
