@@ -250,9 +250,9 @@ Finished:
                 oLocals.Step_ = "Check if need to re-populate cboFP_bank_accounts"
 
                 If gBas.Db.Rows_affected = 0 Then System.Diagnostics.Debugger.Break()
-                ' i still holds the index left by the search loops, or 0 when the reload block was
-                ' skipped.
-                If IsDBNull(gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Name")) Then System.Diagnostics.Debugger.Break()
+                ' i still holds the index left by the search loops (one past the last row when the
+                ' fallback ran to the end), or 0 when the reload block was skipped.
+                If IsDBNull(gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(Math.Min(i, gBas.Db.Rows_affected - 1))("Name")) Then System.Diagnostics.Debugger.Break()
 
                 oLocals.Msg = cboFP_bank_accounts.Items.Count
                 ' Expects one item fewer than the table rows, the sample row being left out. For
