@@ -35,6 +35,7 @@ Partial Public Class frmMain
             uOp.Called_from = "Bank accounts list load" Or
             uOp.Called_from = "TabControl_top tabs show" Or
             uOp.Called_from = "btnFirst_run_next_Click" Or
+            uOp.Called_from = "First run wizard set" Or
             uOp.Called_from = "dgvSas Clear" Then Exit Sub
 
         uOp.Subr = "dgvSas_RowsRemoved"
