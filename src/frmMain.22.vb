@@ -402,7 +402,10 @@ CaptureError:
                 Financier_SetasideTableAdapter._commandCollection(0).CommandType = System.Data.CommandType.Text
                 Financier_SetasideTableAdapter._commandCollection(0).CommandText = gSas.Db.Cmd_str
                 udtLocals.Step_ = "Fill set-aside table adapter"
+                ' Mono's grid breaks when rows come one by one into an empty bound list, so it is bound again after the fill.
+                dgvSas.DataSource = Nothing
                 j = Financier_SetasideTableAdapter.Fill(OBTELIO_memoryDataSet.Financier_Setaside)
+                dgvSas.DataSource = FinancierSetasideBindingSource
                 udtLocals.Msg = "Number of rows found: " & j.ToString & "."
                 If gSas.Sas_reserve_id = -1 Then
                     Stop
