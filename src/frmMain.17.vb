@@ -359,6 +359,10 @@ proc_exit:
                 If Not uDialogue.Active And tabControl_main.SelectedTab IsNot tTab Then
                     tabControl_main.SelectedTab = tTab
                     uOp.Subr = .Subr : uOp.Called_from = .Subr
+                ElseIf tTab Is tabSas Then
+                    ' The Set-Asides controls and account list open up step by step, so the tab is prepared again for each step on it.
+                    tabControl_main_SelectedIndexChanged(Nothing, Nothing)
+                    uOp.Subr = .Subr : uOp.Called_from = .Subr
                 End If
                 Statuslabel2_set("", Nothing)
             Else
