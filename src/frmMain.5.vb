@@ -114,6 +114,7 @@ Partial Public Class frmMain
       Case "Enter registration code"
         uReg.Message_reported = True
         Register(uDialogue.Response_str)
+        If uDialogue.Active Then GoTo Sub_exit
       Case "frmMain_Load" : uApp.Terminating += 1
       Case "Financial plan save" : uApp.Terminating += 1 : gFp.Fp_changed = False
       Case Else

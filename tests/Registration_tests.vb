@@ -47,12 +47,31 @@ Public Class Registration_tests
         Assert.Equal(Date.Today, uReg.Trial_30_day_from_date)
     End Sub
 
-    <Fact>
-    Public Sub A_made_up_code_from_the_help_menu_is_refused()
+    ''' <summary>
+    ''' Help › Enter Registration Code… refuses a made-up code as Register does for the trial's day:
+    ''' within the trial on the status line; after it by Register's prompt, whose Okay goes on.
+    ''' </summary>
+    <Theory>
+    <InlineData(0, Nothing)>
+    <InlineData(35, "Your 30 day trial ended 35 days ago.")>
+    Public Sub A_made_up_code_from_the_help_menu_is_refused(tDays As Integer, tRefusal As String)
         Dim tRefusals As Integer = Refusals_logged()
-        Enter_code_from_the_help_menu(Made_up_code)
-        Assert.Equal(tRefusals + 1, Refusals_logged())
-        Assert.False(uReg.Registered)
+        Try
+            P.Run(Sub() uReg.Trial_30_day_from_date = Date.Today.AddDays(-tDays))
+            Enter_code_from_the_help_menu(Made_up_code)
+            Assert.False(uReg.Registered)
+            If tRefusal Is Nothing Then
+                Assert.Equal(tRefusals + 1, Refusals_logged())
+            Else
+                Assert.Equal("Register", uDialogue.Called_from)
+                Assert.Contains(tRefusal, uDialogue.Prompt)
+                P.Answer_top_prompt("")
+                Assert.True(P.Read(Function() P.Main.top_split_container.Panel1Collapsed))
+                Assert.Equal(0, uApp.Terminating)
+            End If
+        Finally
+            P.Run(Sub() uReg.Trial_30_day_from_date = Date.Today)
+        End Try
     End Sub
 
     ''' <summary>
