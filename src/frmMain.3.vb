@@ -389,7 +389,8 @@ Partial Public Class frmMain
         ' handler. "mailto" matches in any case, but "http" and "www" match only in lower case.
         ' Anything else is shown in a message box.
         If tAddress.StartsWith("http") Or tAddress.StartsWith("www") Or LCase(tAddress).StartsWith("mailto") Then
-            Process.Start(tAddress)
+            ' Mono's Process.Start of an address finds no opener; xdg-open is the desktop's opener there.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", tAddress) Else Process.Start(tAddress)
         Else
             MessageBox.Show("Item clicked: " & tAddress & ".")
         End If

@@ -34,12 +34,12 @@ Partial Public Class frmMain
         ' An already-handled key skips all shortcuts, and the Handled flag is left as it was.
         If k.Handled Then GoTo Exit_sub
         If k.Control And Not k.Shift And Not k.Alt Then                     ' CTRL-xyz
-            Select Case k.KeyValue
+            Select Case k.KeyCode
                 ' Ctrl+1 to Ctrl+8 pick that tab by position. For example, Ctrl+3 is KeyValue 51,
                 ' so i = 3 and index 2 is selected. Ctrl+9, or a number past the tab count, always
                 ' picks the last tab.
                 Case 49 To 57                                               ' CTRL-[1-9]: 49=1: 57=9
-                    i = k.KeyValue - 48                                     ' Calculate number pressed
+                    i = k.KeyCode - 48                                      ' Calculate number pressed
                     If i <= 0 Then
                         tabControl_main.SelectTab(0)                        ' Select first tab
                     ElseIf i = 9 Then
@@ -53,7 +53,7 @@ Partial Public Class frmMain
                 ' This is the same mapping for the number pad. For example, KeyValue 99 gives i =
                 ' 3 and selects index 2.
                 Case 97 To 105                                              ' CTRL-number pad [1-9]: 97=1: 105=9
-                    i = k.KeyValue - 96                                     ' Calculate number pressed
+                    i = k.KeyCode - 96                                      ' Calculate number pressed
                     If i <= 0 Then
                         tabControl_main.SelectTab(0)                        ' Select first tab
                     ElseIf i = 9 Then

@@ -316,6 +316,8 @@ Exit_Sub:
 
         mLocals.Step_ = "Hide common tabs"
 
+        ' Home, the page that stays, is selected first: Mono moves the focus off a removed page while its selected index still counts that page.
+        tabControl_main.SelectedTab = tabHome
         ' Home is removed only while a dialogue is active. Otherwise it stays as the first page.
         If uDialogue.Active Then tabControl_main.TabPages.Remove(tabHome)
         tabControl_main.TabPages.Remove(tabAbout)

@@ -2648,6 +2648,7 @@ Partial Class frmMain
         'NotifyIcon1
         '
         Me.NotifyIcon1.BalloonTipText = "Financier: financial planning."
+        Me.NotifyIcon1.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.NotifyIcon1.Text = "NotifyIcon1"
         '
         'Financier_SetasideTableAdapter

@@ -9,12 +9,12 @@ Public Class Diagnostic_tests
         P = tProgram : P.Reset()
     End Sub
 
-    ''' <summary>Edit › Settings…, then Run Diagnostic, as a user opens the Diagnostic tab.</summary>
+    ''' <summary>
+    ''' Opens the Diagnostic tab through its preparation: Settings' Run Diagnostic button is hidden
+    ''' for the rest of the session once an administrator login is refused (Window_tests).
+    ''' </summary>
     Private Sub Diagnostic_tab_open()
-        P.Run(Sub()
-                  P.Main.SettingsToolStripMenuItem.PerformClick()
-                  P.Main.btnSettings_diagnostic.PerformClick()
-              End Sub)
+        P.Run(Sub() P.Main.tabDiagnostic_preparation())
     End Sub
 
     <Fact>
