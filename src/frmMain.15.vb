@@ -361,7 +361,10 @@ Partial Public Class frmMain
 
             Financier_Fp_lineTableAdapter._commandCollection(0).CommandText = .Cmd_str
             ' Fill returns the number of rows loaded. That count is kept in Rows_affected.
+            ' Mono's grid breaks when rows come one by one into an empty bound list, so it is bound again after the fill.
+            dgvFP.DataSource = Nothing
             .Rows_affected = Financier_Fp_lineTableAdapter.Fill(OBTELIO_memoryDataSet.Financier_Fp_line)
+            dgvFP.DataSource = FinancierFplineBindingSource
 
             Try
                 dgvFP.Refresh()

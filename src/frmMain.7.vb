@@ -343,14 +343,16 @@ Exit_dialogue:
                 uOp.Success = True 'set true - nothing to update
 
             ElseIf mTab = tabFinPlan.Name Then
-                gBas.Account_balance = Nothing
-                gBas.Account_id = Nothing
-                ' The shared account name is cleared only when this clear came from the account
-                ' combo on this tab. In every other case the name survives and is used to reselect
-                ' the account when the tab loads.
-                If uOp.Called_from = "cboFp_bank_accounts_SelectedIndexChanged" Then gBas.Account_name = ""
-                gBas.Accounts_changed = False
-                gBas.Accounts_updated = Nothing
+                ' The shared account is cleared only when this clear came from the account combo
+                ' on this tab. In every other case (a week chosen, a new plan, a cancel) the account
+                ' stays loaded: the plan is read and saved under its Id.
+                If uOp.Called_from = "cboFp_bank_accounts_SelectedIndexChanged" Then
+                    gBas.Account_balance = Nothing
+                    gBas.Account_id = Nothing
+                    gBas.Account_name = ""
+                    gBas.Accounts_changed = False
+                    gBas.Accounts_updated = Nothing
+                End If
 
                 ' The database state is partially cleared first, then gFp is repopulated.
                 Database_clear_partial(gFp.Db, True)
