@@ -30,12 +30,14 @@ Partial Public Class frmMain
 
     Public Sub dgvSas_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvSas.RowsRemoved
         ' Removals made while loading, showing tabs, during first-run setup or by dgvSas_clear are
-        ' not user edits and must not shrink the arrays.
-        If uApp.App_name = "" Or uApp.Initialising Or
+        ' not user edits and must not shrink the arrays; nor is Mono's removal of the grid's new-row
+        ' placeholder (the row past the last) when a row is being added.
+        If uApp.App_name = "" Or uApp.Initialising Or e.RowIndex = dgvSas.RowCount Or
             uOp.Called_from = "Bank accounts list load" Or
             uOp.Called_from = "TabControl_top tabs show" Or
             uOp.Called_from = "btnFirst_run_next_Click" Or
             uOp.Called_from = "First run wizard set" Or
+            uOp.Called_from = "Set asides load" Or
             uOp.Called_from = "dgvSas Clear" Then Exit Sub
 
         uOp.Subr = "dgvSas_RowsRemoved"
@@ -44,11 +46,14 @@ Partial Public Class frmMain
         If uOp.Event_ = "" Then uOp.Event_ = uOp.Subr
         If uApp.Debug Then uOp.Result = dgvSas.RowCount
 
-        ' Removing the reserve row does not resync the arrays.
+        ' Removing the reserve row does not resync the arrays: the reserve cannot be deleted, so the
+        ' removal is undone.
         If gSas.Row_being_deleted <> gSas.Sas_reserve_id Then
             dgvSas_cell_edit()
             ' dgvSas_cell_edit leaves uOp.Subr empty, so it is restored here for the check below.
             uOp.Subr = "dgvSas_RowsRemoved"
+        Else
+            OBTELIO_memoryDataSet.Financier_Setaside.RejectChanges()
         End If
         ' Reset after every removal so that a later removal cannot reuse a stale row index.
         gSas.Row_being_deleted = -1
@@ -97,16 +102,16 @@ Partial Public Class frmMain
         If uApp.Debug Then udtLocals.Msg = "Number of dgvSas rows is " & (dgvSas.RowCount - 1).ToString & "."
         If uApp.Debug And gSas.Sas_balance IsNot Nothing Then udtLocals.Msg = "Number of elements in the gSas.Sas_balance array is " & (UBound(gSas.Sas_balance, 1) + 1).ToString & "."
 
-        ' RowCount also counts the blank new row, so RowCount - 1 is the number of data rows, and
-        ' it is compared with the number of entries. Example: 4 grid rows and a UBound of 1 mean 3
-        ' data rows against 2 entries, so one entry is added.
-        If dgvSas.RowCount - 1 > UBound(gSas.Sas_balance, 1) + 1 Then
+        ' The grid's list holds the set-asides (its rows also count the blank new row, and under Mono
+        ' a row of the grid's own for each new set-aside committed), and its count is compared with
+        ' the number of entries. Example: 3 set-asides and a UBound of 1 mean one entry is added.
+        If FinancierSetasideBindingSource.Count > UBound(gSas.Sas_balance, 1) + 1 Then
             udtLocals.Step_ = "Row added"
             If uApp.Debug Then udtLocals.Msg = UBound(gSas.Sas_id).ToString
             '   Add an entry to the set-aside arrays
             gSas_redim(UBound(gSas.Sas_id, 1) + 1, True)
 
-        ElseIf dgvSas.RowCount - 1 < UBound(gSas.Sas_balance, 1) + 1 Then
+        ElseIf FinancierSetasideBindingSource.Count < UBound(gSas.Sas_balance, 1) + 1 Then
             udtLocals.Step_ = "Update gSas arrays"
 
             udtLocals.Step_ = "Row removed"
@@ -146,19 +151,19 @@ Partial Public Class frmMain
             Next
 
             'Redim gSas arrays
-            gSas_redim(dgvSas.RowCount - 2, False)
+            gSas_redim(FinancierSetasideBindingSource.Count - 1, False)
 
             'Copy the values back from the temporary arrays into gSas.
             Array.Copy(udtSetasides.Sas_id, gSas.Sas_id, UBound(gSas.Sas_id) + 1)
-            ' gSas_redim was given RowCount - 2 as the upper bound, one less than the data-row
-            ' count, so each copy fills the whole resized array.
+            ' gSas_redim was given the set-aside count less one as the upper bound, so each copy
+            ' fills the whole resized array.
             Array.Copy(udtSetasides.Sas_balance, gSas.Sas_balance, UBound(gSas.Sas_id) + 1)
             Array.Copy(udtSetasides.Sas_name, gSas.Sas_name, UBound(gSas.Sas_id) + 1)
             Array.Copy(udtSetasides.Sas_note, gSas.Sas_note, UBound(gSas.Sas_id) + 1)
             gSas.Sas_reserve_id = udtSetasides.Sas_reserve_id
         End If
-        'Update the set-aside array with the changed value
-        If dgvSas.CurrentCellAddress.Y > -1 Then
+        'Update the set-aside array with the changed value (not from a row past the list, Mono's own)
+        If dgvSas.CurrentCellAddress.Y > -1 And dgvSas.CurrentCellAddress.Y < FinancierSetasideBindingSource.Count Then
             udtLocals.Step_ = "Update the array with the values from the grid"
             If uApp.Debug Then udtLocals.Msg = dgvSas.Columns(dgvSas.CurrentCell.ColumnIndex).Name
             Select Case dgvSas.Columns(dgvSas.CurrentCell.ColumnIndex).Name
@@ -188,9 +193,10 @@ Partial Public Class frmMain
         End If
 
         udtLocals.Step_ = "Update bank account identifier and updated date"
-        ' Every row is stamped with the selected account and today's date before the totals are
-        ' recalculated.
-        For i = 0 To dgvSas.RowCount - 1
+        ' Every set-aside is stamped with the selected account and today's date before the totals
+        ' are recalculated; grid rows past the list (the blank new row, and the row Mono's grid adds
+        ' when a new set-aside is committed) have none to stamp.
+        For i = 0 To FinancierSetasideBindingSource.Count - 1
             dgvSas(Sas_Bank_accountIdDataGridViewColumn.Index, i).Value = gBas.Account_id
             dgvSas(Sas_UpdatedDataGridViewColumn.Index, i).Value = Today
         Next i
@@ -295,6 +301,7 @@ CaptureError:
         uOp.Subr = uOp.Event_
         Stop
         Call Bank_accounts_list_load(tabSas.Name, "")
+        txtSas_bank_account_balance.Text = Format(gBas.Account_balance, uActive.Currency_format)
         txtSas_bank_account_balance.Focus()
         uOp.Subr = ""
         uOp.Event_ = ""
@@ -321,6 +328,7 @@ CaptureError:
         On Error GoTo CaptureError
         'check to see if the sas_reserve_id needs to be reset.
         uOp.Subr = udtLocals.Subr
+        If uOp.Called_from = "" Then uOp.Called_from = udtLocals.Subr
 
         ' Reset first, so that -1 after the read means no row was flagged as the reserve.
         gSas.Sas_reserve_id = -1
