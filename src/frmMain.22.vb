@@ -30,9 +30,9 @@ Partial Public Class frmMain
 
     Public Sub dgvSas_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvSas.RowsRemoved
         ' Removals made while loading, showing tabs, during first-run setup or by dgvSas_clear are
-        ' not user edits and must not shrink the arrays; nor is Mono's removal of the grid's new-row
-        ' placeholder (the row past the last) when a row is being added.
-        If uApp.App_name = "" Or uApp.Initialising Or e.RowIndex = dgvSas.RowCount Or
+        ' not user edits and must not shrink the arrays; nor are those with no row being deleted by
+        ' the navigator's delete, as Mono's grid makes when its handle is made or a row is added.
+        If uApp.App_name = "" Or uApp.Initialising Or gSas.Row_being_deleted = -1 Or
             uOp.Called_from = "Bank accounts list load" Or
             uOp.Called_from = "TabControl_top tabs show" Or
             uOp.Called_from = "btnFirst_run_next_Click" Or
