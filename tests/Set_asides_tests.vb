@@ -147,8 +147,12 @@ Public Class Set_asides_tests
         Delete_set_aside("Car")
         Assert.Null(Shown("Car"))
         Assert.Equal(900D, Shown("Reserve"))
+        ' With unsaved changes the delete saves them first; then with none.
+        Delete_set_aside("Reserve")
         Delete_set_aside("Reserve")
         Assert.Equal(900D, Shown("Reserve"))
+        Assert.Equal(100D, Shown("Gifts"))
+        Assert.Equal(2, P.Read(Function() P.Main.FinancierSetasideBindingSource.Count))
         Type_balance("1200")
         Assert.Equal(1100D, Shown("Reserve"))
     End Sub
