@@ -32,7 +32,7 @@ Public Class Set_asides_tests
                           P.Main.btnFirst_run_next.PerformClick()
                       Loop
                   End Sub)
-            ' The tab change at step 7 counts errors in First_run_wizard_set (see report); cleared.
+            ' That tab change leaves errors counted by First_run_wizard_set (its Event_ is cleared); cleared.
             P.Reset()
         End If
         ' Cancel drops what an earlier test left unsaved, which choosing an account would ask about.
