@@ -13,7 +13,7 @@ Public Class Financial_plan_tests
     Public Sub New(tProgram As Program_fixture)
         P = tProgram : P.Reset()
         ' The first-run wizard pressed through to its Start, with a bank account of the user's own
-        ' (with the sample account alone, Start turns the wizard on again).
+        ' in the table (with the sample account alone, Start turns the wizard on again).
         If P.Read(Function() uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then
             If CInt(Scalar("SELECT COUNT(*) FROM Financier_Bank_account WHERE [Name]='Test account'")) = 0 Then
                 Scalar("INSERT INTO Financier_Bank_account ([Name], Balance, Updated) VALUES ('Test account', 2000, '" & Format(Date.Today, uApp.Sql_date_format_for_insert) & "')")
