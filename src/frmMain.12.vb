@@ -396,7 +396,8 @@ Error_handler_exit:
                         mudtLocals.Msg = dgvFP.Rows.GetFirstRow(DataGridViewElementStates.Visible)
                         mudtLocals.Msg = dgvFP.Rows.GetLastRow(DataGridViewElementStates.Visible)
                         mudtLocals.Msg = dgvFP.Rows.GetNextRow(1, DataGridViewElementStates.Visible)
-                        mudtLocals.Msg = dgvFP.Rows.GetRowState(dgvFP.CurrentCell.RowIndex)
+                        ' Mono's grid has no current cell once its rows are gone (Windows' keeps the new row's).
+                        If dgvFP.CurrentCell IsNot Nothing Then mudtLocals.Msg = dgvFP.Rows.GetRowState(dgvFP.CurrentCell.RowIndex)
 
                         If dgvFP.Rows.Count > 1 Then
                             ' Remove associated grid rows.

@@ -15,25 +15,22 @@ Public Class Set_asides_tests
     End Sub
 
     ' The tab shows once the first-run wizard is completed, which needs an account of the user's
-    ' own: at step 7 one is added, then Next until Start, and Start.
+    ' own: at step 7 one is added, then Next until Start, and Start. Next is clicked as a user
+    ' does, the focus moving to it first (the balance box's LostFocus then runs before the step).
     Private Sub Past_the_wizard()
         If P.Read(Function() uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then
             P.Run(Sub()
                       P.Main.FirstRunWizardToolStripMenuItem.PerformClick()
                       Do While uUser.First_run_wizard_step < 7 And uApp.Terminating = 0
-                          P.Main.btnFirst_run_next.PerformClick()
+                          P.Main.btnFirst_run_next.Select() : P.Main.btnFirst_run_next.PerformClick()
                       Loop
-                      ' Step 7 stays on the tab step 6 showed, unprepared; changing tabs prepares it.
-                      P.Main.tabControl_main.SelectedTab = P.Main.tabHome
                   End Sub)
             Add_account("Everyday account")
             P.Run(Sub()
                       Do While uUser.First_run_wizard And uUser.First_run_wizard_step < 11 And uApp.Terminating = 0
-                          P.Main.btnFirst_run_next.PerformClick()
+                          P.Main.btnFirst_run_next.Select() : P.Main.btnFirst_run_next.PerformClick()
                       Loop
                   End Sub)
-            ' That tab change leaves errors counted by First_run_wizard_set (its Event_ is cleared); cleared.
-            P.Reset()
         End If
         ' Cancel drops what an earlier test left unsaved, which choosing an account would ask about.
         P.Run(Sub()
@@ -42,8 +39,10 @@ Public Class Set_asides_tests
               End Sub)
     End Sub
 
-    ' Chooses "Add bank account" and types the name into the prompt.
+    ' Chooses "Add bank account" in the list, which has the focus as the user clicks it, and types
+    ' the name into the prompt.
     Private Sub Add_account(tName As String)
+        P.Run(Sub() P.Main.cboSas_bank_accounts.Select())
         P.Answer_dialogue(Sub() P.Main.cboSas_bank_accounts.SelectedItem = "Add bank account", "Okay", tName)
     End Sub
 
