@@ -172,6 +172,12 @@ Partial Public Class frmMain
 				GoTo Exit_sub
 		End Select
 
+		uL.Step_ = "End edit"
+
+		' Ends the grid's pending edit so the current row's changes reach the dataset
+		' before it is checked for changes.
+		FinancierFplineBindingSource.EndEdit()
+
 		uL.Step_ = "Check dataset"
 
 		If uApp.Debug Then uL.Msg = CStr(OBTELIO_memoryDataSet.HasChanges)
@@ -229,12 +235,6 @@ Partial Public Class frmMain
 					If uApp.Debug Then uL.Msg = Financier_Fp_lineTableAdapter.Connection.ConnectionString
 					Financier_Fp_lineTableAdapter.Connection.ConnectionString = uMemory.Conn.ConnectionString
 				End If
-
-				uL.Step_ = "End edit"
-
-				' Ends the grid's pending edit so the current row's changes reach the dataset
-				' before Update.
-				FinancierFplineBindingSource.EndEdit()
 
 				uL.Step_ = "Update command"
 
