@@ -12,22 +12,12 @@ Public Class Financial_plan_tests
 
     Public Sub New(tProgram As Program_fixture)
         P = tProgram : P.Reset()
-        ' The first-run wizard pressed through to its Start, with a bank account of the user's own
-        ' in the table (with the sample account alone, Start turns the wizard on again).
-        If P.Read(Function() uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then
-            If CInt(Scalar("SELECT COUNT(*) FROM Financier_Bank_account WHERE [Name]='Test account'")) = 0 Then
-                Scalar("INSERT INTO Financier_Bank_account ([Name], Balance, Updated) VALUES ('Test account', 2000, '" & Format(Date.Today, uApp.Sql_date_format_for_insert) & "')")
-            End If
-            P.Run(Sub() P.Main.FirstRunWizardToolStripMenuItem.PerformClick())
-            For i As Integer = 1 To 10
-                If P.Read(Function() P.Main.btnFirst_run_next.Text = "&Start") Then Exit For
-                P.Run(Sub() P.Main.btnFirst_run_next.PerformClick())
-            Next
-            P.Run(Sub() P.Main.btnFirst_run_next.PerformClick())
-        End If
+        ' The first-run wizard pressed through to its Start; the plans are made on the account
+        ' added there.
+        P.Past_the_wizard()
         P.Run(Sub() P.Main.tabControl_main.SelectedTab = P.Main.tabFinPlan)
-        If P.Read(Function() P.Main.cboFP_bank_accounts.Text <> "Test account") Then
-            P.Run(Sub() P.Main.cboFP_bank_accounts.SelectedItem = "Test account")
+        If P.Read(Function() P.Main.cboFP_bank_accounts.Text <> "Everyday account") Then
+            P.Run(Sub() P.Main.cboFP_bank_accounts.SelectedItem = "Everyday account")
         End If
     End Sub
 

@@ -125,6 +125,37 @@ Public Class Program_fixture
         Main.EndInvoke(tDone)
     End Sub
 
+    ''' <summary>
+    ''' Presses the first-run wizard through to Start, as a new user does: Next to step 7, an
+    ''' account of the user's own added there ("Everyday account"; with the sample account alone,
+    ''' Start turns the wizard on again), then Next until Start, and Start. Next is clicked as a user
+    ''' does, the focus moving to it first (the balance box's LostFocus then runs before the step).
+    ''' </summary>
+    Public Sub Past_the_wizard()
+        If Not Read(Function() uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then Exit Sub
+        Run(Sub()
+                Main.FirstRunWizardToolStripMenuItem.PerformClick()
+                Do While uUser.First_run_wizard_step < 7 And uApp.Terminating = 0
+                    Main.btnFirst_run_next.Select() : Main.btnFirst_run_next.PerformClick()
+                Loop
+            End Sub)
+        Add_account("Everyday account")
+        Run(Sub()
+                Do While uUser.First_run_wizard And uUser.First_run_wizard_step < 11 And uApp.Terminating = 0
+                    Main.btnFirst_run_next.Select() : Main.btnFirst_run_next.PerformClick()
+                Loop
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Chooses "Add bank account" in the Set-Asides account list, which has the focus as the user
+    ''' clicks it, and types the name into the prompt.
+    ''' </summary>
+    Public Sub Add_account(tName As String)
+        Run(Sub() Main.cboSas_bank_accounts.Select())
+        Answer_dialogue(Sub() Main.cboSas_bank_accounts.SelectedItem = "Add bank account", "Okay", tName)
+    End Sub
+
     Public Shared Sub Wait_until(tCondition As Func(Of Boolean), Optional tSeconds As Integer = 60)
         Dim tEnd As Date = Now.AddSeconds(tSeconds)
         Do Until tCondition() Or Now > tEnd

@@ -14,36 +14,14 @@ Public Class Set_asides_tests
         Past_the_wizard()
     End Sub
 
-    ' The tab shows once the first-run wizard is completed, which needs an account of the user's
-    ' own: at step 7 one is added, then Next until Start, and Start. Next is clicked as a user
-    ' does, the focus moving to it first (the balance box's LostFocus then runs before the step).
+    ' The tab shows once the first-run wizard is completed. Cancel drops what an earlier test left
+    ' unsaved, which choosing an account would ask about.
     Private Sub Past_the_wizard()
-        If P.Read(Function() uUser.First_run_wizard Or Not uUser.First_run_wizard_completed) Then
-            P.Run(Sub()
-                      P.Main.FirstRunWizardToolStripMenuItem.PerformClick()
-                      Do While uUser.First_run_wizard_step < 7 And uApp.Terminating = 0
-                          P.Main.btnFirst_run_next.Select() : P.Main.btnFirst_run_next.PerformClick()
-                      Loop
-                  End Sub)
-            Add_account("Everyday account")
-            P.Run(Sub()
-                      Do While uUser.First_run_wizard And uUser.First_run_wizard_step < 11 And uApp.Terminating = 0
-                          P.Main.btnFirst_run_next.Select() : P.Main.btnFirst_run_next.PerformClick()
-                      Loop
-                  End Sub)
-        End If
-        ' Cancel drops what an earlier test left unsaved, which choosing an account would ask about.
+        P.Past_the_wizard()
         P.Run(Sub()
                   P.Main.tabControl_main.SelectedTab = P.Main.tabSas
                   P.Main.btnSas_cancel.PerformClick()
               End Sub)
-    End Sub
-
-    ' Chooses "Add bank account" in the list, which has the focus as the user clicks it, and types
-    ' the name into the prompt.
-    Private Sub Add_account(tName As String)
-        P.Run(Sub() P.Main.cboSas_bank_accounts.Select())
-        P.Answer_dialogue(Sub() P.Main.cboSas_bank_accounts.SelectedItem = "Add bank account", "Okay", tName)
     End Sub
 
     ' Types into a set-aside cell as a user does; ending the edit raises CellEndEdit.
@@ -115,7 +93,7 @@ Public Class Set_asides_tests
 
     <Fact>
     Public Sub Add_bank_account_stores_it_and_gives_it_a_reserve()
-        Add_account("Cheque account")
+        P.Add_account("Cheque account")
         Assert.Equal("Cheque account", P.Read(Function() P.Main.cboSas_bank_accounts.Text))
         Dim tId As String = Account_id("Cheque account")
         Assert.False(String.IsNullOrEmpty(tId))
@@ -125,7 +103,7 @@ Public Class Set_asides_tests
 
     <Fact>
     Public Sub Save_writes_the_balance_and_set_asides_and_the_reserve_takes_the_rest()
-        Add_account("Savings account")
+        P.Add_account("Savings account")
         Type_balance("1000")
         Add_set_aside("Holiday", "300")
         P.Run(Sub() P.Main.btnSas_save.PerformClick())
@@ -138,7 +116,7 @@ Public Class Set_asides_tests
     ' The Reserve absorbs each change, gets a deleted set-aside's amount back, and is not deleted.
     <Fact>
     Public Sub The_reserve_holds_the_balance_less_the_other_set_asides_and_cannot_be_deleted()
-        Add_account("Reserve account")
+        P.Add_account("Reserve account")
         Type_balance("1000")
         Add_set_aside("Car", "250")
         Add_set_aside("Gifts", "100")
@@ -158,7 +136,7 @@ Public Class Set_asides_tests
 
     <Fact>
     Public Sub Rename_bank_account_shows_the_new_name_in_both_lists()
-        Add_account("Old name")
+        P.Add_account("Old name")
         P.Answer_dialogue(Sub() P.Main.btnSas_edit_bank_account_name.PerformClick(), "Okay", "New name")
         Assert.True(String.IsNullOrEmpty(Account_id("Old name")))
         Assert.False(String.IsNullOrEmpty(Account_id("New name")))
