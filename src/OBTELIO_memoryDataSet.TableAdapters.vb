@@ -86,6 +86,17 @@ Namespace OBTELIO_memoryDataSetTableAdapters
             Me._adapter.InsertCommand = Command_new("INSERT INTO `" & _table_name & "` (" & String.Join(", ", tNames.Select(Function(c) "`" & c & "`")) & ") VALUES (" & String.Join(", ", tNames.Select(Function(c) "?")) & ")", 1, DataRowVersion.Current)
             Me._adapter.UpdateCommand = Command_new("UPDATE `" & _table_name & "` SET " & String.Join(", ", tNames.Select(Function(c) "`" & c & "` = ?")) & " WHERE (`Id` = ?)", 1, DataRowVersion.Original)
             Me._adapter.DeleteCommand = Command_new("DELETE FROM `" & _table_name & "` WHERE (`Id` = ?)", _columns.Length, DataRowVersion.Original)
+            AddHandler Me._adapter.RowUpdated, AddressOf Row_updated
+        End Sub
+
+        ''' <summary>An inserted row takes the Id the database gave it, so a later save's UPDATE or
+        ''' DELETE of that row finds it.</summary>
+        Private Sub Row_updated(sender As Object, e As Global.System.Data.Common.RowUpdatedEventArgs)
+            If e.StatementType = StatementType.Insert AndAlso e.Status = UpdateStatus.Continue Then
+                Using tCommand As New OleDbCommand("SELECT @@IDENTITY", DirectCast(e.Command.Connection, OleDbConnection))
+                    e.Row("Id") = tCommand.ExecuteScalar()
+                End Using
+            End If
         End Sub
 
         Friend Sub InitCommandCollection()

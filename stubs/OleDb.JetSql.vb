@@ -47,6 +47,8 @@ Namespace Global.System.Data.OleDb
         ''' sets affected to the number of rows changed.</summary>
         Friend Shared Function Run(jetText As String, parameters As OleDbParameterCollection, db As SqliteConnection, ByRef affected As Integer) As DataTable
             ' The program writes each % of an INSERT as ' & Chr(37) & '; this puts the % back.
+            ' Jet's SELECT @@IDENTITY gives the Id of the connection's last insert.
+            If jetText.Trim().Equals("SELECT @@IDENTITY", StringComparison.OrdinalIgnoreCase) Then jetText = "SELECT last_insert_rowid()"
             Dim tokens As List(Of Token) = Tokenize(jetText.Replace("' & Chr(37) & '", "%"))
             If tokens.Count > 0 AndAlso tokens(tokens.Count - 1).Means(";") Then tokens.RemoveAt(tokens.Count - 1)
             If tokens.Count = 0 Then Throw New OleDbException("Command text was not set for the command object.")

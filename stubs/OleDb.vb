@@ -450,6 +450,13 @@ Namespace Global.System.Data.OleDb
                 MyBase.DeleteCommand = value
             End Set
         End Property
+
+        ''' <summary>Raised after each row's command has run in Update.</summary>
+        Public Event RowUpdated As EventHandler(Of RowUpdatedEventArgs)
+
+        Protected Overrides Sub OnRowUpdated(value As RowUpdatedEventArgs)
+            RaiseEvent RowUpdated(Me, value)
+        End Sub
     End Class
 
 End Namespace

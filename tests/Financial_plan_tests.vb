@@ -94,6 +94,34 @@ Public Class Financial_plan_tests
         Assert.Equal(400, CDbl(Scalar("SELECT Total FROM Financier_Fp WHERE Id=" & tId)))
         Assert.Equal(Format(100, uActive.Currency_format), P.Read(Function() P.Main.txtFp_remainder_value.Text))
         Assert.Equal(4, CInt(Scalar("SELECT COUNT(*) FROM Financier_Fp_line WHERE FP_Id=" & tId)))
+        ' A line deleted with the navigator and saved is gone from the database.
+        P.Run(Sub()
+                  P.Main.FinancierFplineBindingSource.Position = P.Main.FinancierFplineBindingSource.Find("Description", "Holiday")
+                  P.Main.BindingNavigator_FP_DeleteItem.PerformClick()
+                  P.Main.btnFp_save.PerformClick()
+              End Sub)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM Financier_Fp_line WHERE FP_Id=" & tId & " AND Description='Holiday'")))
+        Assert.Equal(3, CInt(Scalar("SELECT COUNT(*) FROM Financier_Fp_line WHERE FP_Id=" & tId)))
+    End Sub
+
+    <Fact>
+    Public Sub With_copy_from_previous_a_new_week_takes_the_newest_plans_figures_and_lines()
+        New_plan(#9/2/2026#, "800", "Gym", "Cash", 25)
+        P.Run(Sub() P.Main.btnFp_save.PerformClick())
+        Dim tSetting As enumBoolean_extended = P.Read(Function() gUser.New_fp_copy_from_previous)
+        Try
+            P.Run(Sub()
+                      gUser.New_fp_copy_from_previous = enumBoolean_extended.True_
+                      P.Main.btnFp_new_fp.PerformClick()
+                      P.Main.DateTimePicker_FP.Value = #9/9/2026#
+                      P.Main.btnFp_start.PerformClick()
+                  End Sub)
+        Finally
+            P.Run(Sub() gUser.New_fp_copy_from_previous = tSetting)
+        End Try
+        Assert.Equal(#9/13/2026#, P.Read(Function() gFp.Fp_date))
+        Assert.Equal(800D, CDec(Scalar("SELECT Income FROM Financier_Fp WHERE Id=" & P.Read(Function() gFp.Fp_id))))
+        Assert.Equal({"Gym 25", "Reserve 0"}, Lines().OrderBy(Function(l) l).ToArray())
     End Sub
 
     <Fact>
