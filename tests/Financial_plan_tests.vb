@@ -40,11 +40,8 @@ Public Class Financial_plan_tests
         Next
     End Sub
 
-    ''' <summary>
-    ''' New Financial Plan, the date, Start; then the balance and income typed in and the lines
-    ''' (description, payment type, amount) put into the grid's rows, as its cell edits do.
-    ''' </summary>
-    Private Sub New_plan(tDate As Date, tIncome As String, ParamArray tLines() As Object)
+    ''' <summary>New Financial Plan, the date, Start.</summary>
+    Private Sub Start_plan(tDate As Date)
         If P.Read(Function() gFp.Fp_changed) Then
             P.Answer_dialogue(Sub() P.Main.btnFp_new_fp.PerformClick(), "Yes")
         Else
@@ -53,6 +50,16 @@ Public Class Financial_plan_tests
         P.Run(Sub()
                   P.Main.DateTimePicker_FP.Value = tDate
                   P.Main.btnFp_start.PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A started plan (Start_plan) with the balance and income typed in and the lines
+    ''' (description, payment type, amount) put into the grid's rows, as its cell edits do.
+    ''' </summary>
+    Private Sub New_plan(tDate As Date, tIncome As String, ParamArray tLines() As Object)
+        Start_plan(tDate)
+        P.Run(Sub()
                   Type_box(P.Main.txtFp_bank_account_balance, "1,000")
                   Type_box(P.Main.txtFp_income, tIncome)
                   For i As Integer = 0 To tLines.Length - 1 Step 3
@@ -110,12 +117,8 @@ Public Class Financial_plan_tests
         P.Run(Sub() P.Main.btnFp_save.PerformClick())
         Dim tSetting As enumBoolean_extended = P.Read(Function() gUser.New_fp_copy_from_previous)
         Try
-            P.Run(Sub()
-                      gUser.New_fp_copy_from_previous = enumBoolean_extended.True_
-                      P.Main.btnFp_new_fp.PerformClick()
-                      P.Main.DateTimePicker_FP.Value = #9/9/2026#
-                      P.Main.btnFp_start.PerformClick()
-                  End Sub)
+            P.Run(Sub() gUser.New_fp_copy_from_previous = enumBoolean_extended.True_)
+            Start_plan(#9/9/2026#)
         Finally
             P.Run(Sub() gUser.New_fp_copy_from_previous = tSetting)
         End Try
