@@ -17,6 +17,9 @@ Public Class Program_fixture
     Public ReadOnly Start_sequence_reached As Integer
     Public ReadOnly Start_status As String
     Public Main As frmMain
+    ' Where the program looks for its Resources under Mono (start.sh installs them there too).
+    Private Const Resources As String = "/GalnoTor Systems/Resources"
+    Private ReadOnly Resources_found As String = Path.Combine(Profile, "Resources found")
 
     Public Sub New()
         Directory.CreateDirectory(Profile)
@@ -26,10 +29,11 @@ Public Class Program_fixture
         Environment.SetEnvironmentVariable("USERNAME", "tester")
         Environment.SetEnvironmentVariable("COMPUTERNAME", "testpc")
         ' Installed afresh each run: the structure check writes to the template database there.
-        Dim tResources As String = "/GalnoTor Systems/Resources"
-        Directory.CreateDirectory(tResources)
+        ' What the machine had installed is kept and put back when the tests end (Dispose).
+        If Directory.Exists(Resources) Then Microsoft.VisualBasic.FileIO.FileSystem.CopyDirectory(Resources, Resources_found)
+        Directory.CreateDirectory(Resources)
         For Each f As String In Directory.GetFiles(Path.Combine(Repo_root, "src/bin/Debug/net48/Resources"))
-            File.Copy(f, Path.Combine(tResources, Path.GetFileName(f)), True)
+            File.Copy(f, Path.Combine(Resources, Path.GetFileName(f)), True)
         Next
 
         mUi = New Threading.Thread(Sub()
@@ -56,6 +60,9 @@ Public Class Program_fixture
     Public Sub Dispose() Implements IDisposable.Dispose
         If mUi.IsAlive Then Main.BeginInvoke(Sub() mContext.ExitThread())
         mUi.Join(TimeSpan.FromSeconds(30))
+        ' The machine's Resources as the tests found them: none, or what was installed.
+        Directory.Delete(Resources, True)
+        If Directory.Exists(Resources_found) Then Microsoft.VisualBasic.FileIO.FileSystem.CopyDirectory(Resources_found, Resources)
     End Sub
 
     Public Shared ReadOnly Property Repo_root As String
