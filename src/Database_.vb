@@ -643,6 +643,9 @@ Exit_Sub:
 
         End If
 
+        ' The lookup's rows in gBas.Db are not the bank accounts list, so the list's next load
+        ' queries afresh.
+        gBas.Db.Rows_affected = 0
         uOp.Subr = uLoc.Subr
 
 Exit_Sub:

@@ -17,4 +17,23 @@ Public Class Start_tests
         Assert.True(IO.File.Exists(IO.Path.Combine(P.Profile, "GalnoTor Systems", "OBTELIO_memory.mdb")))
         Assert.Contains("session begin", IO.File.ReadAllText(uApp.Log_loc))
     End Sub
+
+    <Fact>
+    Public Sub After_a_start_that_ended_before_the_first_run_completed_the_wizards_Next_shows_the_sample_plan()
+        ' Such a start (e.g. ended at a refused e-mail address) leaves the first run not completed,
+        ' so the next start (start-up from the Load's part 2 on) runs it again over the sample
+        ' account already stored.
+        P.Run(Sub()
+                  Preferences_write_one("First_run_completed_date", #1/1/1904#)
+                  uApp.Initialising = True : uApp.Startup_sequence = 6
+                  P.Main.frmMain_Load_part_02()
+              End Sub)
+        P.Run(Sub()
+                  P.Main.FirstRunWizardToolStripMenuItem.PerformClick()
+                  P.Main.btnFirst_run_next.PerformClick()
+              End Sub)
+        Assert.Equal(0, uError.Number)
+        Assert.Equal(2, CInt(uUser.First_run_wizard_step))
+        Assert.Equal("Sample bank account", P.Read(Function() P.Main.cboFP_bank_accounts.Text))
+    End Sub
 End Class
