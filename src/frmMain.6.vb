@@ -498,13 +498,16 @@ Err_:
 
                             Case "Activate tab"
                                 ' Error returned by SelectTab: @tabPage
-                                If uError.Description = "Value cannot be null." & vbNewLine & "Parameter name: tabPage" Then
+                                If uError.Description = "Value cannot be null." & Environment.NewLine & "Parameter name: tabPage" Then
                                     ' User's selected tab was removed
                                     ' As the tab which has been removed was the one recorded in the users options as the last used,
                                     ' set back to Home tab. This avoids repeated attempts on each startup of the software to
                                     ' open a tab that is no longer shown on start
                                     uUser.Tab_last = tabHome.Name
-                                    ' Re-runs activation, which now chooses the Home branch.
+                                    ' The error is dealt with: it is cleared, this routine owns the
+                                    ' operation again (the error report changed uOp.Subr), and
+                                    ' activation runs again, now choosing the Home branch.
+                                    Error_clear(mLocals) : uOp.Subr = mLocals.Subr
                                     Resume TryAgain
                                 End If
                                 Error_captured(mLocals, True)

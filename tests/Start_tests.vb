@@ -36,4 +36,23 @@ Public Class Start_tests
         Assert.Equal(2, CInt(uUser.First_run_wizard_step))
         Assert.Equal("Sample bank account", P.Read(Function() P.Main.cboFP_bank_accounts.Text))
     End Sub
+
+    <Fact>
+    Public Sub A_start_whose_last_tab_is_not_shown_opens_on_Home()
+        P.Past_the_wizard()
+        ' The Diagnostic tab was the last one used; a user who is not an administrator does not
+        ' have it at the next start.
+        P.Run(Sub()
+                  P.Main.tabControl_main.SelectTab(P.Main.tabHome)
+                  P.Main.tabControl_main.TabPages.Remove(P.Main.tabDiagnostic)
+                  uUser.Tab_last = P.Main.tabDiagnostic.Name : uUser.Start_home_tab = enumStandard_off_on.Off
+                  uApp.Initialising = True : uApp.Startup_sequence = 30
+                  P.Main.frmMain_Load_part_02()
+              End Sub)
+        ' Start-up went on past the tabs (stage 31) with no error prompt.
+        Assert.InRange(uApp.Startup_sequence, 31, 37)
+        Assert.False(uDialogue.Active)
+        Assert.Equal("tabHome", uUser.Tab_last)
+        Assert.Same(P.Main.tabHome, P.Read(Function() P.Main.tabControl_main.SelectedTab))
+    End Sub
 End Class
