@@ -129,17 +129,28 @@ Public Class Financial_plan_tests
 
     <Fact>
     Public Sub Choosing_a_week_loads_that_weeks_figures_and_lines()
-        New_plan(#6/3/2026#, "700", "Rent", "Cheque", 300)
-        P.Run(Sub() P.Main.btnFp_save.PerformClick())
-        New_plan(#6/10/2026#, "900", "Food", "Cash", 60)
-        P.Run(Sub() P.Main.btnFp_save.PerformClick())
-        For Each tCase In {New With {.Week = #6/7/2026#, .Income = 700D, .Lines = {"Rent 300", "Reserve 0"}}, New With {.Week = #6/14/2026#, .Income = 900D, .Lines = {"Food 60", "Reserve 0"}}}
-            P.Run(Sub() P.Main.cboFp_week_ending.SelectedItem = Week(tCase.Week))
-            Assert.Equal(tCase.Week, P.Read(Function() gFp.Fp_date))
-            Assert.Equal(tCase.Income, P.Read(Function() gFp.Fp_income))
-            Assert.Equal(Format(tCase.Income, uActive.Currency_format), P.Read(Function() P.Main.txtFp_income.Text))
-            Assert.Equal(tCase.Lines, Lines().OrderBy(Function(l) l).ToArray())
-        Next
+        ' Saved by an English (UK) user, whose dates the program writes as text: the week list still
+        ' comes in date order (the text of 12/14/2025 sorts after that of 01/18/2026).
+        Dim tCulture As Globalization.CultureInfo = P.Read(Function() Globalization.CultureInfo.CurrentCulture)
+        P.Run(Sub() Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB"))
+        Try
+            New_plan(#1/14/2026#, "700", "Rent", "Cheque", 300)
+            P.Run(Sub() P.Main.btnFp_save.PerformClick())
+            New_plan(#12/10/2025#, "900", "Food", "Cash", 60)
+            P.Run(Sub() P.Main.btnFp_save.PerformClick())
+            Dim tWeeks As List(Of String) = P.Read(Function() P.Main.cboFp_week_ending.Items.Cast(Of Object).Select(Function(o) Left(CStr(o), 10)).ToList())
+            Assert.Equal(tWeeks.OrderBy(Function(w) w, StringComparer.Ordinal), tWeeks)
+            Assert.Equal(1, tWeeks.IndexOf(Week(#1/18/2026#)) - tWeeks.IndexOf(Week(#12/14/2025#)))
+            For Each tCase In {New With {.Week = #1/18/2026#, .Income = 700D, .Lines = {"Rent 300", "Reserve 0"}}, New With {.Week = #12/14/2025#, .Income = 900D, .Lines = {"Food 60", "Reserve 0"}}}
+                P.Run(Sub() P.Main.cboFp_week_ending.SelectedItem = Week(tCase.Week))
+                Assert.Equal(tCase.Week, P.Read(Function() gFp.Fp_date))
+                Assert.Equal(tCase.Income, P.Read(Function() gFp.Fp_income))
+                Assert.Equal(Format(tCase.Income, uActive.Currency_format), P.Read(Function() P.Main.txtFp_income.Text))
+                Assert.Equal(tCase.Lines, Lines().OrderBy(Function(l) l).ToArray())
+            Next
+        Finally
+            P.Run(Sub() Threading.Thread.CurrentThread.CurrentCulture = tCulture)
+        End Try
     End Sub
 
     <Fact>
