@@ -26,8 +26,9 @@ Public Module Constants
         Webspeak = 2
     End Enum
 
+    ''' <summary>An error announcement is heard at every speech level but Mute (0).</summary>
     Public Enum cSpeech As Integer
-        Error_ = 1
+        Error_ = 2
     End Enum
 
     ''' <summary>The indexes user32's GetSystemMetrics takes.</summary>

@@ -40,4 +40,19 @@ Public Class Settings_tests
         Assert.Equal(2, CInt(uUser.First_run_wizard_step))
         Assert.True(uUser.First_run_wizard)
     End Sub
+
+    <Fact>
+    Public Sub Repeat_last_announcement_speaks_at_the_default_speech_level()
+        ' The speech device writes what it says to standard output.
+        Dim tSpoken As New IO.StringWriter, tOut As IO.TextWriter = Console.Out
+        P.Run(Sub()
+                  uUser.Speech = 2
+                  P.Main.SettingsToolStripMenuItem.PerformClick()
+                  Console.SetOut(tSpoken)
+                  P.Main.btnSettings_repeat_last_announcement.PerformClick()
+                  Console.SetOut(tOut)
+                  P.Main.btnSettings_cancel.PerformClick()
+              End Sub)
+        Assert.NotEqual("", tSpoken.ToString())
+    End Sub
 End Class
