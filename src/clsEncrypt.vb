@@ -8,13 +8,16 @@ Option Explicit On
 ''' </summary>
 Public Class clsEncrypt
 
-    ''' <summary>tN passes of RC4 under uCrypt.Private_key over the text.</summary>
+    ''' <summary>
+    ''' tN passes of RC4 over the text, each under uCrypt.Private_key and its pass number, so that the
+    ''' passes do not undo one another (RC4 is its own inverse).
+    ''' </summary>
     Public Shared Function Encrypt_it_fn(tText As String, tEncrypt As Boolean, tN As Integer) As String
         If Not tEncrypt Then Return Crypt_rc4_fn(tText, uCrypt.Private_key, False)
         If uCrypt.Private_key = "" Then uCrypt_populate()
         Dim tBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(tText)
         For n As Integer = 1 To Math.Max(tN, 1)
-            tBytes = RC4_processor_fn(tBytes, System.Text.Encoding.UTF8.GetBytes(uCrypt.Private_key))
+            tBytes = RC4_processor_fn(tBytes, System.Text.Encoding.UTF8.GetBytes(uCrypt.Private_key & n))
         Next
         Return BitConverter.ToString(tBytes).Replace("-", "")
     End Function

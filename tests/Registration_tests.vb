@@ -43,6 +43,8 @@ Public Class Registration_tests
         Assert.Contains("Machine name: " & uMachine.Name & ".", tMail)
         Assert.Contains("User: " & Environment.UserName & ".", tMail)
         Assert.Contains("Submision code: " & uReg.Code & ".", tMail)
+        ' The code hides its text, which ends with the e-mail address.
+        Assert.DoesNotContain(BitConverter.ToString(Text.Encoding.UTF8.GetBytes("tester@mail.example")).Replace("-", ""), uReg.Code)
         Assert.True(uReg.Code_sent)
         Assert.Equal(Date.Today, uReg.Trial_30_day_from_date)
     End Sub
