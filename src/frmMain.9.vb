@@ -697,6 +697,12 @@ Skip_ahead:
             uLocals.Step_ = "Call tabControl_main tabs hide"
             tabControl_main_tabs_hide()
 
+            'with administrator rights removed, admin id is no longer valid
+            uOp.Administer = False
+            uLocals.Step_ = "Call tabControl_main tabs show"
+            ' As at start-up, tabs show puts back the tabs a user who is not an administrator has.
+            tabControl_main_tabs_show()
+
             uOp.Subr = uLocals.Subr
             uOp.Success = False
 
@@ -707,9 +713,6 @@ Skip_ahead:
                 Beep()
                 uLocals.Msg = "Administration login attempt failed."
             End If
-
-            'with administrator rights removed, admin id is no longer valid
-            uOp.Administer = False
         End If
 
         If uLocals.Msg <> "" Then Statuslabel1_set(uLocals.Msg, False)

@@ -17,7 +17,8 @@ Public Class Window_tests
     End Sub
 
     <Fact>
-    Public Sub A_made_up_administrator_login_is_refused_and_the_password_tab_hidden()
+    Public Sub A_made_up_administrator_login_is_refused_and_the_password_tab_hidden_the_plan_tabs_kept()
+        P.Past_the_wizard()
         P.Run(Sub()
                   P.Main.AdministratorLoginToolStripMenuItem.PerformClick()
                   P.Main.txtPw_username.Focus()
@@ -31,7 +32,9 @@ Public Class Window_tests
 
         Assert.False(uOp.Administer)
         Assert.False(P.Read(Function() P.Main.tabControl_main.TabPages.Contains(P.Main.tabPassword)))
+        Assert.True(P.Read(Function() P.Main.tabControl_main.TabPages.Contains(P.Main.tabFinPlan) And P.Main.tabControl_main.TabPages.Contains(P.Main.tabSas)))
         Assert.Contains("Administration login attempt failed.", P.Read(Function() P.Main.ToolStripStatusLabel1.Text))
         Assert.Equal("", P.Read(Function() P.Main.txtPw_password.Text))
     End Sub
+
 End Class
