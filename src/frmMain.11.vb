@@ -22,7 +22,6 @@ Partial Public Class frmMain
             Dim oProp As System.Reflection.PropertyInfo
             For i = 0 To oProps.Length - 1
                 oProp = oProps(i)
-                oValue = oProp.GetValue(SystemInformation.PowerStatus, Nothing)
                 oValue = "(See text box for details.)"
             Next
 

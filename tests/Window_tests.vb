@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Financier
 
 <Collection("Program")>
@@ -37,4 +38,30 @@ Public Class Window_tests
         Assert.Equal("", P.Read(Function() P.Main.txtPw_password.Text))
     End Sub
 
+    ''' <summary>
+    ''' The System Information tab, shown to an administrator: uOp.Administer is set here in place of
+    ''' the login (the administrator's name and password stay hidden), then the tabs are shown as the
+    ''' login's success shows them. Logged out again with ".".
+    ''' </summary>
+    <Fact>
+    Public Sub The_system_information_tab_shows_the_environment_dump_and_each_system_property()
+        P.Past_the_wizard()
+        Try
+            P.Run(Sub()
+                      uOp.Administer = True
+                      GetType(frmMain).GetMethod("tabControl_main_tabs_show", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(P.Main, Nothing)
+                      P.Main.tabControl_main.SelectedTab = P.Main.tabSystem_information
+                  End Sub)
+            Assert.Contains("Screen resolution", P.Read(Function() P.Main.txtSystem_information_environment_dump.Text))
+            Dim tItems As ListViewItem() = P.Read(Function() P.Main.lstvSystem_information.Items.Cast(Of ListViewItem).ToArray())
+            Assert.Equal(GetType(SystemInformation).GetProperties().Length, tItems.Length)
+            Assert.All(tItems, Sub(i) Assert.Equal(2, i.SubItems.Count))
+        Finally
+            P.Run(Sub()
+                      P.Main.AdministratorLoginToolStripMenuItem.PerformClick()
+                      P.Main.txtPw_username.Text = "."
+                      P.Main.btnPw_okay.PerformClick()
+                  End Sub)
+        End Try
+    End Sub
 End Class
