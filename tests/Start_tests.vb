@@ -34,7 +34,9 @@ Public Class Start_tests
               End Sub)
         Assert.Equal(0, uError.Number)
         Assert.Equal(2, CInt(uUser.First_run_wizard_step))
-        Assert.Equal("Sample bank account", P.Read(Function() P.Main.cboFP_bank_accounts.Text))
+        ' The sample account's plan, for the week ending 9 January 2000.
+        Assert.Equal("Sample bank account", P.Read(Function() gBas.Account_name))
+        Assert.Equal(#1/9/2000#, P.Read(Function() gFp.Fp_date))
     End Sub
 
     <Fact>
