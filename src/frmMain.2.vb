@@ -493,8 +493,9 @@ CallEndGame:
         ' An empty App_name makes the Move and Resize handlers return early during teardown.
         uApp.App_name = ""
 
-        'Application end.
-        Try : End
+        'Application end. When End game's Application.Exit raises this event, End is left to End game:
+        ' Application.Exit holds its forms list meanwhile, and Mono's End waits on finalizers that need it.
+        Try : If e.CloseReason <> CloseReason.ApplicationExitCall Then End
         Catch ex As Exception : Stop : locals.Error_description = ex.Message : locals.Error_count += 1 : locals.Success = enumBoolean_extended.False_ : End Try
 
         uOp.Event_ = ""
