@@ -414,8 +414,8 @@ Exit_sub_cleanup:
 		uL.Step_ = "Set form elements"
 
 		' During the wizard, controls open up step by step. Step 6 disables everything, 7 opens
-		' the account list, 8 the balance and 9 the navigator. Save and Cancel stay disabled at
-		' every step.
+		' the account list, 8 the balance and 9 the navigator and the grid. Save and Cancel stay
+		' disabled at every step.
 		If uUser.First_run_wizard Then
 			cboSas_bank_accounts.Enabled = False
 			txtSas_bank_account_balance.Enabled = False
@@ -455,7 +455,6 @@ Exit_sub_cleanup:
 				txtSas_bank_account_balance.BackColor = SystemColors.Window
 				btnSas_edit_bank_account_name.Enabled = False
 				btnSas_edit_bank_account_name.BackColor = Color.Transparent
-				' dgvSas is not set at steps 8 and 9 and keeps whatever state it already has.
 				BindingNavigator_Sas.Enabled = False
 
 				btnSas_save.Enabled = False
@@ -471,6 +470,8 @@ Exit_sub_cleanup:
 				btnSas_edit_bank_account_name.Enabled = False
 				btnSas_edit_bank_account_name.BackColor = Color.Transparent
 				BindingNavigator_Sas.Enabled = True
+
+				dgvSas.Enabled = True
 
 				btnSas_save.Enabled = False
 				btnSas_save.BackColor = uApp.Colours.Okay

@@ -91,6 +91,12 @@ Public Class Set_asides_tests
         Return Db_one("SELECT Id FROM Financier_Bank_account WHERE [Name]='" & tName & "'")
     End Function
 
+    ' The wizard locks the grid at its steps 6 and 7; step 9, where the user adds set-asides, opens it.
+    <Fact>
+    Public Sub After_the_wizards_start_the_set_aside_grid_is_enabled()
+        Assert.True(P.Read(Function() P.Main.dgvSas.Enabled))
+    End Sub
+
     <Fact>
     Public Sub Add_bank_account_stores_it_and_gives_it_a_reserve()
         P.Add_account("Cheque account")
