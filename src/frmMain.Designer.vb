@@ -1606,11 +1606,11 @@ Partial Class frmMain
         Me.tabControl_main.Controls.Add(Me.tabFinPlan)
         Me.tabControl_main.Controls.Add(Me.tabSas)
         Me.tabControl_main.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.tabControl_main.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.tabControl_main.Location = New System.Drawing.Point(0, 0)
         Me.tabControl_main.Name = "tabControl_main"
         Me.tabControl_main.SelectedIndex = 0
         Me.tabControl_main.Size = New System.Drawing.Size(1240, 524)
+        Me.tabControl_main.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.tabControl_main.TabIndex = 0
         '
         'tabAbout
