@@ -314,9 +314,8 @@ Sub_exit:
     uLoc.Status = enumStatus.Null_
 
     uLoc.Step_ = "Main start"
-    ' Sizes the text box to the group box less fixed margins, so it follows the group's current
-    ' size.
-    txtFRW.Width = grpFRW.Width - 115
+    ' Sizes the text box's height to the group box less a fixed margin, so it follows the group's
+    ' current height; its width follows the group through its anchors.
     txtFRW.Height = grpFRW.Height - 21
     btnFirst_run_back.Visible = True
     btnFirst_run_next.Visible = True
