@@ -212,8 +212,8 @@ Exit_line:
             End If
 
             '4.  The recommendation of the second and subsequent lines are analysed and recommendations made.
-            If dgvFP.RowCount = 1 Or tReserve = False Then 'Because the reserve line must always come last, if a reserve is present
-                '                                                                This also acts as a simple check that there is more than 1 line
+            If dgvFP.RowCount = 0 Or tReserve = False Then 'Because the reserve line must always come last, if a reserve is present
+                '                                                                This also acts as a simple check that there is a line (the grid keeps no new-row placeholder)
                 gFp.Fp_line.Recommendation = uApp.Name_short & " recommends having an allocation to reserve."
                 If gFp.Fp_line.First_recommendation = "" Then gFp.Fp_line.First_recommendation = gFp.Fp_line.Recommendation
                 ' During save the status bar is left alone.
@@ -382,7 +382,9 @@ Skip_proc:
         BindingNavigator_FP_AddNewItem.Available = tActivatable
         BindingNavigator_FP_DeleteItem.Available = tActivatable
         dgvFP.ReadOnly = Not tActivatable
-        dgvFP.AllowUserToAddRows = tActivatable
+        ' Lines come with the navigator's + alone: Mono's bound grid cancels the line being typed when
+        ' Tab or Enter reaches its blank new row, and adds blank lines of its own there.
+        dgvFP.AllowUserToAddRows = False
         dgvFP.AllowUserToDeleteRows = tActivatable
         dgvFP.TabStop = tActivatable
 

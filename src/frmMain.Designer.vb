@@ -1502,6 +1502,7 @@ Partial Class frmMain
         '
         'dgvSas
         '
+        Me.dgvSas.AllowUserToAddRows = False
         Me.dgvSas.AllowUserToDeleteRows = False
         Me.dgvSas.AllowUserToResizeRows = False
         DataGridViewCellStyle23.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))

@@ -72,6 +72,16 @@ Public Class Financial_plan_tests
               End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Into the grid's current cell as a user types, then Tab, which the grid takes as its dialog key
+    ''' (it moves to the next cell, or past the last cell of a line to the next line).
+    ''' </summary>
+    Private Sub Type_cell_and_tab(tText As String)
+        P.Main.dgvFP.BeginEdit(True)
+        P.Main.dgvFP.EditingControl.Text = tText
+        GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(P.Main.dgvFP, {Keys.Tab})
+    End Sub
+
     Private Function Lines() As List(Of String)
         Return P.Read(Function() P.Main.dgvFP.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
                           Select(Function(r) $"{r.Cells(P.Main.FP_DescriptionDataGridViewTextBoxColumn.Index).Value} {r.Cells(P.Main.FP_AmountDataGridViewTextBoxColumn.Index).Value}").ToList())
@@ -125,6 +135,25 @@ Public Class Financial_plan_tests
         Assert.Equal(#9/13/2026#, P.Read(Function() gFp.Fp_date))
         Assert.Equal(800D, CDec(Scalar("SELECT Income FROM Financier_Fp WHERE Id=" & P.Read(Function() gFp.Fp_id))))
         Assert.Equal({"Gym 25", "Reserve 0"}, Lines().OrderBy(Function(l) l).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub A_line_added_with_the_navigator_and_typed_with_Tab_out_of_its_last_cell_is_kept_and_saved()
+        Start_plan(#10/7/2026#)
+        P.Run(Sub()
+                  With P.Main
+                      .BindingNavigator_FP_AddNewItem.PerformClick()
+                      .dgvFP.CurrentCell = .dgvFP.Item(.FP_CreditorDataGridViewTextBoxColumn.Index, .FinancierFplineBindingSource.Count - 1)
+                      ' Creditor, description, payment type, amount and note; the last Tab leaves the line.
+                      For Each tText As String In {"Cinema", "Tickets", "Cash", "30", "Friday film"}
+                          Type_cell_and_tab(tText)
+                      Next
+                      .btnFp_save.Select() : .btnFp_save.PerformClick()
+                  End With
+              End Sub)
+        Dim tId As Integer = P.Read(Function() gFp.Fp_id)
+        Assert.Equal("Friday film", Scalar("SELECT Note_ FROM Financier_Fp_line WHERE FP_Id=" & tId & " AND Creditor='Cinema' AND Description='Tickets' AND Actual_amount=30"))
+        Assert.Equal(30, CDbl(Scalar("SELECT Total FROM Financier_Fp WHERE Id=" & tId)))
     End Sub
 
     <Fact>
