@@ -20,7 +20,7 @@ Partial Public Class frmMain
         txtCon_help.Text = "Here you can edit your set-asides, the items that you're saving up for." & vbCrLf
         txtCon_help.Text &= "Use the navigation keys to move the current cell." & vbCrLf
         txtCon_help.Text &= "To edit any cell, click it, or navigate to it, and just start typing." & vbCrLf
-        txtCon_help.Text &= "Start editing the last line to add a new row."
+        txtCon_help.Text &= "Click the navigator's + to add a new row."
     End Sub
 
     Private Sub dgvSas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvSas.MouseLeave
