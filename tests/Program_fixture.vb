@@ -50,6 +50,8 @@ Public Class Program_fixture
         ' Start-up resumed by a prompt ends with part 2 of the Load, stage 33.
         Wait_until(Function() (uApp.Startup_sequence >= 33 And Not uApp.Initialising) Or uApp.Terminating > 0)
         Start_sequence_reached = uApp.Startup_sequence
+        ' The status line says Ready once the last stages (greeting, sound) are through.
+        Wait_until(Function() Read(Function() Main.ToolStripStatusLabel1.Text).ToLower.Contains("ready") Or uApp.Terminating > 0, 10)
         Start_status = Read(Function() Main.ToolStripStatusLabel1.Text)
     End Sub
 
@@ -100,10 +102,17 @@ Public Class Program_fixture
 
     ''' <summary>Types into the top prompt and presses its Okay, as a user does.</summary>
     Public Sub Answer_top_prompt(tText As String)
-        Run(Sub()
-                Main.Top_dialogue_txtResponse.Text = tText
-                Main.Top_dialogue_okay_button.PerformClick()
-            End Sub)
+        ' Mono's text box can fail to place its caret while the prompt is being shown (its caret
+        ' timer not yet started); typing a moment later goes in.
+        For tTry As Integer = 1 To 5
+            Try
+                Run(Sub() Main.Top_dialogue_txtResponse.Text = tText)
+                Exit For
+            Catch ex As ArgumentNullException When tTry < 5
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Run(Sub() Main.Top_dialogue_okay_button.PerformClick())
     End Sub
 
     ''' <summary>
