@@ -263,7 +263,6 @@ AllDone:
         ' gone.
         dgvFP.ReadOnly = gFp.Fp_new_fp
         dgvFP.Enabled = Not gFp.Fp_new_fp
-        dgvFP.AllowUserToAddRows = False ' Lines come with the navigator's + (Financial_plan_activated_status_set).
         dgvFP.AllowUserToDeleteRows = Not gFp.Fp_new_fp
         dgvFP.Cursor = Cursors.IBeam
         dgvFP.StandardTab = False

@@ -382,9 +382,6 @@ Skip_proc:
         BindingNavigator_FP_AddNewItem.Available = tActivatable
         BindingNavigator_FP_DeleteItem.Available = tActivatable
         dgvFP.ReadOnly = Not tActivatable
-        ' Lines come with the navigator's + alone: Mono's bound grid cancels the line being typed when
-        ' Tab or Enter reaches its blank new row, and adds blank lines of its own there.
-        dgvFP.AllowUserToAddRows = False
         dgvFP.AllowUserToDeleteRows = tActivatable
         dgvFP.TabStop = tActivatable
 

@@ -954,6 +954,7 @@ Partial Class frmMain
         '
         'dgvFP
         '
+        Me.dgvFP.AllowUserToAddRows = False
         DataGridViewCellStyle24.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.dgvFP.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle24
         Me.dgvFP.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
