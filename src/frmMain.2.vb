@@ -279,9 +279,11 @@ CleanExit:
             Me.Top = uUser.Main_top
             If Environment.OSVersion.Version.Major >= 10 And uUser.Main_left = 0 Then uUser.Main_left = -8 ' Make room for the disappeared border.
             Me.Left = uUser.Main_left
-            Me.Height = uUser.Main_height
+            ' A stored height or width of zero means no size has been stored yet (the first run): the
+            ' window keeps its designed size rather than passing through zero before it is maximised.
+            If uUser.Main_height <> 0 Then Me.Height = uUser.Main_height
             locals.Step_ = "Resize"
-            Me.Width = uUser.Main_width
+            If uUser.Main_width <> 0 Then Me.Width = uUser.Main_width
             ' The window starts maximised on the first run or when the user prefers it.
             If uUser.Start_maximised = True Or uApp.First_run_in_progress Then Me.WindowState = FormWindowState.Maximized
             locals.Step_ = "Set form position"

@@ -57,4 +57,21 @@ Public Class Start_tests
         Assert.Equal("tabHome", uUser.Tab_last)
         Assert.Same(P.Main.tabHome, P.Read(Function() P.Main.tabControl_main.SelectedTab))
     End Sub
+
+    <Fact>
+    Public Sub A_first_start_does_not_size_the_window_to_nothing_before_maximising_it()
+        ' A first start has no window size stored yet (zero), and its window is not yet maximised.
+        Dim tSmallest As Integer = Integer.MaxValue
+        Dim tSized As EventHandler = Sub() tSmallest = Math.Min(tSmallest, Math.Min(P.Main.Width, P.Main.Height))
+        P.Run(Sub()
+                  P.Main.WindowState = Windows.Forms.FormWindowState.Normal
+                  AddHandler P.Main.SizeChanged, tSized
+                  uUser.Main_height = 0 : uUser.Main_width = 0 : uApp.First_run_in_progress = True
+                  uApp.Initialising = True : uApp.Startup_sequence = 28
+                  P.Main.frmMain_Load_part_02()
+                  RemoveHandler P.Main.SizeChanged, tSized
+                  uApp.First_run_in_progress = False
+              End Sub)
+        Assert.True(tSmallest > 100, "The window passed through " & tSmallest & " px.")
+    End Sub
 End Class
