@@ -46,6 +46,9 @@ Public Class Program_fixture
         mUi.Start()
         ' A new user is asked for an e-mail address to register with.
         Wait_until(Function() uDialogue.Active)
+        ' Mono takes the form's thread only once its handle is made, after the Load has run: until
+        ' then Invoke runs the action on the calling thread, beside the Load still running.
+        Wait_until(Function() Main.InvokeRequired)
         Answer_top_prompt("tester@mail.example")
         ' Start-up resumed by a prompt ends with part 2 of the Load, stage 33.
         Wait_until(Function() (uApp.Startup_sequence >= 33 And Not uApp.Initialising) Or uApp.Terminating > 0)
@@ -102,16 +105,7 @@ Public Class Program_fixture
 
     ''' <summary>Types into the top prompt and presses its Okay, as a user does.</summary>
     Public Sub Answer_top_prompt(tText As String)
-        ' Mono's text box can fail to place its caret while the prompt is being shown (its caret
-        ' timer not yet started); typing a moment later goes in.
-        For tTry As Integer = 1 To 5
-            Try
-                Run(Sub() Main.Top_dialogue_txtResponse.Text = tText)
-                Exit For
-            Catch ex As ArgumentNullException When tTry < 5
-                Threading.Thread.Sleep(200)
-            End Try
-        Next
+        Run(Sub() Main.Top_dialogue_txtResponse.Text = tText)
         Run(Sub() Main.Top_dialogue_okay_button.PerformClick())
     End Sub
 
