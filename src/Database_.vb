@@ -560,8 +560,7 @@ Exit_Sub:
         gBas.Db.Table_name = gTables.Bank_account
 
         gBas.Db.Cmd_str = "SELECT [Name] FROM " & gBas.Db.Table_name & vbCrLf
-        gBas.Db.Cmd_str &= "WHERE Id=4" & vbCrLf
-        gBas.Db.Cmd_str &= "OR    Name='Sample bank account'"
+        gBas.Db.Cmd_str &= "WHERE Name='Sample bank account'"
 
         uLoc.Step_ = "Call Database general"
         Database_general(gBas.Db)
@@ -579,7 +578,7 @@ Exit_Sub:
 
         ' The lookup above can have three outcomes. With no row, the sample is inserted and its
         ' new Id read back. With exactly one row, the Id is read by name. With two or more rows,
-        ' for example when Id 4 belongs to another account while the sample also exists, neither
+        ' for example when the sample name appears more than once, neither
         ' branch runs and gBas.Account_id keeps the value it had before this call.
         If gBas.Db.Rows_affected < 1 Then
             gBas.Db.Table_name = gTables.Bank_account
@@ -766,10 +765,11 @@ Exit_Sub:
 
         uOp.Success = False
         ' uOp.Success was cleared on the line above, so the test in the Else branch always holds.
-        ' A plan id other than 4 is therefore counted as a failure and, unless uLoc.Continue_ is
-        ' True_, ends the routine. The only other way past is a machine name whose first 12
-        ' characters, the full length of "DEVPC-SAMPLE", match that prefix.
-        If gFp.Fp_id = 4 Then
+        ' Any positive plan id found for this account passes; otherwise the id is counted as a
+        ' failure and, unless uLoc.Continue_ is True_, ends the routine. The only other way past
+        ' is a machine name whose first 12 characters, the full length of "DEVPC-SAMPLE", match
+        ' that prefix.
+        If gFp.Fp_id > 0 Then
             uLoc.Step_ = "Step 2, financial plan id. correct, continue"
         ElseIf Left(uMachine.Name, 12) = "DEVPC-SAMPLE" Then
             uLoc.Step_ = "Step 2, financial plan id. correct, continue"
@@ -801,11 +801,11 @@ Exit_Sub:
         gFp.Db.Cmd_str = "SELECT Id FROM " & gFp.Db.Table_name & " WHERE FP_Id=" & gFp.Fp_id
         Database_general(gFp.Db)
 
-        ' Exactly 13 lines for this plan counts as done. Any other count (zero, partial or more)
-        ' leads to all 13 sample lines being inserted; lines already there are kept, not replaced.
+        ' Any line already present for this plan counts as done. Only a plan with no lines gets
+        ' all 13 sample lines inserted.
         ' The figure 13 must match the number of INSERT blocks below and the progress steps added
         ' in the Else branch.
-        If gFp.Db.Rows_affected = 13 Then
+        If gFp.Db.Rows_affected > 0 Then
             uLoc.Step_ = "Step 3 correct, financial plan lines exist, continue"
             uLoc.Steps_completed += 1
             frmMain.txtDiagnostic_result_append("Passed." & vbCr & vbLf)
@@ -1229,13 +1229,13 @@ Exit_Sub:
         gSas.Db.Table_name = gTables.Setaside
 
         gSas.Db.Cmd_str = "SELECT [Name] FROM " & gSas.Db.Table_name & vbCrLf
-        ' Exactly 10 rows for Bank_accountId 4 counts as done. That figure matches the ten INSERT
-        ' blocks below, and any other count inserts all ten again without removing existing rows.
-        gSas.Db.Cmd_str &= "WHERE Bank_accountid=4" & vbCrLf
+        ' Any row for gBas.Account_id counts as done. Only an account with none gets the ten
+        ' sample rows of the INSERT blocks below.
+        gSas.Db.Cmd_str &= "WHERE Bank_accountid=" & gBas.Account_id & vbCrLf
 
         Database_general(gSas.Db)
 
-        If gSas.Db.Rows_affected = 10 Then
+        If gSas.Db.Rows_affected > 0 Then
             uLoc.Step_ = "Correct, continue"
             ' Reset so this count is not reused by a later check.
             gSas.Db.Rows_affected = -1
@@ -1625,8 +1625,8 @@ Exit_Sub:
 
     ''' <summary>
     ''' Looks up the plan Id for tDate into gFp.Fp_id. It tries up to four queries in turn and stops
-    ''' at the first one that returns a non-zero Id. Attempts 1, 3 and 4 also match gBas.Account_id,
-    ''' while attempt 2 matches the date alone. gFp.Db.Table_name and Cmd_str are overwritten. An Id
+    ''' at the first one that returns a non-zero Id. All four attempts also match gBas.Account_id.
+    ''' gFp.Db.Table_name and Cmd_str are overwritten. An Id
     ''' still 0 after the last attempt is counted as a failure, and uOp.Success ends False.
     ''' </summary>
     Public Sub Fp_id_get(ByVal tDate As Date)
@@ -1641,7 +1641,7 @@ Exit_Sub:
         gFp.Db.Table_name = gTables.Financial_plan
 
         gFp.Db.Cmd_str = "SELECT Id FROM " & gFp.Db.Table_name & " WHERE" & vbCr
-        ' gBas.Account_id must already be set; attempts 1, 3 and 4 all filter on it.
+        ' gBas.Account_id must already be set; every attempt filters on it.
         gFp.Db.Cmd_str &= "Date_          =" & Sql_builder_select_date_format_fn(tDate) & " AND" & vbCr
         gFp.Db.Cmd_str &= "Bank_accountId=" & gBas.Account_id
 
@@ -1662,9 +1662,10 @@ Exit_Sub:
         If gFp.Fp_id = Nothing Then
             uLoc.Step_ = "Attempt 2"
             gFp.Db.Cmd_str = "SELECT Id FROM " & gFp.Db.Table_name & " WHERE" & vbCr
-            ' This attempt drops the Bank_accountId condition, so it can return the plan of any
-            ' account that has the same date.
-            gFp.Db.Cmd_str &= "Date_ = " & Sql_builder_select_date_format_fn(tDate)
+            ' This attempt also keeps the Bank_accountId condition, so only this account's plan
+            ' for the date is returned.
+            gFp.Db.Cmd_str &= "Date_ = " & Sql_builder_select_date_format_fn(tDate) & " AND" & vbCr
+            gFp.Db.Cmd_str &= "Bank_accountId=" & gBas.Account_id
             gFp.Fp_id = CType((Memory_query_one_fn(gFp.Db.Cmd_str)), Int32)
 
             If uOp.Event_ = "" Or uOp.Success = False Or uApp.Terminating > 0 Then
