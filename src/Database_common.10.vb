@@ -106,7 +106,7 @@ Exit_here:
         'Machine to look up values of record based upon return for single field including joined tables
         'Eg Category in Setaside Transactions based upon Id in Audit_category table
 
-        Debugger.Break() ' Used in Setasides dtgv cellvalueneeded
+        ' Used in Setasides dtgv cellvalueneeded
 
         Dim mReturn As String
         Dim Al As New udtLocals
@@ -126,14 +126,15 @@ Exit_here:
         Al.Step_ = "Sql build select"
         ' Dates go through a Format call after dots are swapped for hyphens. Values for which Val
         ' gives 0, including "0" itself and text not starting with a digit, are compared as quoted
-        ' text with single quotes doubled. Any other value is placed in the statement unquoted.
+        ' text with single quotes doubled. Any other value that reads wholly as a number is placed in
+        ' the statement unquoted; the rest are also compared as quoted text.
         If tWhere_field = "Date" Then
 
             'Replace formatting from the database_spreadsheet formatting to that required for sql [i.e. from European to US]
             tWhere_value = Replace(tWhere_value, ".", "-")
             uMemory.Cmd_str = "SELECT " & tSelect_field & " FROM " & tTable_name & " WHERE " & "[" & tWhere_field & "]=Format (#" & tWhere_value & "#, " & DQ & "yyyy.MM.dd" & DQ & ")"
 
-        ElseIf Val(tWhere_value) = 0 Then
+        ElseIf Val(tWhere_value) = 0 OrElse Not Double.TryParse(tWhere_value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, New Double) Then
             'Field values to be compared with non-numeric values need single quotes [otherwise JET processes them as variables which can cause stack error]
             'For good practice, put in square brackets names which are set to contain spaces [e.g. the variable name is BSB Number, but the field is called BSB]
             uMemory.Cmd_str = "SELECT " & tSelect_field & " FROM " & tTable_name & " WHERE " & "[" & tWhere_field & "]='" & Replace(tWhere_value, "'", "''") & "'"
@@ -148,6 +149,7 @@ Exit_here:
 
         ' The dataset is created on first use only and then reused across calls.
         If uMemory.Dataset Is Nothing Then uMemory.Dataset = New DataSet
+        If uMemory.Dataset.Tables.Contains(tTable_name) Then uMemory.Dataset.Tables(tTable_name).Clear()
 
         Al.Step_ = "Dataset fill"
         ' Fill returns the number of rows added by this call, which decides the branch below.
@@ -225,7 +227,7 @@ Exit_here:
         uOp.Success = False
 
         'Action results
-        If uMemory.Rows_affected > 1 Then
+        If uMemory.Rows_affected > 0 Then
             uMemory.Table_name = uTables.Log
             uMemory.Cmd_str = "SELECT TOP 1 Date_ FROM " & uMemory.Table_name & " WHERE" & cCr
             uMemory.Cmd_str &= "Date_<> " & Sql_builder_select_date_format_fn(Date.Today) & cCr
@@ -247,13 +249,9 @@ Exit_here:
             uOp.Success = False
 
             Af.Keyword = "Date_"
-            ' An empty result outside a first run is counted as a failure.
-            If uMemory.Rows_affected = 0 And uApp.First_run_in_progress = False Then
-                If Not uApp.First_run_in_progress Then
-                    Debugger.Break() 'Program failure - need to fix program
-                    Al.Error_count += 1 : Al.Status = enumStatus.Failed : Al.Success = enumBoolean_extended.False_
-                    If Not Al.Continue_ = enumBoolean_extended.True_ Then GoTo Error_handler
-                End If
+            ' An empty result (no log row from an earlier day, as on the first day of use) leaves
+            ' the result False.
+            If uMemory.Rows_affected = 0 Then
             Else
                 Al.Step_ = "Dataset read"
                 If IsDBNull(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item(Af.Keyword)) Then
