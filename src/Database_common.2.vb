@@ -24,12 +24,8 @@ Partial Module Database_common
 
         tLocal.Status = enumStatus.Null_
 
-        System.Diagnostics.Debugger.Break()
-
-        If tLocal.Success = enumBoolean_extended.True_ Then
-            frmMain.txtDiagnostic_result_append(tLocal.Subr + ", step " + tLocal.Step_ + " check failed.")
-        Else
-            frmMain.txtDiagnostic_result_append(tLocal.Subr + " check completion." + vbCrLf)
+        If System.Diagnostics.Debugger.IsAttached Then
+            System.Diagnostics.Debugger.Break()
         End If
 
         tLocal.Step_ = "Call Error write mega"
@@ -113,6 +109,12 @@ Partial Module Database_common
         End If
 
         Success_check(tLocal, True)
+
+        If tLocal.Success = enumBoolean_extended.True_ Then
+            frmMain.txtDiagnostic_result_append(tLocal.Subr + " check completion." + vbCrLf)
+        Else
+            frmMain.txtDiagnostic_result_append(tLocal.Subr + ", step " + tLocal.Step_ + " check failed.")
+        End If
 
         uOp.Subr = ""
 
@@ -478,7 +480,7 @@ Upgrade:
                 tLocal.Step_ = "Call Database upgrade insert"
                 Database_upgrade_insert(tDb, tTable_def, "")
                 'Strip out the last two ", " from the string:
-                tSearch.Keyword = Left(tSearch.Keyword, Len(tSearch.Keyword) - 2)
+                tSearch.Keyword = Left(tSearch.Keyword, Math.Max(Len(tSearch.Keyword) - 2, 0))
                 tLocal.Step_ = "Fields added to " + tTable_def.Table_name + " table; " + Trim(tSearch.Keyword)
             Else
                 ' These replacements reduce the unknown-field message to just the field name. For
