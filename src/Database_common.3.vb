@@ -21,6 +21,7 @@ Partial Module Database_common
         Dim sDef_value As String = ""
         Dim sSQL1 As String = ""
         Dim sSQL2 As String = ""
+        Dim sTest_value As String = "Test" & System.Guid.NewGuid().ToString("N")
         Dim Local As udtLocals
 
         Local.Subr = "Database diagnostic level 05, part 04"
@@ -43,7 +44,7 @@ Partial Module Database_common
             If (ii <> tTable_var.Length And tTable_var.Field_type(ii) <> "Autoincrement") Then
                 sSQL1 &= ", " & vbCr
             End If
-            ' The test field's type is kept for the DELETE, which matches on the literal 'Test'.
+            ' The test field's type is kept for the DELETE, which matches on the value written to it.
             ' Only Text is accepted here; any other type stops the check before anything runs.
             If tTable_var.Field_name(ii) = tTest_field Then
                 sDef_value = tTable_var.Field_type(ii)
@@ -72,7 +73,11 @@ Partial Module Database_common
                     sSQL1 &= tDb.Indent & "1"
 
                 Case "Text", "VARCHAR(MAX)"
-                    sSQL1 &= tDb.Indent & "'Test'"
+                    If tTable_var.Field_name(ii) = tTest_field Then
+                        sSQL1 &= tDb.Indent & "'" & sTest_value & "'"
+                    Else
+                        sSQL1 &= tDb.Indent & "'Test'"
+                    End If
 
                 Case "Date"
                     ' The date is turned into text using the current culture's format before it is
@@ -109,7 +114,7 @@ Partial Module Database_common
             Case "Autoincrement"
                 System.Diagnostics.Debugger.Break()
             Case "Text", "VARCHAR(MAX)"
-                sSQL2 &= "'Test'"
+                sSQL2 &= "'" & sTest_value & "'"
             Case Else
                 System.Diagnostics.Debugger.Break()
         End Select
@@ -133,7 +138,7 @@ Partial Module Database_common
         tDb.Cmd_str = sSQL2
         tDb.Cmd.CommandText = tDb.Cmd_str
         ' The DELETE runs only after the INSERT has gone through, and it removes every row whose
-        ' test field holds 'Test'.
+        ' test field holds the value written by this check.
         tDb.Cmd.ExecuteNonQuery()
         Local.Step_ = "DELETE FROM table with all fields works"
 
@@ -336,7 +341,7 @@ Finished:
 
                 If tDatabase = uMemory_ProgFiles.Database_loc Then
                     tDatabase = uOBTELIO.Resources_path & "\OBTELIO_memory_populated_password.mdb"
-                    System.Diagnostics.Debugger.Break()
+                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     Diagnostic_all_tables(tDatabase)
                     uOp.Diagnostics.All_tables_in_progress = True
                     uOp.Diagnostics.All_tables_done = False
@@ -362,6 +367,9 @@ Finished:
                                     Diagnostic_all_tables(tDatabase)
                                     uOp.Success = False
                                 End If
+                            Else
+                                uOp.Diagnostics.All_tables_in_progress = False
+                                uOp.Diagnostics.All_tables_done = True
                             End If
                         End If
                     Else
