@@ -254,9 +254,9 @@ _abort:
       If uDialogue.Active = True Then uL.Success = enumBoolean_extended.False_ : uApp.Terminating += 1 : GoTo _cleanup
       uOp.Success = False
 
-      ' Adding and filling the new column happen only when the SELECT on the old field returned
-      ' rows.
-      If uMemory.Rows_affected > 0 Then 'the old field exists
+      ' The new column is always added. Filling it happens only when the SELECT on the old field
+      ' returned rows.
+      Dim lOld_has_rows As Boolean = uMemory.Rows_affected > 0
 
          uL.Step_ = "Create the new field, " & tField_name_new
          uMemory.Table_name = tTable_name
@@ -270,10 +270,12 @@ _abort:
          If uDialogue.Active = True Then uL.Success = enumBoolean_extended.False_ : uApp.Terminating += 1 : GoTo _cleanup
          uOp.Success = False
 
-         uL.Step_ = "Copy all data from " & tField_name_old & " to " & tField_name_new
          ' Set as soon as the new column exists, so the caller learns the schema changed even if
          ' the copy below fails.
          tUpgraded = True
+
+      If lOld_has_rows Then 'the old field holds rows
+         uL.Step_ = "Copy all data from " & tField_name_old & " to " & tField_name_new
          uMemory.Table_name = tTable_name
          uMemory.Cmd_str = "UPDATE " & uMemory.Table_name & vbNewLine
          uMemory.Cmd_str &= "SET " & tField_name_new & " = " & tField_name_old
@@ -372,7 +374,6 @@ _cleanup:
       If uDef_Preference.Length = 0 Then Call Memory_define_Preference()
 
       uDef_Preference.Field_value(2) = uApp.Name_for_preferences
-      Stop
       uDef_Preference.Field_value(4) = Format(uApp.App_revision_date, uApp.Sql_date_format_for_insert)
 
       uL.Step_ = "Call Sql builder insert"
