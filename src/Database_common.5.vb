@@ -41,6 +41,12 @@ Partial Module Database_common
                 Else
                     uApp.Environment_dump_completed_date = tDb.Dataset.Tables(tDb.Table_name).Rows(0).Item(uSrch.Keyword)
                 End If
+            Else
+                ' No non-null stored date while memory holds a set date also marks preferences
+                ' changed.
+                If uApp.Environment_dump_completed_date <> #1/1/1904# Then
+                    uUser.Preferences_changed = True
+                End If
             End If
 
             Call Success_check(uLoc, True)
@@ -247,7 +253,7 @@ Finish:
                 If uActive.Currency_format = "" Then .Success = enumBoolean_extended.False_
                 If .Success = enumBoolean_extended.False_ Then
                     .Step_ = "Call Country detect"
-                    If uActive.Country = "" Then
+                    If uActive.Country = "" Or uActive.Country = "Null" Then
                         Call Country_detect(System.Globalization.RegionInfo.CurrentRegion.DisplayName, True)
                     Else
                         Call Country_detect(uActive.Country, True)
