@@ -82,7 +82,7 @@ Partial Module Database_common
 
                 For tField_count = 2 To tTable_definition.Length
                     If Not tTable_definition.Field_value(tField_count) Is Nothing Then
-                        If tField_count > 2 And tField_count <= tTable_definition.Length Then
+                        If Not tDb.Cmd_str.EndsWith("(") Then
                             tDb.Cmd_str &= ", "
                         End If
 
@@ -95,7 +95,7 @@ Partial Module Database_common
 
                 For tField_count = 2 To tTable_definition.Length
                     If Not tTable_definition.Field_value(tField_count) Is Nothing Then
-                        If tField_count > 2 And tField_count <= tTable_definition.Length Then
+                        If Not tDb.Cmd_str.EndsWith("VALUES (" & vbCrLf) Then
                             tDb.Cmd_str &= ", " & vbCrLf
                         End If
 
@@ -194,13 +194,15 @@ Partial Module Database_common
                             If tTable_definition.Condition_operator(x) = "" Or CStr(tTable_definition.Condition_value(x)) = "" Then
                                 Continue For
                             Else
+                                If build_check Then
+                                    tDb.Cmd_str &= "AND "
+                                End If
                                 Stop
                                 If tTable_definition.Condition_value(x).GetType Is GetType(Boolean) Then
                                     tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & CBool(tTable_definition.Condition_value(x)) & vbCrLf
-                                ElseIf tTable_definition.Field_value(i).GetType Is GetType(System.DateTime) Then
-                                    '2016-06-29 cannot get SQL date select working - I got around it by including it in the condition filter - may have to fix this some day
+                                ElseIf tTable_definition.Condition_value(x).GetType Is GetType(System.DateTime) Then
                                     Stop
-                                    tDb.Cmd_str &= "'" & Format(tTable_definition.Field_value(i), uApp.Sql_date_format_for_select) & "'" & vbCrLf
+                                    tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & "'" & Format(tTable_definition.Condition_value(x), uApp.Sql_date_format_for_select) & "'" & vbCrLf
                                 ElseIf IsNumeric(tTable_definition.Condition_value(x)) Then
                                     tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & CDec(tTable_definition.Condition_value(x)) & vbCrLf
                                 Else
@@ -223,6 +225,8 @@ Partial Module Database_common
                         .Error_count += 1
                         .Status = Declarations_common.enumStatus.Failed
                         .Success = Declarations_common.enumBoolean_extended.False_
+                    Else
+                        .Success = Declarations_common.enumBoolean_extended.True_
                     End If
 
                     uOp.Success = False
@@ -247,6 +251,7 @@ Partial Module Database_common
         Dim build_check As Boolean = False
         Dim field_count As Short
         Dim x, y As Short
+        Dim where_check As Boolean = False
 
         With uLocal
             .Subr = "Sql builder update"
@@ -264,7 +269,7 @@ Partial Module Database_common
 
                 For field_count = 2 To tTable_definition.Length
                     If Not tTable_definition.Field_value(field_count) Is Nothing Then          'field is blank until it is processed
-                        If field_count > 2 And field_count < tTable_definition.Length Or build_check = True Then
+                        If build_check = True Then
                             tDb.Cmd_str &= ", " & vbCrLf                        ' newline and space if not the last field
                         End If
 
@@ -294,6 +299,7 @@ Partial Module Database_common
                     Else
                         tDb.Cmd_str &= vbCrLf
                         tDb.Cmd_str &= "WHERE " & tCondition_field & tCondition_operator
+                        where_check = True
 
                         If tCondition_value.GetType Is GetType(Boolean) Then
                             tDb.Cmd_str &= CBool(tCondition_value)
@@ -310,20 +316,26 @@ Partial Module Database_common
                     For y = 2 To tTable_definition.Length
                         If Not tTable_definition.Condition_operator(y) = "" Then
                             tDb.Cmd_str &= vbCrLf                        ' newline and space
-                            tDb.Cmd_str &= "WHERE "
+                            If Not where_check Then
+                                tDb.Cmd_str &= "WHERE "
+                            End If
 
                             For x = 2 To tTable_definition.Length
                                 If Not tTable_definition.Condition_operator(x) Is Nothing Then
+                                    If where_check Then
+                                        tDb.Cmd_str &= "AND "
+                                    End If
+                                    where_check = True
                                     Stop
                                     If tTable_definition.Condition_value(x).GetType Is GetType(Boolean) Then
-                                        tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & "'" & CBool(tTable_definition.Condition_value(x)) & "'" & vbCrLf
+                                        tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & CBool(tTable_definition.Condition_value(x)) & vbCrLf
                                     ElseIf tTable_definition.Field_value(x).GetType Is GetType(Date) Or tTable_definition.Field_type(x) = "Date" Then
                                         Stop
 
                                         tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & "'" & Format(tTable_definition.Condition_value(x), uApp.Sql_date_format_for_select) & "'" & vbCrLf
 
                                     ElseIf IsNumeric(tTable_definition.Condition_value(x)) Then
-                                        tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & "'" & CDec(tTable_definition.Condition_value(x)) & "'" & vbCrLf
+                                        tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & CDec(tTable_definition.Condition_value(x)) & vbCrLf
                                     Else
                                         tDb.Cmd_str &= tTable_definition.Field_name(x) & tTable_definition.Condition_operator(x) & "'" & Replace(CStr(tTable_definition.Condition_value(x)), "'", "''") & "'" & vbCrLf
                                     End If
