@@ -237,7 +237,7 @@ Ender:
                 GoTo Skip_G
             Case Else
 
-                If InStr(Local.Step_, tStatement) > 0 Then GoTo Skip_G
+                If tStatement <> "" AndAlso InStr(Local.Step_, tStatement) > 0 Then GoTo Skip_G
 
                 ' After a password is added, memory and the database are reinitialised and the
                 ' whole command is run again recursively.
@@ -249,8 +249,8 @@ Ender:
                     Database_.Database_instantiate_local()
                     uOp.Success = False
                     Database_general(tDb)
+                    If uOp.Success = True Then Local.Success = enumBoolean_extended.True_ Else Local.Success = enumBoolean_extended.False_
                     uOp.Success = False
-                    Local.Success = enumBoolean_extended.True_
 
                 ElseIf Local.Action = enumActions.Continue_ Then
                     Local.Continue_ = enumBoolean_extended.True_
@@ -392,7 +392,7 @@ Error_:
             If Local.Error_number <> 0 Then
 
                 If Local.Step_ = "Fill" Or _
-                        Left$(Local.Step_, 6) = "INSERT INTO" Or _
+                        Left$(Local.Step_, 11) = "INSERT INTO" Or _
                         Left$(Local.Step_, 6) = "UPDATE" Then
                     Stop
                     Local.Step_ = ""
@@ -461,8 +461,11 @@ Error_:
 
         If tDb.Conn.State <> ConnectionState.Open Then tDb.Conn.Open()
 
-        Database_general_micro_execute = tDb.Cmd.ExecuteScalar()
-        tDb.Conn.Close()
+        Try
+            Database_general_micro_execute = tDb.Cmd.ExecuteScalar()
+        Finally
+            tDb.Conn.Close()
+        End Try
         tDb.Cmd_str = Nothing
         tDb.Cmd.CommandText = Nothing
         If IsDBNull(Database_general_micro_execute) Then Database_general_micro_execute = Nothing
@@ -514,10 +517,9 @@ Error_:
 
         i = 0
 
-        ' The order of the tests matters. Any command containing "insert" in any case is treated
-        ' as an insert before the SELECT test runs, and "create" and "alter" are also matched
-        ' anywhere in the text.
-        If InStr(LCase$(tDb.Cmd_str), "insert") > 0 Then
+        ' The order of the tests matters. An insert and a create are recognised by the first word
+        ' of the command, and "alter" is matched anywhere in the text.
+        If UCase$(tStatement) = "INSERT" Or UCase$(tStatement) = "INSERT INTO" Then
             tStatement = "INSERT INTO"
             i = InStr(tDb.Cmd_str, "INTO", Compare:=vbTextCompare)
             ' Example: "INSERT INTO [Accounts] (Id) VALUES (1)" becomes "[Accounts] (Id) VALUES
@@ -535,7 +537,7 @@ Error_:
             tTable_name = Replace$(tTable_name, "from ", "")
             tTable_name = Replace$(tTable_name, "FROM ", "")
 
-        ElseIf InStr(LCase$(tDb.Cmd_str), "create") > 0 Then
+        ElseIf UCase$(tStatement) = "CREATE" Then
             tStatement = "CREATE"
             i = InStr(tDb.Cmd_str, "CREATE TABLE", Compare:=vbTextCompare)
             tTable_name = Mid$(tDb.Cmd_str, i)
@@ -586,14 +588,8 @@ Error_:
             i = InStr(tTable_name, " ")
             k = InStr(tTable_name, "(")
             If UCase$(tStatement) = "INSERT INTO" And _
-            i > k Then
-                If i < k Then
-                    Stop
-                    Local.Error_count += 1
-                    Local.Status = enumStatus.Failed
-                    Local.Success = enumBoolean_extended.False_
-                    GoTo Ender
-                End If
+            k > 0 And (k < i Or i = 0) Then
+                i = k
             End If
             If i > 0 Then tTable_name = Mid$(tTable_name, 1, i - 1)
 
