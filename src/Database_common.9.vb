@@ -1,4 +1,5 @@
 Imports System.Data.OleDb
+Imports System.Diagnostics
 
 Partial Module Database_common
 
@@ -20,7 +21,7 @@ Partial Module Database_common
             ' when Speech_marks_required is set. Otherwise the command fails.
             If InStr(LCase(tDb.Cmd_str), "format") = 0 And InStr(tDb.Cmd_str, Chr(34)) > 0 And tDb.Speech_marks_required = False Then
 
-                Stop
+                If Debugger.IsAttached Then Stop
                 tLocals.Error_count += 1
                 tLocals.Status = enumStatus.Failed
                 tLocals.Success = enumBoolean_extended.False_
@@ -64,9 +65,9 @@ Partial Module Database_common
 
                 If InStr(UCase(tDb.Cmd_str), " LIKE ") > 0 Then
 
-                    ' OLE DB against Jet/ACE uses ANSI-92 wildcards, so * becomes %. Every * in
-                    ' the command is replaced, not only the ones in the LIKE pattern.
-                    tDb.Cmd_str = Replace(tDb.Cmd_str, "*", "%")
+                    ' OLE DB against Jet/ACE uses ANSI-92 wildcards, so * becomes %. Only a * in
+                    ' the quoted pattern that follows LIKE is replaced.
+                    tDb.Cmd_str = Like_pattern_wildcards_fn(tDb.Cmd_str)
                 End If
             Else
 
@@ -96,6 +97,35 @@ Resume_:
     End Sub
 
 
+    Private Function Like_pattern_wildcards_fn(ByVal tCmd As String) As String
+
+        Dim tPos As Integer = InStr(UCase(tCmd), " LIKE ")
+
+        Do While tPos > 0
+            Dim tOpen As Integer = tPos + 6
+            Do While Mid(tCmd, tOpen, 1) = " "
+                tOpen += 1
+            Loop
+            If Mid(tCmd, tOpen, 1) <> "'" Then
+                tPos = InStr(tOpen, UCase(tCmd), " LIKE ")
+                Continue Do
+            End If
+            Dim tClose As Integer = tOpen + 1
+            Do While tClose <= Len(tCmd)
+                If Mid(tCmd, tClose, 1) = "'" Then
+                    If Mid(tCmd, tClose + 1, 1) <> "'" Then Exit Do
+                    tClose += 1
+                End If
+                tClose += 1
+            Loop
+            tCmd = Left(tCmd, tOpen) & Replace(Mid(tCmd, tOpen + 1, tClose - tOpen - 1), "*", "%") & Mid(tCmd, tClose)
+            tPos = InStr(tClose, UCase(tCmd), " LIKE ")
+        Loop
+
+        Return tCmd
+    End Function
+
+
     ''' <summary>
     ''' This turns the caller's error number and description into tLocals_external.Action (Retry,
     ''' Continue_, Upgrade, Create, Add_password or Unrecoverable_error), and the caller acts on
@@ -108,6 +138,7 @@ Resume_:
         ' The description is copied to tDb.Error_ before Action and Step_ are reset. This keeps
         ' the message available even when no branch sets an action.
         tDb.Error_ = tLocals_external.Error_Description
+        Dim tStep_external As String = tLocals_external.Step_
         tLocals_external.Action = enumActions.Null
         tLocals_external.Step_ = ""
 
@@ -511,40 +542,36 @@ Resume_:
 
                     Case Else
 
-                        Select Case tLocals.Step_
+                        Select Case tStep_external
 
-                            Case "Check memory db"
+                            Case "Check memory db", "Read"
 
-                                Resume Next
+                                tLocals_external.Action = enumActions.Continue_
 
-                            Case "Read"
+                            Case Else
 
-                                tLocals.Msg = ""
+                                Stop
 
-                                Resume Next
+                                tLocals.Step_ = "Call Error display"
+
+                                Call Error_display(tLocals)
 
                         End Select
                 End Select
-
-                Stop
-
-                tLocals.Step_ = "Call Error display"
-
-                Call Error_display(tLocals)
 
             Case 13
 
                 Stop
 
-                Select Case tLocals.Error_Description
+                Select Case tLocals_external.Error_Description
 
-                    Case "Conversion from type 'DBNull' to type 'String' is not valid. Field is empty."
+                    Case "Conversion from type 'DBNull' to type 'String' is not valid."
 
                         uUser.Preferences_changed = True
 
                         Call Error_clear(tLocals, False)
 
-                        Resume Next
+                        tLocals_external.Action = enumActions.Continue_
 
                     Case Else
 
@@ -718,6 +745,8 @@ Error_handler:
 ' Jumping straight here skips Success_check, because Success was already set to False before the
 ' jump.
 Proc_exit:
+
+        If tDb.Conn IsNot Nothing AndAlso tDb.Conn.State = ConnectionState.Open Then tDb.Conn.Close()
 
         ' uOp.Subr is cleared on every exit path.
         uOp.Subr = ""
