@@ -242,7 +242,7 @@ Exit_sub_end:
     Public Sub Database_table_create(ByRef tDb As udtDatabase_oledb, ByVal tTable_def As udtMemory_fields)
 
         Dim Locals As New udtLocals : With Locals
-            .Subr = "Create table " & tDb.Table_name
+            .Subr = "Create table " & tTable_def.Table_name
         End With
         tDb.Table_name = tTable_def.Table_name
         uOp.Subr = Locals.Subr
