@@ -161,7 +161,7 @@ Module Email_smtp
                         If IsNothing(oE.InnerException) = False Then uL.Error_description = oE.InnerException.ToString
                         ' Except during "Preferences load", the error is cleared and connectivity
                         ' to the server is checked before the next attempt.
-                        If uOp.Called_from <> "Preferences load" Then Stop : Error_clear(uL, False) : Err.Clear() : Internet_connection_check(uEmail_connection.Smtp_server) : uOp.Subr = uL.Subr
+                        If uOp.Called_from <> "Preferences load" Then Error_clear(uL, False) : Err.Clear() : Internet_connection_check(uEmail_connection.Smtp_server) : uOp.Subr = uL.Subr
                     End Try
 
                     If uL.Success = enumBoolean_extended.True_ Or iLoops_n >= 3 Then Exit For
