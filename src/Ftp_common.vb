@@ -20,7 +20,7 @@ Module Ftp_common
 
         uOp.Subr = "Ftp download preparation"
 
-        If InStr(tFile.Copy_source, "ftp") = False Then
+        If InStr(tFile.Copy_source, "ftp://") = 0 Then
             tFile.Copy_source = "ftp://ftp.vendor-downloads.example/public_html/download/resources/" & tFile.Copy_source
         End If
 
@@ -37,15 +37,13 @@ Module Ftp_common
         Dim Local As udtLocals
         Dim CancelToken As Boolean = False
 
-Stop
-
         Local.Subr = "Ftp download"
 
         On Error GoTo L0
         Local.Step_ = "Main start"
 
         If Dir(tFile.Copy_destination) = "" Then
-            My.Computer.Network.DownloadFile(tFile.Copy_source, tFile.Copy_destination, tUser_name, tPw, True, 100, CancelToken, FileIO.UICancelOption.DoNothing)
+            My.Computer.Network.DownloadFile(tFile.Copy_source, tFile.Copy_destination, tUser_name, tPw, True, 100000, CancelToken, FileIO.UICancelOption.DoNothing)
         Else
 Stop
             Local.Success = enumBoolean_extended.False_
@@ -75,7 +73,7 @@ Stop
                     ElseIf InStr(Err.Description, "The remote server returned an error") > 0 Then
                         Error_clear(Local, False)
                         CancelToken = True
-                        Resume
+                        Resume Next
                     ElseIf Err.Description = "An exception occurred during a WebClient request." Then
 Stop
                     Else
