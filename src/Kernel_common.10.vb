@@ -367,8 +367,8 @@ Finally_:
 
         uOp.Called_from = uLocals.Subr
         Success_check(uLocals, True)
-        ' No log entry is written once termination has started.
-        If uApp.Terminating = 0 Then Log_write(uLocals, 0, False)
+        ' No log entry is written once termination has started; the caller's mark is then put back.
+        If uApp.Terminating = 0 Then Log_write(uLocals, 0, False) Else uOp.Called_from = tCalled_from
 
         'If the next step is Finance_files_open then the error state should be removed at that point
         ' - otherwise Infinite_loop is raised
@@ -420,7 +420,6 @@ Error_handler:
                             Resume
                         End If
                     Case Else
-                        Error_captured(uLocals, True)
                         Error_display(uLocals)
                 End Select
             End If
