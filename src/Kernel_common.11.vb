@@ -64,10 +64,12 @@ Partial Module Kernel_common
         End If
 
         If uError.Description = TEXT_BLANK And Err().Description <> TEXT_BLANK Then
+            uError.Description = Err().Description
             tLocals.Error_description = Err().Description
         End If
 
         If uError.Number = 0 And Not Err().Number = 0 Then
+            uError.Number = Err().Number
             tLocals.Error_number = CDec(Err().Number)
         End If
 
@@ -122,8 +124,8 @@ Partial Module Kernel_common
             tStatus_string = tStatus_string & _
                 "1c: " & .Extra & vbCr
             If Not .Message = TEXT_BLANK Then
-                If Left(.Message, 17) = "An error occured" Then
-                    Stop 'Non-standard error message.
+                If Left(.Message, 16) = "An error occured" Then
+                    If System.Diagnostics.Debugger.IsAttached Then Stop 'Non-standard error message.
                     uApp.Terminating = uApp.Terminating + 1
                 End If
             End If
@@ -141,10 +143,10 @@ Partial Module Kernel_common
         ' The extra message appears only when the caller supplies one. The table name is never
         ' printed; it only decides whether the log table is written below.
         If Not tMessage = TEXT_BLANK Then
-            If Not Right(tMessage, Len(tMessage)) = FULL_STOP Then
+            If Not Right(tMessage, 1) = FULL_STOP Then
                 tMessage = tMessage & FULL_STOP
             End If
-            tStatus_string = tStatus_string & "Extra message: " & tMessage & "." & vbCr
+            tStatus_string = tStatus_string & "Extra message: " & tMessage & vbCr
         End If
 
         ' Each numbered section is separated from the next by an empty line.
@@ -620,7 +622,7 @@ Partial Module Kernel_common
 
                             'File Not Found.
 
-                            Stop
+                            If System.Diagnostics.Debugger.IsAttached Then Stop
                             .Action = enumActions.Continue_
                             ' The message asks the caller to continue, not to retry, because
                             ' retrying cannot create a missing file.
@@ -664,7 +666,7 @@ Partial Module Kernel_common
                                               tLocals_external.Subr)
                                 uOp.Success = False
                                 Error_clear(tLocals, False)
-                                Resume L0
+                                GoTo L0
                             Else
                                 .Action = enumActions.Retry
                             End If
@@ -707,7 +709,7 @@ L0:
             uOp.Success = True
         Else
             uOp.Success = False
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then Stop
         End If
 
         Exit Sub
