@@ -179,7 +179,7 @@ Partial Module Kernel_common
                 If InStr(tTemplate_path, "Template") > 0 Then
                     ' A listed file from this set switches the advice to the distribute route.
                     ' Otherwise the per-module advice is given.
-                    If InStr(tTemplates, "Declarations_common.vb") > 0 Or InStr(tTemplates, "Kernel_common.vb") > 0 Or InStr(tTemplates, "Database_common.vb") > 0 Or InStr(tTemplates, "Crypt_rc4.vb") > 0 Or InStr(tTemplates, "Email_Smtp.vb") > 0 Or InStr(tTemplates, "Web_common.vb") > 0 Or InStr(tTemplates, "clsEncrypt.vb") > 0 Or InStr(tTemplates, "frmDialogue.vb") > 0 Then        'only need to update 1 file, special case
+                    If InStr(tTemplates, "Declarations_common.vb") > 0 Or InStr(tTemplates, "Kernel_common.vb") > 0 Or InStr(tTemplates, "Database_common.vb") > 0 Or InStr(tTemplates, "Crypt_rc4.vb") > 0 Or InStr(1, tTemplates, "Email_Smtp.vb", CompareMethod.Text) > 0 Or InStr(tTemplates, "Web_common.vb") > 0 Or InStr(tTemplates, "clsEncrypt.vb") > 0 Or InStr(tTemplates, "frmDialogue.vb") > 0 Then        'only need to update 1 file, special case
                         ' Names are joined with ", ", so a comma after position 1 means more than
                         ' one module and the plural wording is used.
                         If InStr(tTemplates, ",") > 1 Then
@@ -416,7 +416,7 @@ Exit_here:
                 tLocals.Error_description = ex.Message
             End Try
         End If
-        If tDate_Local_File = #1/1/1904# Then
+        If tDate_Local_File = Nothing Then
             Try         'just in case
                 tDate_Local_File = DateTime.ParseExact(tDates.Text_read_line, "#MM/d/yyyy#", System.Globalization.CultureInfo.InvariantCulture)
             Catch ex As Exception
