@@ -133,6 +133,10 @@ Error_handler:
                 End Select
             End If
         End If
+        If uF.Open_file <> "" Then
+            FileClose(1, 2)
+            uF.Open_file = ""
+        End If
         Success_check(uL, True)
 
         Log_write(uL, 0, False)
