@@ -148,8 +148,8 @@ Finished_all:
             uApp.Sql_date_format_for_insert = "dd/MM/yyyy"
         ElseIf InStr(tDate_format_local, "d-MM-yyyy") > 0 Or InStr(tDate_format_local, "d-M-yyyy") > 0 Then
             uApp.Sql_date_format_for_insert = "MM/dd/yyyy"
-        ElseIf InStr("d/M/yy", tDate_format_local) > 0 Or InStr("d/MM/yyyy", tDate_format_local) > 0 Or _
-        InStr("dd/M/yyyy", tDate_format_local) > 0 Then
+        ElseIf InStr(tDate_format_local, "d/M/yy") > 0 Or InStr(tDate_format_local, "d/MM/yyyy") > 0 Or _
+        InStr(tDate_format_local, "dd/M/yyyy") > 0 Then
             uApp.Sql_date_format_for_insert = "dd/MM/yyyy"
         ElseIf InStr(tDate_format_local, "M/d/yy") > 0 Or tDate_format_local = "M/dd/yy" Then
             uApp.Sql_date_format_for_insert = "MM/dd/yyyy"
