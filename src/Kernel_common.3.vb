@@ -213,9 +213,10 @@ Check_success:
                 Case "IE"
                     If tCountry = "" Then tCountry = "Ireland"
                     If sCountry_short = "" Then sCountry_short = tCountry
-                    sCurrency_name = "G.B. pound"
+                    sCurrency_name = "Euro"
                     sCurrency_name_native = sCurrency_name
-                    sCurrency_tla = "GBp"
+                    ' The euro keeps the ISO code that RegionInfo gives.
+                    sCurrency_tla = System.Globalization.RegionInfo.CurrentRegion.ISOCurrencySymbol
                     If sCurrency_format = "" Then sCurrency_format = "##,###,###,##0.00"
 
                 Case "JP"
