@@ -310,7 +310,9 @@ L3:
                         ' On an access or path error in the program, resources or short-name step,
                         ' program files are moved to the profile folder and the whole sub runs
                         ' again. This happens from inside the error handler, with no Resume.
-                        If InStr(tLocals.Step_, tProg_file_path) > 0 Or InStr(tLocals.Step_, tResources) > 0 Or InStr(tLocals.Step_, tName_short) > 0 Then
+                        ' Once the program path is already the profile folder, the error is
+                        ' displayed instead.
+                        If uOBTELIO.Prog_file_path <> uOBTELIO.Profile_path AndAlso (InStr(tLocals.Step_, tProg_file_path) > 0 Or InStr(tLocals.Step_, tResources) > 0 Or InStr(tLocals.Step_, tName_short) > 0) Then
                             'No specific action.
                             uError.Number = Nothing
                             frmMain.Statuslabel1_set(uError.Description, System.Drawing.Color.Red, System.Drawing.FontStyle.Regular)
@@ -489,11 +491,13 @@ L5:
                         tBlResource_missing = True
                     End If
 
-                    tLocals.Msg = "A required file is missing, " & Replace(tLocals.Step_, "Check ", "") & "." & vbNewLine
-                    tLocals.Msg = tLocals.Msg & "Please re-install " & uApp.App_name & "."
-                    Msgbox_OBTELIO_top(tLocals.Msg, enumAlert_types.Critical, enumDialogue_types.Okay_only, tLocals.Subr)
-                    ' Only the first missing resource is reported; the scan stops there.
-                    Exit For
+                    If tBlResource_missing Or Dir(tPath.File_full_name, FileAttribute.Normal) = "" Then
+                        tLocals.Msg = "A required file is missing, " & Replace(tLocals.Step_, "Check ", "") & "." & vbNewLine
+                        tLocals.Msg = tLocals.Msg & "Please re-install " & uApp.App_name & "."
+                        Msgbox_OBTELIO_top(tLocals.Msg, enumAlert_types.Critical, enumDialogue_types.Okay_only, tLocals.Subr)
+                        ' Only the first missing resource is reported; the scan stops there.
+                        Exit For
+                    End If
                 Else
                     frmMain.txtDiagnostic_result_append(" Passed." & vbNewLine)
                 End If
