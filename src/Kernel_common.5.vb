@@ -11,7 +11,7 @@ Partial Module Kernel_common
     ''' Each step runs only if the ones before it passed, and iCheck_total is raised before a check
     ''' while iChecked is raised after it passes.
     ''' </summary>
-    Public Sub Installed_check()
+    Public Sub Installed_check(Optional ByVal tRecheck As Boolean = False)
         Dim uFile As udtFile
         Dim tFile_found As String
         Dim iChecked, iCheck_total As Integer
@@ -82,9 +82,9 @@ Partial Module Kernel_common
                 iChecked += 1
             End If
         End If
-        ' Called_from equal to this Subr marks the nested re-check started below, so First_run is
-        ' not launched a second time from inside it.
-        If bInstalled Or uOp.Called_from = uOp.Subr Then
+        ' tRecheck marks the nested re-check started below, so First_run is not launched a second
+        ' time from inside it.
+        If bInstalled Or uOp.Called_from = uOp.Subr Or tRecheck Then
         Else
             uLocal.Step_ = "Call First run"
             First_run()
@@ -102,7 +102,7 @@ Partial Module Kernel_common
             If uDialogue.Active Then GoTo Finish
             uLocal.Step_ = "Call Installed check"
             uOp.Called_from = uLocal.Subr
-            Installed_check()
+            Installed_check(True)
             uOp.Subr = uLocal.Subr
             If Not uOp.Success Then
                 Debugger.Break()
@@ -132,11 +132,18 @@ Partial Module Kernel_common
             End Try
         End If
         uLocal.Step_ = "Check the number of files checked: " & CStr(iChecked)
-        ' If any check failed or was skipped, the whole check runs again recursively.
+        ' If any check failed or was skipped, the whole check runs again once.
         If bInstalled And iChecked = iCheck_total Then
         Else
             Debugger.Break()
-            Installed_check()
+            If tRecheck Then
+                uLocal.Error_count += 1
+                uLocal.Error_description = uLocal.Step_ & " failed."
+                uLocal.Status = enumStatus.Failed
+                uLocal.Success = enumBoolean_extended.False_
+                GoTo Process_error
+            End If
+            Installed_check(True)
             uOp.Subr = uLocal.Subr
             If Not uOp.Success Then
                 Debugger.Break()
