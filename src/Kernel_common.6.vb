@@ -9,6 +9,7 @@ Imports System.Linq
 Imports System.Management
 Imports System.Runtime.CompilerServices
 Imports System.Runtime.InteropServices
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.VisualBasic.PowerPacks
@@ -39,7 +40,7 @@ Partial Friend Module Kernel_common
         If tSource_is_scn Then tString = Replace(tString, "Hndbk", "handbook")
         tString = Replace(tString, "honor", "honour")
         If tSource_is_scn Then tString = Replace(tString, "i/c", "I.C.")
-        tString = Replace(tString, " ive ", " I've ") : tString = Replace(tString, "ize", "ise") : tString = Replace(tString, "jewelry", "jewellery")
+        tString = Replace(tString, " ive ", " I've ") : tString = Regex.Replace(tString, "(?<=\w{3})(?<!\ws)ize(?!n)", "ise") : tString = Replace(tString, "jewelry", "jewellery")
         If tSource_is_scn Then tString = Replace(tString, "LATAM", "LatAm")
         tString = Replace(tString, "ltd ", "Ltd. ") : tString = Replace(tString, "mag ", "magazine ") : tString = Replace(tString, "mens", "men's") : tString = Replace(tString, "mold", "mould") : tString = Replace(tString, "non ", "non-")
         tString = Replace(tString, "pkg", "package")
@@ -47,7 +48,7 @@ Partial Friend Module Kernel_common
         ' This runs after the "ltd " rule, so the "Ltd. " it inserts is not processed again.
         tString = Replace(tString, "pty ", "Pty. ") : tString = Replace(tString, "p/l", "Pty. Ltd. ")
         If tSource_is_scn Then tString = Replace(tString, "r/d", "rundown")
-        If tSource_is_scn Then tString = Replace(tString, "rons", "Ron's")
+        If tSource_is_scn Then tString = Regex.Replace(tString, "\brons\b", "Ron's")
         If tSource_is_scn Then tString = Replace(tString, "Scientoloy", "Scientology")
         ' Upper-case and capitalised forms each need their own rule because matching is
         ' case-sensitive. An all-lowercase form is left unchanged.
@@ -60,7 +61,7 @@ Partial Friend Module Kernel_common
         If tSource_is_scn Then tString = Replace(tString, "trs ", "TR's ")
         If tSource_is_scn Then tString = Replace(tString, " trs", " TR's")
         tString = Replace(tString, "vol ", "volume ")
-        If tSource_is_scn Then tString = Replace(tString, "wth", "TWTH")
+        If tSource_is_scn Then tString = Regex.Replace(tString, "\bwth\b", "TWTH")
 
         Success_check(uLocals, True) : Log_write(uLocals, 0, False)
 
