@@ -12,7 +12,7 @@ Partial Module Kernel_common
         Dim tFile As New udtFile
         Dim tLocals As New udtLocals
 
-        Dim tMsg As String = Nothing
+        Dim tMsg As String = uOp.Called_from
 
         Dim tError As udtError = Nothing
 
@@ -314,7 +314,7 @@ Partial Module Kernel_common
             End If
         End If
 
-        ' tMsg is still Nothing here, so this clears the Called_from marker set for the nested
+        ' tMsg holds the caller's marker from entry, so this restores it after the nested
         ' creation call.
         uOp.Called_from = tMsg
 
@@ -340,7 +340,8 @@ Error_handler:
                         If tLocals.Error_count = 0 Then
                             ' On the first file-not-found error, the record is retried as text
                             ' only, skipping the database and speech.
-                            Log_write(tLocals, 0, True)
+                            If tFile.Open_file <> "" Then FileClose(tFile.Free_file)
+                            Log_write(tLocals_external, 0, True)
                         Else
                             'continue to invoke text log
                             GoTo Default_
@@ -365,6 +366,7 @@ Default_:
                         Error_display(tLocals)
                 End Select
             End If
+            If tFile.Open_file <> "" Then FileClose(tFile.Free_file)
         End If
 
         Success_check(tLocals, True)
@@ -447,6 +449,7 @@ Error_handler:
                         Error_display(tLocals)
                 End Select
             End If
+            If tFile.Open_file <> "" Then FileClose(tFile.Free_file)
         End If
 
         Success_check(tLocals, True)
