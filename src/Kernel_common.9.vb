@@ -12,17 +12,21 @@ Partial Module Kernel_common
     Public Function Registry_get_value_fn(tKey As String) As String
         Dim L As udtLocals = Nothing
 
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
         Dim tPath As String = String.Empty
 
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
         Using tRKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(tKey)
-            Dim tValue As String = tRKey.GetValue("").ToString
-            Dim tSubKey As String = ""
+            If tRKey IsNot Nothing Then
+                Dim tValue As String = tRKey.GetValue("", String.Empty).ToString
+                Dim tSubKey As String = tValue
 
-            Using RKey_subkey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(tSubKey)
-                tPath = RKey_subkey.GetValue("").ToString
-            End Using
+                If tSubKey <> "" Then
+                    Using RKey_subkey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(tSubKey)
+                        If RKey_subkey IsNot Nothing Then tPath = RKey_subkey.GetValue("", String.Empty).ToString
+                    End Using
+                End If
+            End If
         End Using
 
         Return tPath
