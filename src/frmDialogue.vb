@@ -3,7 +3,8 @@ Option Explicit On
 ''' <summary>
 ''' Borderless pop-up that takes its settings from the shared uDialogue object and writes the user's
 ''' answer back to it in Dialogue_result, Response_str and Response_num. Both tab controls on
-''' frmMain are disabled during the load, and only the Okay and Cancel handlers enable them again.
+''' frmMain are disabled during the load; the Okay and Cancel handlers, or the load when it closes
+''' the form itself, enable them again.
 ''' </summary>
 Public Class frmDialogue
     Public Const cfrmDialogue_version As Date = #2/15/2022#
@@ -111,13 +112,16 @@ Public Class frmDialogue
         ' uDialogue.Active is not set.
         If uDialogue.Prompt = "" Then
             Stop
-            Get_file_name()
+            uDialogue.Dialogue_result = System.Windows.Forms.DialogResult.None
+            uDialogue.Response_str = Get_file_name()
             ' None means no button has recorded a result, so the form closes itself and the load
             ' is marked unsuccessful.
             If uDialogue.Dialogue_result = DialogResult.None Then
                 ' Okay_only dialogue. 
                 udtLocals.Success = enumBoolean_extended.False_
                 Me.Close()
+                frmMain.tabControl_top.Enabled = True
+                frmMain.tabControl_main.Enabled = True
             End If
 
         Else
