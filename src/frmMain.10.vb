@@ -72,7 +72,7 @@ Partial Public Class frmMain
             'Set speech value.
             '-----------------
             uLoc_common.Step_ = "Set speech value"
-            scrolSettings_speech.Value = uUser.Speech
+            If uUser.Speech <> -1 Then scrolSettings_speech.Value = uUser.Speech
             ' -1 means no speech level is stored; the fallback below then uses 2, verbose.
             If uUser.Speech = -1 Then
                 'not set.
@@ -335,7 +335,7 @@ Partial Public Class frmMain
         'Event handler - activated - mouse hover - group - speech level.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
-        txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
+        txtCon_help.Text = uApp.Name_short & " has " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
     Private Sub grpSettings_speech_level_MouseLeave(sender As Object, e As EventArgs) Handles grpSettings_speech_level.MouseLeave
@@ -349,7 +349,7 @@ Partial Public Class frmMain
         'Event handler - activated - mouse hover - scroll bar - speech.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
-        txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
+        txtCon_help.Text = uApp.Name_short & " has " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
     Private Sub scrolSettings_speech_MouseLeave(sender As Object, e As EventArgs) Handles scrolSettings_speech.MouseLeave
@@ -409,7 +409,7 @@ Partial Public Class frmMain
         'Event handler - activated - mouse hover - label - speech level result.
         'Context sensitive help label - sets the help message.
         '----------------------------------------------------
-        txtCon_help.Text = uApp.Name_short & " has three " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
+        txtCon_help.Text = uApp.Name_short & " has " & CStr(scrolSettings_speech.Maximum + 1) & " levels of speech available; mute, some speech, or verbose." & vbCrLf
         txtCon_help.Text = txtCon_help.Text & "The voice you hear is set in Windows Settings: Time and Language: Speech."
     End Sub
     Private Sub lblSettings_speech_level_result_MouseLeave(sender As Object, e As EventArgs) Handles lblSettings_speech_level_result.MouseLeave
@@ -945,9 +945,9 @@ Partial Public Class frmMain
                     '-------
                     uApp.Progressbar_steps_total += 1
                 Else
-                    'fresh progress bar.
+                    'add on to the fresh progress bar.
                     '-------------------
-                    uApp.Progressbar_steps_total = 1
+                    uApp.Progressbar_steps_total += 1
                 End If
                 Environment_dump(False)
                 ToolStripProgressBar1_set(True)
