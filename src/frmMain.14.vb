@@ -16,6 +16,7 @@ Partial Public Class frmMain
         ' uOp.Event_ names this routine for its whole run; the focus handlers leave it unchanged
         ' while it is set.
         Dim u As New udtLocals With {.Subr = "btnFP_start_Click"}
+        Dim Fp_copied As Boolean = False
         uOp.Event_ = u.Subr
         u.Error_count = 0
         uOp.Subr = u.Subr
@@ -315,6 +316,7 @@ Partial Public Class frmMain
                                         ' A finished copy jumps past the week-ending text
                                         ' assignment; without a copy, the combo text is set to the
                                         ' new plan date first.
+                                        Fp_copied = True
                                         GoTo Finished
 
                                     End If
@@ -389,7 +391,7 @@ Finished:
                     '------------------------------------------------------------------------------
 
                     gFp.Fp_new_fp = True
-                    If gUser.New_fp_copy_from_previous = enumBoolean_extended.True_ Then
+                    If Fp_copied Then
                         Statuslabel2_set("This financial plan was copied from previous.", Color.Blue)
                     End If
                 End If
