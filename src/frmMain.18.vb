@@ -38,7 +38,7 @@ Partial Public Class frmMain
         '    Note that these are also disabled in Database_data, DataError
         If uUser.First_run_wizard Then GoTo Finish
         '    Don't process the recommendations again if this procedure is already underway.
-        If uOp.Called_from = "" Then uOp.Called_from = tLocals.Subr Else If uOp.Called_from = tLocals.Subr Then GoTo Finish
+        If uOp.Called_from = "" Then uOp.Called_from = tLocals.Subr Else If uOp.Called_from = tLocals.Subr Then Exit Sub
 
         'For simplicity as there is no automatic indentation in Word
         'Check for blank here throughout everything in .Rows(x)
@@ -224,8 +224,8 @@ Exit_line:
             If gFp.Fp_line.First_recommendation <> "" And uOp.Called_from <> "Financial plan save" Then Statuslabel1_set(gFp.Fp_line.First_recommendation, True)
         End If
 
-' Every path reaches this point, so Called_from and Subr are always cleared and the next call is
-' not taken for a nested one.
+' Every path except a nested call reaches this point, so Called_from and Subr are cleared when the
+' outermost call ends and the next call is not taken for a nested one.
 Finish:
         uOp.Called_from = ""
         uOp.Subr = ""
@@ -252,7 +252,7 @@ Finish:
         'If the first line of a new financial plan has been copied from a previous one, then
         'there will already be a reserve line with the appropriate figures. Don't do anything
         If gUser.New_fp_copy_from_previous = enumBoolean_extended.True_ And gFp.Fp_new_fp Then
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             tLocals.Action = enumActions.Skip
             GoTo Skip_proc
         End If
@@ -319,9 +319,9 @@ Finish:
             ' remainder: income 5000 and total 4200 give 800, while income -1 and total 300 give
             ' -300.
             If gFp.Fp_income = -1 Then
-                gFp.Db.Cmd_str = gFp.Db.Cmd_str & gFp.Db.Indent & (-gFp.Fp_total) & "," & vbCrLf
+                gFp.Db.Cmd_str = gFp.Db.Cmd_str & gFp.Db.Indent & (-If(gFp.Fp_total = -1, 0, gFp.Fp_total)).ToString(InvariantCulture) & "," & vbCrLf
             Else
-                gFp.Db.Cmd_str = gFp.Db.Cmd_str & gFp.Db.Indent & gFp.Fp_income - gFp.Fp_total & "," & vbCrLf
+                gFp.Db.Cmd_str = gFp.Db.Cmd_str & gFp.Db.Indent & (gFp.Fp_income - If(gFp.Fp_total = -1, 0, gFp.Fp_total)).ToString(InvariantCulture) & "," & vbCrLf
             End If
             gFp.Db.Cmd_str = gFp.Db.Cmd_str & gFp.Db.Indent & "'" & gStandard_texts.Automatically_added & "'" & vbCrLf
             gFp.Db.Cmd_str = gFp.Db.Cmd_str & ")"
