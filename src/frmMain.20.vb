@@ -116,8 +116,8 @@ Partial Public Class frmMain
 
 						cboFp_week_ending.Text = Format(gFp.Fp_date, "yyyy.MM.dd")
 
-						' The week list is refilled only when uOp.Subr names this routine.
-						If uOp.Subr = uL.Subr Then Call cboFp_week_ending_fill(False)
+						' The week list is refilled so the existing plan's week stays selected.
+						Call cboFp_week_ending_fill(False)
 					Else
 						Debugger.Break()
 
@@ -250,13 +250,14 @@ Partial Public Class frmMain
 				uL.Msg = CStr(Financier_Fp_lineTableAdapter.Update(OBTELIO_memoryDataSet))
 			Catch ex As Exception
 				uL.Error_description = ex.Message
-				' Only this exact, case-sensitive message text is treated as non-fatal. The error
-				' is cleared and the save carries on.
+				' This exact, case-sensitive message text is recorded as a failure and the save
+				' carries on to the exit.
 				If InStr(uL.Error_description, "Concurrency violation: the UpdateCommand affected", vbBinaryCompare) > 0 Then
 					Debugger.Break()
 
-					uL.Step_ = "Seems to work okay; continue"
-					uL.Error_description = ""
+					uL.Error_count += 1
+					uL.Status = enumStatus.Failed
+					uL.Success = enumBoolean_extended.False_
 				Else
 					Debugger.Break()
 
