@@ -142,7 +142,6 @@ Partial Public Class frmMain
             ' Progress bar is to be shown.
             uApp.Progressbar_step = uApp.Progressbar_step + 1
             If uApp.Progressbar_step > uApp.Progressbar_steps_total Then
-                Stop
                 ' Raising the total to the current step keeps Value within Maximum, since setting
                 ' Value above Maximum throws ArgumentOutOfRangeException.
                 uApp.Progressbar_steps_total = uApp.Progressbar_step
@@ -305,7 +304,7 @@ Partial Public Class frmMain
         ElseIf Len(ToolStripStatusLabel2.Text) <= 100 Then
             ToolStripStatusLabel2.Width = 490
         Else
-            Stop
+            ToolStripStatusLabel2.Width = 490
         End If
 
         If ToolStripStatusLabel2.ForeColor = uApp.Colours.Alert Then ToolStripStatusLabel2.Font = New Font(ToolStripStatusLabel2.Font, FontStyle.Bold)
