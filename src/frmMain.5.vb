@@ -189,10 +189,10 @@ Sub_exit:
 
       Case "Registration validate email"
 
-        Close()
+        uApp.Terminating += 1 : Close()
       Case Else
         uLoc.Msg = uDialogue.Called_from
-        Close()
+        uApp.Terminating += 1 : Close()
     End Select
     Dialogue_clear()
     If uUser.Preferences_changed Then Preferences_write()
