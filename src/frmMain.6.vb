@@ -386,7 +386,7 @@ Exit_Sub:
                 If uApp.Environment_dump_completed_date = #1/1/1904# Or
                                 uApp.First_run_completed_date = #1/1/1904# Or
                                 uApp.Memory_check_completed_date = #1/1/1904# Then
-                    tabDiagnostic.Text &= " *"
+                    If Not tabDiagnostic.Text.EndsWith(" *") Then tabDiagnostic.Text &= " *"
                 End If
             End If
 
