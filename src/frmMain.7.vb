@@ -498,7 +498,7 @@ Exit_dialogue:
             ' only run this if called when the tab changes
             If tClear Or _
                 tLoad Then
-                mLocals.Subr = "Call Form fill"
+                mLocals.Step_ = "Call Form fill"
                 Form_fill(tClear)
                 uOp.Subr = mLocals.Subr
 
