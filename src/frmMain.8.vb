@@ -552,8 +552,8 @@ ExitHandler:
                 ' Adds a full stop only when the name does not already end with one.
                 If Strings.Right(upstring, 1) <> "." Then upstring &= "."
                 ToolStripStatusLabel1.Text = String.Format("About {0}", upstring)
-                lblAbout_product_name.Text = "Application: " & uApp.App_name & "."
-                If Strings.Right(lblAbout_product_name.Text, 1) <> "." Then lblAbout_product_name.Text &= ":"
+                lblAbout_product_name.Text = "Application: " & uApp.App_name
+                If Strings.Right(lblAbout_product_name.Text, 1) <> "." Then lblAbout_product_name.Text &= "."
 
                 version_str = CStr(My.Application.Info.Version.Major)
 
@@ -637,7 +637,7 @@ ExitHandler:
 
         Link_clicked(tLink)
 
-        lblAbout_web_link.LinkVisited = True
+        DirectCast(sender, LinkLabel).LinkVisited = True
 
     End Sub
 
