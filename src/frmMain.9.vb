@@ -156,7 +156,7 @@ Partial Public Class frmMain
 
             '20131101
             If uOp.Event_ = "" Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-                System.Diagnostics.Debugger.Break()
+                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 uLocals.Error_count = uLocals.Error_count + 1
                 uLocals.Status = enumStatus.Failed
                 uLocals.Success = enumBoolean_extended.False_
@@ -252,7 +252,7 @@ Skip_ahead:
         uOp.Subr = uLocals.Subr
 
         If uOp.Event_ = "" Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             uLocals.Error_count = uLocals.Error_count + 1
             uLocals.Status = enumStatus.Failed
             uLocals.Success = enumBoolean_extended.False_
@@ -357,7 +357,7 @@ Skip_ahead:
         ' In the success branch, today's date becomes the memory-check date and the label is
         ' updated. After a failure, the old date and label stay as they were.
         If uOp.Event_ = "" Or uLocals.Error_count > 0 Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             uLocals.Error_count = uLocals.Error_count + 1
             uLocals.Status = enumStatus.Failed
             uLocals.Success = enumBoolean_extended.False_
@@ -452,7 +452,7 @@ Skip_ahead:
         ' Each check runs only if the previous one passed. Step_ still names the failing
         ' sub-check, so the failure line below says which one stopped the run.
         If uOp.Event_ = "" Or uLocals.Error_count > 0 Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             uLocals.Error_count = uLocals.Error_count + 1
             uLocals.Status = enumStatus.Failed
             uLocals.Success = enumBoolean_extended.False_
@@ -466,7 +466,7 @@ Skip_ahead:
             uOp.Subr = uLocals.Subr
 
             If uOp.Event_ = "" Or uLocals.Error_count > 0 Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-                System.Diagnostics.Debugger.Break()
+                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 uLocals.Error_count = uLocals.Error_count + 1
                 uLocals.Status = enumStatus.Failed
                 uLocals.Success = enumBoolean_extended.False_
@@ -480,7 +480,7 @@ Skip_ahead:
                 uOp.Subr = uLocals.Subr
 
                 If uOp.Event_ = "" Or uLocals.Error_count > 0 Or Not uOp.Success Or uError.Number <> 0 Or uApp.Terminating > 0 Then
-                    System.Diagnostics.Debugger.Break()
+                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     uLocals.Error_count = uLocals.Error_count + 1
                     uLocals.Status = enumStatus.Failed
                     uLocals.Success = enumBoolean_extended.False_
