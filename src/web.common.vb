@@ -105,19 +105,21 @@ Module Web_common
 		Dim l As String = String.Empty
 		Using userChoiceKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(
 		  "Software\Clients\StartmenuInternet")
+			If userChoiceKey Is Nothing Then Return l
 			' Open the StartMenuInternet key.
 			Dim tBrowserName As String = userChoiceKey.GetValue("").ToString()
 			' Get the browser name from the key's default value.
 			' Open the shell open command key to get the path.
 			Dim tKey As String = ""
 			' The Wow6432Node prefix is added only when the process reports AMD64. For browser
-			' name "X" the path is "SOFTWARE\Wow6432Node\Clients\StartMenuInternet\X".
+			' name "X" the path is "SOFTWARE\Wow6432Node\Clients\StartMenuInternet\X\shell\open\command",
+			' and the path without the prefix is tried when that key is missing.
 			If Environment.GetEnvironmentVariable("PROCESSOR_ARCHITECTURE") = "AMD64" Then
 				tKey = "Wow6432Node\"
 			End If
-			tKey = "SOFTWARE\" & tKey & "Clients\StartMenuInternet\" & tBrowserName
-			Using browserKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(tKey)
-				l = browserKey.GetValue("").ToString()
+			tKey = "SOFTWARE\" & tKey & "Clients\StartMenuInternet\" & tBrowserName & "\shell\open\command"
+			Using browserKey As Microsoft.Win32.RegistryKey = If(My.Computer.Registry.LocalMachine.OpenSubKey(tKey), My.Computer.Registry.LocalMachine.OpenSubKey(tKey.Replace("Wow6432Node\", "")))
+				If browserKey IsNot Nothing Then l = browserKey.GetValue("", "").ToString()
 			End Using
 			' The path is the default value name.
 		End Using
@@ -238,7 +240,7 @@ Me_web_update_finish:
 		Error_process(tLocals)
 		Success_check(tLocals, True)
 		Log_write(tLocals, enumStatus.Termination, False)
-		uOp.Success = False
+		uOp.Success = (tLocals.Success = enumBoolean_extended.True_)
 		uOp.Subr = ""
 	End Sub
 
