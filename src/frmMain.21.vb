@@ -155,7 +155,7 @@ Partial Public Class frmMain
 
                 l = 0
 
-                Locals.Step_ = "Check sample bank account id. Should be 4"
+                Locals.Step_ = "Check sample bank account id"
                 ' With no account loaded beforehand, the sample account's id is looked up by its
                 ' fixed name.
                 If l_current = 0 Then
@@ -166,9 +166,11 @@ Partial Public Class frmMain
                     l_current = Database_general_micro_execute(gBas.Db)
                 End If
 
-                ' Sample set-asides are only copied from account id 4; any other id is counted as
-                ' a failure.
-                If Not l_current = 4 Then
+                ' Sample set-asides are only copied from the sample account, found by its fixed name;
+                ' any other id is counted as a failure.
+                gBas.Db.Table_name = gBas.Default_table_name
+                gBas.Db.Cmd_str = "SELECT Id FROM " & gBas.Db.Table_name & " WHERE [Name]='Sample bank account'"
+                If Not l_current = Database_general_micro_execute(gBas.Db) Then
                     Stop
                     Locals.Error_count += 1
                     Locals.Status = enumStatus.Failed
