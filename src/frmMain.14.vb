@@ -135,11 +135,11 @@ Partial Public Class frmMain
                             ' CStr of a DBNull value throws, so these columns must hold values in
                             ' the source row.
                             uMemory.Cmd_str &= "Bank_accountId=" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Bank_accountId")) & "," & vbCr
-                            uMemory.Cmd_str &= "Bank_balance  =" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Bank_balance")) & "," & vbCr
-                            uMemory.Cmd_str &= "Income        =" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Income")) & "," & vbCr
-                            uMemory.Cmd_str &= "AccRec        =" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("AccRec")) & "," & vbCr
-                            uMemory.Cmd_str &= "AccPay        =" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("AccPay")) & "," & vbCr
-                            uMemory.Cmd_str &= "Total         =" & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Total")) & vbCr
+                            uMemory.Cmd_str &= "Bank_balance  =" & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Bank_balance"), Globalization.CultureInfo.InvariantCulture) & "," & vbCr
+                            uMemory.Cmd_str &= "Income        =" & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Income"), Globalization.CultureInfo.InvariantCulture) & "," & vbCr
+                            uMemory.Cmd_str &= "AccRec        =" & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("AccRec"), Globalization.CultureInfo.InvariantCulture) & "," & vbCr
+                            uMemory.Cmd_str &= "AccPay        =" & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("AccPay"), Globalization.CultureInfo.InvariantCulture) & "," & vbCr
+                            uMemory.Cmd_str &= "Total         =" & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(0).Item("Total"), Globalization.CultureInfo.InvariantCulture) & vbCr
                             ' The new plan keeps its own Id; only its figures are overwritten from
                             ' the previous plan. Bank_accountId stays the same, since the SELECT
                             ' already filtered on gBas.Account_id.
@@ -231,7 +231,7 @@ Partial Public Class frmMain
                                                 If IsDBNull(uMemory.Dataset.Tables(uMemory.Table_name).Rows(i)("Actual_Amount")) Then
                                                     db.Cmd_str &= db.Indent & "0," & vbCr
                                                 Else
-                                                    db.Cmd_str &= db.Indent & CStr(uMemory.Dataset.Tables(uMemory.Table_name).Rows(i)("Actual_Amount")) & "," & vbCr
+                                                    db.Cmd_str &= db.Indent & Convert.ToString(uMemory.Dataset.Tables(uMemory.Table_name).Rows(i)("Actual_Amount"), Globalization.CultureInfo.InvariantCulture) & "," & vbCr
                                                 End If
 
                                                 ' The reserve line is found by a Description of

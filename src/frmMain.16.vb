@@ -197,7 +197,7 @@ Partial Public Class frmMain
                                                 uMemory.Cmd_str &= "(Bank_accountId, Name, Amount, [Note], Updated) VALUES (" & vbCr
                                                 uMemory.Cmd_str &= gBas.Account_id & "," & vbCr
                                                 uMemory.Cmd_str &= "'" & Replace(gFp.Fp_line.Description, "'", "''") & "'," & vbCr
-                                                uMemory.Cmd_str &= gFp.Fp_line.Amount & "," & vbCr
+                                                uMemory.Cmd_str &= gFp.Fp_line.Amount.ToString(Globalization.CultureInfo.InvariantCulture) & "," & vbCr
                                                 uMemory.Cmd_str &= "'Created by F.P. activation.'," & vbCr
                                                 uMemory.Cmd_str &= "'" & Strings.Format(Date.Today, uApp.Sql_date_format_for_insert) & "'" & vbCr
                                                 uMemory.Cmd_str &= ")"
@@ -232,7 +232,7 @@ Partial Public Class frmMain
                                                  Setaside_amount = Math.Round(CDbl(uMemory.Dataset.Tables(gTables.Setaside).Rows(0).Item("Amount")), 2)
 
                                                 uMemory.Cmd_str = "UPDATE " & gTables.Setaside & " SET" & vbCr
-                                                uMemory.Cmd_str &= "Amount =" & Setaside_amount + gFp.Fp_line.Amount & ", " & vbCr
+                                                uMemory.Cmd_str &= "Amount =" & (Setaside_amount + gFp.Fp_line.Amount).ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
                                                 uMemory.Cmd_str &= "Updated='" & Strings.Format(Date.Today, uApp.Sql_date_format_for_insert) & "' " & vbCr
                                                 uMemory.Cmd_str &= "WHERE" & vbCr
                                                 uMemory.Cmd_str &= "Bank_accountId=" & gBas.Account_id & " AND" & vbCr

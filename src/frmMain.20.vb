@@ -141,11 +141,11 @@ Partial Public Class frmMain
 					.Table_name = gFp.Db.Table_name
 
 					.Cmd_str = "UPDATE " & gFp.Db.Table_name & " SET " & vbCr
-					.Cmd_str &= "Bank_balance=" & CStr(gFp.Fp_bank_balance) & ", " & vbCr
-					.Cmd_str &= "Income      =" & CStr(gFp.Fp_income) & ", " & vbCr
-					.Cmd_str &= "AccRec      =" & CStr(gFp.Fp_accrec) & ", " & vbCr
-					.Cmd_str &= "AccPay      =" & CStr(gFp.Fp_accpay) & ", " & vbCr
-					.Cmd_str &= "Total       =" & CStr(gFp.Fp_total) & ", " & vbCr
+					.Cmd_str &= "Bank_balance=" & gFp.Fp_bank_balance.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
+					.Cmd_str &= "Income      =" & gFp.Fp_income.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
+					.Cmd_str &= "AccRec      =" & gFp.Fp_accrec.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
+					.Cmd_str &= "AccPay      =" & gFp.Fp_accpay.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
+					.Cmd_str &= "Total       =" & gFp.Fp_total.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
 					.Cmd_str &= "Activated   =" & CStr(gFp.Fp_activated) & " " & vbCr
 					.Cmd_str &= "WHERE Id    =" & CStr(gFp.Fp_id)
 					Database_general(uMemory)

@@ -106,7 +106,7 @@ Stop
                     uMemory.Table_name = gTables.Bank_account
                     uMemory.Cmd_str = "UPDATE " & uMemory.Table_name & " SET " & vbCr
                     uMemory.Cmd_str = uMemory.Cmd_str & "[Name]   ='" & Replace(gBas.Account_name, "'", "''") & "', " & vbCr
-                    uMemory.Cmd_str = uMemory.Cmd_str & "[Balance]=" & gBas.Account_balance & ", " & vbCr
+                    uMemory.Cmd_str = uMemory.Cmd_str & "[Balance]=" & gBas.Account_balance.ToString(InvariantCulture) & ", " & vbCr
                     uMemory.Cmd_str = uMemory.Cmd_str & "Updated  ='" & Format(Today, uApp.Sql_date_format_for_insert) & "'" & vbCr
                     uMemory.Cmd_str = uMemory.Cmd_str & "WHERE Id =" & gBas.Account_id
 
@@ -179,7 +179,7 @@ Stop
                                 If Local.Msg = "" Then
                                     uMemory.Cmd_str = "INSERT INTO " & uMemory.Table_name & " (Name, Amount, [Note], Updated, Bank_accountId, Reserve) VALUES (" & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "'" & Replace(gSas.Sas_name(Idx), "'", "''") & "'," & vbCr
-                                    uMemory.Cmd_str = uMemory.Cmd_str & gSas.Sas_balance(Idx) & "," & vbCr
+                                    uMemory.Cmd_str = uMemory.Cmd_str & gSas.Sas_balance(Idx).ToString(InvariantCulture) & "," & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "'" & Replace(gSas.Sas_note(Idx), "'", "''") & "'," & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "'" & Format(Today, uApp.Sql_date_format_for_insert) & "'," & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & gBas.Account_id & "," & vbCrLf
