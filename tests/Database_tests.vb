@@ -50,4 +50,26 @@ Public Class Database_tests
                   uOp.Event_ = ""
               End Sub)
     End Sub
+
+    <Fact>
+    Public Sub The_sample_plan_check_adds_no_lines_to_a_sample_plan_that_has_lines()
+        P.Run(Sub()
+                  Dim tAccount As Integer = gBas.Account_id
+                  Dim tFp As Integer = gFp.Fp_id
+                  Try
+                      uOp.Event_ = "Database test"
+                      gBas.Account_id = CInt(Scalar("SELECT Id FROM Financier_Bank_account WHERE Name='Sample bank account'"))
+                      Dim tPlan As Integer = CInt(Scalar("SELECT Id FROM Financier_Fp WHERE Bank_accountId=" & gBas.Account_id))
+                      ' A line of the user's own beside the sample's thirteen.
+                      Scalar("INSERT INTO Financier_Fp_line (FP_Id, Item_, Description, Actual_Amount) VALUES (" & tPlan & ", 14, 'Own line', 1)")
+                      Dim tCount As String = "SELECT COUNT(*) FROM Financier_Fp_line WHERE FP_Id=" & tPlan
+                      Dim tLines As Integer = CInt(Scalar(tCount))
+                      Database_.Insert_sample_financial_plan(False)
+                      Assert.Equal(tLines, CInt(Scalar(tCount)))
+                  Finally
+                      gBas.Account_id = tAccount : gFp.Fp_id = tFp : uOp.Event_ = ""
+                      Scalar("DELETE FROM Financier_Fp_line WHERE Description='Own line'")
+                  End Try
+              End Sub)
+    End Sub
 End Class

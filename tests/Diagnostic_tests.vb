@@ -39,12 +39,16 @@ Public Class Diagnostic_tests
         Dim tColumns = Function() Sqlite(tDb, "SELECT name FROM pragma_table_info('Financier_Setaside')")
         Sqlite(tDb, "ALTER TABLE Financier_Setaside DROP COLUMN Note")
         Assert.DoesNotContain("Note", tColumns())
+        ' A user's own set-aside named as the check's test row is not deleted with it.
+        Sqlite(tDb, "INSERT INTO Financier_Setaside (Name, Amount, Bank_accountId) VALUES ('Test', 5, 99)")
 
         Diagnostic_tab_open()
         P.Run(Sub() P.Main.btnDiagnostic_check_memory_structure.PerformClick())
 
         Assert.Contains("Diagnostic check memory structure check completion.", P.Read(Function() P.Main.txtDiagnostic_result.Text))
         Assert.Contains("Note", tColumns())
+        Assert.Equal("1", Sqlite(tDb, "SELECT COUNT(*) FROM Financier_Setaside WHERE Name='Test'").Trim())
+        Sqlite(tDb, "DELETE FROM Financier_Setaside WHERE Bank_accountId=99")
         Assert.Equal(Date.Today, uApp.Memory_check_completed_date)
     End Sub
 

@@ -193,6 +193,14 @@ Public Class Financial_plan_tests
         Assert.Equal(tBefore + 100, CDbl(Scalar("SELECT Amount FROM Financier_Setaside WHERE Bank_accountId=" & tAccount & " AND [Name]='Bicycle'")))
         Assert.Equal(Week(#7/5/2026#) & " (Activated).", P.Read(Function() P.Main.cboFp_week_ending.Text))
         Assert.True(CBool(Scalar("SELECT Activated FROM Financier_Fp WHERE Id=" & P.Read(Function() gFp.Fp_id))))
+        ' A set-aside whose name holds the word "insert" is added to as well.
+        New_plan(#7/8/2026#, "60", "Shoe inserts", "Set-aside", 60)
+        P.Run(Sub() P.Main.btnFp_save.PerformClick())
+        P.Run(Sub() P.Main.btnFp_activate.PerformClick())
+        New_plan(#7/15/2026#, "40", "Shoe inserts", "Set-aside", 40)
+        P.Run(Sub() P.Main.btnFp_save.PerformClick())
+        P.Run(Sub() P.Main.btnFp_activate.PerformClick())
+        Assert.Equal(100, CDbl(Scalar("SELECT Amount FROM Financier_Setaside WHERE Bank_accountId=" & tAccount & " AND [Name]='Shoe inserts'")))
     End Sub
 
     <Fact>
