@@ -14,30 +14,30 @@ Partial Module Database_common
         Const Subr_ As String = "Sql builder select format date"
 
         Dim udtDate As udtDate
-        Dim Easc As udtLocals = Nothing
+        Dim uLoc As udtLocals = Nothing
 
         '\'''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim Long_date_format As String = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
+        Dim Short_date_format As String = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
 
-        Easc.Subr = "Sql builder select format date"
+        uLoc.Subr = "Sql builder select format date"
 
         Cmd_str_date = ""
         If IsDate(tDate) Then
             udtDate.Date_ = tDate
-            If uApp.Debug = True Then Easc.Msg = Globalization.CultureInfo.CurrentUICulture.DateTimeFormat.ShortDatePattern
-            If uApp.Debug = True Then Easc.Msg = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
+            If uApp.Debug = True Then uLoc.Msg = Globalization.CultureInfo.CurrentUICulture.DateTimeFormat.ShortDatePattern
+            If uApp.Debug = True Then uLoc.Msg = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
 
-            Easc.Step_ = "Call Convert date to string"
+            uLoc.Step_ = "Call Convert date to string"
             Date_convert_date_to_string(udtDate)
 
             ' The conversion reports through uOp. An empty Event_, a False Success or a
             ' terminating app counts as failure.
             If uOp.Event_ = "" Or uOp.Success = False Or uApp.Terminating > 0 Then
                 Stop
-                Easc.Error_count += 1
-                Easc.Status = enumStatus.Failed
-                Easc.Success = enumBoolean_extended.False_
-                If Easc.Continue_ <> enumBoolean_extended.True_ Then GoTo Finished_
+                uLoc.Error_count += 1
+                uLoc.Status = enumStatus.Failed
+                uLoc.Success = enumBoolean_extended.False_
+                If uLoc.Continue_ <> enumBoolean_extended.True_ Then GoTo Finished_
             End If
             '\'''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             uOp.Success = False
@@ -47,11 +47,11 @@ Partial Module Database_common
 
         Else
             Stop
-            Easc.Error_count += 1
-            Easc.Error_description = "Date supplied was not valid"
-            Easc.Status = enumStatus.Failed
-            Easc.Success = enumBoolean_extended.False_
-            If Easc.Continue_ <> enumBoolean_extended.True_ Then GoTo Finished_
+            uLoc.Error_count += 1
+            uLoc.Error_description = "Date supplied was not valid"
+            uLoc.Status = enumStatus.Failed
+            uLoc.Success = enumBoolean_extended.False_
+            If uLoc.Continue_ <> enumBoolean_extended.True_ Then GoTo Finished_
 
             ' Reached only when Continue_ is True_. The caller then gets Nothing, not an empty
             ' string.
@@ -61,17 +61,17 @@ Partial Module Database_common
 
 Finished_:
 
-        ' uOp.Success is set from Easc.Success after Error_process and Success_check, and
+        ' uOp.Success is set from uLoc.Success after Error_process and Success_check, and
         ' callers read it to judge this call.
-        Error_process(Easc)
-        Success_check(Easc, True)
+        Error_process(uLoc)
+        Success_check(uLoc, True)
         uOp.Subr = ""
-        If Easc.Success = enumBoolean_extended.True_ Then
+        If uLoc.Success = enumBoolean_extended.True_ Then
             uOp.Success = True
         Else
             uOp.Success = False
             Stop
-            frmMain.Statuslabel1_failed(Easc.Subr)
+            frmMain.Statuslabel1_failed(uLoc.Subr)
         End If
         Return Cmd_str_date
 

@@ -90,7 +90,7 @@ Skip_:
 
         End If
 
-        Dim b As Boolean
+        Dim tChanged As Boolean
 
         ' A database file path that does not exist on disk triggers Memory_create. The command is
         ' kept and restored afterwards.
@@ -102,8 +102,8 @@ Skip_:
             tCmd_str = tDb.Cmd_str
 
             Local.Step_ = "Call Memory create"
-            b = False
-            Memory_create(b)
+            tChanged = False
+            Memory_create(tChanged)
 
             uOp.Subr = Local.Subr
 

@@ -380,7 +380,7 @@ Exit_here:
         Dim tLocals As udtLocals = Nothing
         tLocals.Subr = SUBR_NAME
         Dim tDate_Local_File As Date = Nothing
-        Dim tDate_Templated_module_as_As_unreviewable_in_code As Date = Nothing
+        Dim tDate_reviewed As Date = Nothing
 
         tDates.Free_file = FreeFile()
 
@@ -457,35 +457,35 @@ Exit_here:
         ' and the module is reported.
         Select Case tFile_name
             Case "Declarations_common.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/21/2022#
+                tDate_reviewed = #2/21/2022#
             Case "Kernel_common.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/21/2022#
+                tDate_reviewed = #2/21/2022#
             Case "Database_common.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/14/2022#
+                tDate_reviewed = #2/14/2022#
             Case "Crypt_rc4.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #12/20/2021#
+                tDate_reviewed = #12/20/2021#
             Case "Email_smtp.vb", "Email_Smtp.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/11/2022#
+                tDate_reviewed = #2/11/2022#
             Case "Web_common.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/9/2022#
+                tDate_reviewed = #2/9/2022#
             Case "Declarations.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/14/2022#
+                tDate_reviewed = #2/14/2022#
             Case "Kernel.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/20/2022#
+                tDate_reviewed = #2/20/2022#
             Case "Database_.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/15/2022#
+                tDate_reviewed = #2/15/2022#
             Case "clsEncrypt.vb"
-                tDate_Templated_module_as_As_unreviewable_in_code = #6/10/2021#
+                tDate_reviewed = #6/10/2021#
             Case "frmMain.vb"            'new form
-                tDate_Templated_module_as_As_unreviewable_in_code = #1/25/2022#
+                tDate_reviewed = #1/25/2022#
             Case "frmDialogue.vb"            'new form
-                tDate_Templated_module_as_As_unreviewable_in_code = #2/15/2022#
+                tDate_reviewed = #2/15/2022#
             Case Else
                 Stop
                 tLocals.Status = enumStatus.Failed
         End Select
         ' The check is strictly later, so a file whose date equals the review date passes.
-        If tDate_Local_File > tDate_Templated_module_as_As_unreviewable_in_code Then
+        If tDate_Local_File > tDate_reviewed Then
             tPass = False
             If tSubroutines = "" Then
                 tSubroutines = tFile_name

@@ -17,10 +17,10 @@ Partial Module Kernel_common
         'Developed to determine the best settings for the spotty error-prone processes (like watir)
 
         Dim dDate As udtDate
-        Dim sAbbreviatedenaname As String
+        Dim sAbbreviated_era_name As String
         Dim sCalendar_name As String
         Dim sDateSeparator As String
-        Dim sEname As String
+        Dim sEra_name As String
         Dim sFirstDayOfWeek As String
         Dim sLongdateformat As String
         Dim sShortdateformat As String
@@ -34,8 +34,8 @@ Partial Module Kernel_common
         tThis.Msg = System.Globalization.CultureInfo.CurrentCulture.Name
         sDateSeparator = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.DateSeparator
         Dim fullDatePattern = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.FullDateTimePattern
-        sAbbreviatedenaname = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetAbbreviatedEraName(0)
-        sEname = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetEraName(0)
+        sAbbreviated_era_name = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetAbbreviatedEraName(0)
+        sEra_name = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetEraName(0)
         sFirstDayOfWeek = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek.ToString 'DayOfWeek enumeration
         sLongdateformat = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongDatePattern
         sCalendar_name = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.NativeCalendarName

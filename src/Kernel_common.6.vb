@@ -215,56 +215,56 @@ Err_:
     Sub Date_convert_string_to_date(ByRef tDate As udtDate)
 
         'Convert text to date
-        Dim Temp As udtLocals
+        Dim uLocals As udtLocals
         Try
             ' DateValue parses with the current culture. On failure Date_ keeps its prior value.
             tDate.Date_ = DateValue(tDate.String_)
         Catch ex As Exception
-            Temp.Error_description = ex.Message
+            uLocals.Error_description = ex.Message
         End Try
         ' Each failed attempt's message is cleared, so only the final Date_ test decides whether
         ' conversion failed.
-        Temp.Error_description = ""
+        uLocals.Error_description = ""
 
         ' The fallbacks run only while Date_ still holds the default Date value, so a caller must
         ' pass Date_ cleared. An earlier value survives any failed parse and blocks every
         ' fallback.
         If tDate.Date_ = Nothing Then
             Try
-                Dim CultureEnGB As New CultureInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
+                Dim tCulture_current As New CultureInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
                 ' The "d" format is the culture's short date pattern.
-                tDate.Date_ = Date.ParseExact(tDate.String_, "d", CultureEnGB)
+                tDate.Date_ = Date.ParseExact(tDate.String_, "d", tCulture_current)
             Catch ex As Exception
-                Temp.Error_description = ex.Message
+                uLocals.Error_description = ex.Message
             End Try
-            Temp.Error_description = ""
+            uLocals.Error_description = ""
         End If
 
         If tDate.Date_ = Nothing Then
             Try
-                Dim CultureEnUS As New CultureInfo("en-GB")
+                Dim tCulture_en_GB As New CultureInfo("en-GB")
                 ' en-GB reads day before month.
-                tDate.Date_ = Date.ParseExact(tDate.String_, "d", CultureEnUS)
+                tDate.Date_ = Date.ParseExact(tDate.String_, "d", tCulture_en_GB)
             Catch ex As Exception
-                Temp.Error_description = ex.Message
+                uLocals.Error_description = ex.Message
             End Try
-            Temp.Error_description = ""
+            uLocals.Error_description = ""
         End If
 
         If tDate.Date_ = Nothing Then
             Try
-                Dim CultureEnAU As New CultureInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
-                tDate.Date_ = Date.ParseExact(tDate.String_, CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, CultureEnAU)
+                Dim tCulture_current As New CultureInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
+                tDate.Date_ = Date.ParseExact(tDate.String_, CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, tCulture_current)
             Catch ex As Exception
-                Temp.Error_description = ex.Message
+                uLocals.Error_description = ex.Message
             End Try
-            Temp.Error_description = ""
+            uLocals.Error_description = ""
         End If
-        ' Temp is local and is discarded, so the caller sees a failure only as Date_ left at its
+        ' uLocals is local and is discarded, so the caller sees a failure only as Date_ left at its
         ' default value.
         If tDate.Date_ = Nothing Or Not IsDate(tDate.Date_) Then
             Stop
-            Temp.Error_count += 1 : Temp.Error_description = Temp.Step_ & " failed." : Temp.Status = enumStatus.Failed : Temp.Success = enumBoolean_extended.False_
+            uLocals.Error_count += 1 : uLocals.Error_description = uLocals.Step_ & " failed." : uLocals.Status = enumStatus.Failed : uLocals.Success = enumBoolean_extended.False_
         End If
     End Sub
     ''' <summary>

@@ -484,7 +484,7 @@ Error__:
 
     Private Sub txtFp_bank_account_balance_GotFocus(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.GotFocus
 
-        Dim ua As Color
+        Dim defaultColor As Color
 
         ' Skipped while the new-plan button routine or a form update runs; the box is then neither
         ' highlighted nor moved in the wizard.
@@ -522,7 +522,7 @@ Error__:
 
     Private Sub txtFp_bank_account_balance_LostFocus(sender As Object, e As EventArgs) Handles txtFp_bank_account_balance.LostFocus
 
-        Dim ua As Color
+        Dim defaultColor As Color
         If uOp.Form_initialising Or uOp.Form_updating Then
         Else
             If uOp.Called_from = "btnFp_new_fp_Click" Then
@@ -545,7 +545,7 @@ Error__:
             If Val(txtFp_bank_account_balance.Text) <> gFp.Fp_bank_balance Then
                 gFp.Fp_bank_balance = Val(txtFp_bank_account_balance.Text)
                 gFp.Fp_changed = True
-                Statuslabel2_set("", ua)
+                Statuslabel2_set("", defaultColor)
             End If
 
             ' The text is reformatted on every exit, even when the value did not change.
@@ -594,7 +594,7 @@ Error__:
 
     Private Sub txtFp_income_GotFocus(sender As Object, e As EventArgs) Handles txtFp_income.GotFocus
 
-        Dim ua As Color
+        Dim defaultColor As Color
 
         If uOp.Called_from = "btnFp_new_fp_Click" Or uOp.Form_updating Then
         Else
@@ -620,7 +620,7 @@ Error__:
 
     Private Sub txtFp_income_LostFocus(sender As Object, e As EventArgs) Handles txtFp_income.LostFocus
 
-        Dim ua As Color
+        Dim defaultColor As Color
 
         ' Income also skips while the application initialises, which the balance handler does not
         ' check.
@@ -641,7 +641,7 @@ Error__:
             If Math.Round((Val(txtFp_income.Text) - gFp.Fp_income), 2) <> 0 Then
                 gFp.Fp_income = Val(txtFp_income.Text)
                 gFp.Fp_changed = True
-                Statuslabel2_set("", ua)
+                Statuslabel2_set("", defaultColor)
             End If
 
             '        format
