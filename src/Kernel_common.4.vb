@@ -56,7 +56,7 @@ Partial Module Kernel_common
         If uOp.Called_from <> "First run" Then
             ' The 1/1/1904 date marks first run as not completed. On success the folder checks
             ' here are skipped and L5 only publishes uOp.Success.
-            If uApp.First_run_completed_date = CDate(#1/1/1904#) Then 'istrue. So this is the first run after being cleared.
+            If uApp.First_run_completed_date = #1/1/1904# Then 'istrue. So this is the first run after being cleared.
                 'Run first run.
                 tLocals.Step_ = "Call First run"
                 First_run()
@@ -385,7 +385,7 @@ L5:
 
         'Prevent an endless loop, by identifying that first_run has not already been run. (The error hanlder calls first_run, and first_run calls this function.)
         If uOp.Called_from <> "First run" Then
-            If uApp.First_run_completed_date = CDate(#1/1/1904#) Then 'istrue. So this is the first run after being cleared.
+            If uApp.First_run_completed_date = #1/1/1904# Then 'istrue. So this is the first run after being cleared.
                 Stop
                 'Run first run.
                 tLocals.Step_ = "Call First run"

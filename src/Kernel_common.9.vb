@@ -18,8 +18,7 @@ Partial Module Kernel_common
         If Debugger.IsAttached Then Debugger.Break()
         Using tRKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(tKey)
             If tRKey IsNot Nothing Then
-                Dim tValue As String = tRKey.GetValue("", String.Empty).ToString
-                Dim tSubKey As String = tValue
+                Dim tSubKey As String = tRKey.GetValue("", String.Empty).ToString
 
                 If tSubKey <> "" Then
                     Using RKey_subkey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(tSubKey)

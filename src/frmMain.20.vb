@@ -104,7 +104,7 @@ Partial Public Class frmMain
 					uL.Step_ = "New f.p., same date as an existing"
 
 					If gFp.Fp_new_fp Then
-						uL.Msg = "The date you chose for your new financial plan (" & Format$(CDate(gFp.Fp_date), "yyyy MMMM dd, dddd") & ") already has a financial plan. It will be shown to you next."
+						uL.Msg = "The date you chose for your new financial plan (" & Format$(gFp.Fp_date, "yyyy MMMM dd, dddd") & ") already has a financial plan. It will be shown to you next."
 
 						Msgbox_OBTELIO(uL.Msg, enumAlert_types.Information, enumDialogue_types.Okay_only, tabControl_main, enumDialogue_position.Top_right)
 						uOp.Success = False
