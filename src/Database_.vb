@@ -586,7 +586,7 @@ Exit_Sub:
             gBas.Db.Cmd_str = "INSERT INTO " & gBas.Db.Table_name & " ([Name], Balance, Updated) VALUES ('"
             ' VB date literals are always written month/day/year, whatever the locale; the Format
             ' call then sets the text layout used for the insert.
-            gBas.Db.Cmd_str &= "Sample bank account', 3000, '" & Format(#1/2/2000#, uApp.Sql_date_format_for_insert) & "')"
+            gBas.Db.Cmd_str &= "Sample bank account', 3000, '" & Format(udtgStandard_texts.Date_2000_first_Sunday, uApp.Sql_date_format_for_insert) & "')"
 
             uLoc.Step_ = "Call Database general"
             Database_general(gBas.Db)
@@ -709,7 +709,7 @@ Exit_Sub:
             ' so the stored text depends on the machine's regional settings. Fp_id_get, called in
             ' step 2 with the same date, tries several date formats so that a match does not rest
             ' on a single layout.
-            gFp.Db.Cmd_str &= "'" & #1/9/2000# & "'," & vbCr
+            gFp.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "'," & vbCr
             gFp.Db.Cmd_str &= "3000," & vbCr
             ' The thirteen line amounts inserted in step 3 add up to this figure: 250 + 42.10 + 35
             ' + 70 + 50 + 50 + 7.70 + 19.20 + 20 + 34 + 34 + 68 = 680, the same value given here
@@ -752,7 +752,7 @@ Exit_Sub:
         ' Reset so a count left over from step 1 is not read as this step's result.
         gFp.Db.Rows_affected = -1
 
-        Fp_id_get(#1/9/2000#)
+        Fp_id_get(udtgStandard_texts.Date_2000_second_Sunday)
 
         ' An Fp_id of 0 (Nothing) means Fp_id_get found no plan.
         If uOp.Success = False Or gFp.Fp_id = Nothing Then
@@ -1254,7 +1254,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "1000, " & vbCr
             ' Empty note; only the Reserve row below carries a note.
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1277,7 +1277,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Utilities', " & vbCr
             gSas.Db.Cmd_str &= "100, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1298,7 +1298,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Communications', " & vbCr
             gSas.Db.Cmd_str &= "50, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1319,7 +1319,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Food', " & vbCr
             gSas.Db.Cmd_str &= "150, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1340,7 +1340,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Vehicle fuel', " & vbCr
             gSas.Db.Cmd_str &= "70, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1361,7 +1361,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Vehicle maintenance', " & vbCr
             gSas.Db.Cmd_str &= "1150, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1382,7 +1382,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Vehicle registration', " & vbCr
             gSas.Db.Cmd_str &= "150, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1403,7 +1403,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Vehicle insurance', " & vbCr
             gSas.Db.Cmd_str &= "50, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1424,7 +1424,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Maintenance', " & vbCr
             gSas.Db.Cmd_str &= "280, " & vbCr
             gSas.Db.Cmd_str &= "'', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "')"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "')"
 
             Database_general(gSas.Db)
 
@@ -1447,7 +1447,7 @@ Exit_Sub:
             gSas.Db.Cmd_str &= "'Reserve', " & vbCr
             gSas.Db.Cmd_str &= "500, " & vbCr
             gSas.Db.Cmd_str &= "'This is the default set-aside.', " & vbCr
-            gSas.Db.Cmd_str &= "'" & #1/9/2000# & "',"
+            gSas.Db.Cmd_str &= "'" & udtgStandard_texts.Date_2000_second_Sunday & "',"
             gSas.Db.Cmd_str &= "true)"
 
             Database_general(gSas.Db)

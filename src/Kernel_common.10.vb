@@ -199,7 +199,7 @@ Finally_:
                 Error_write_mega(tLocals, "", "")
             End If
             ' Twenty errors, local or global, are treated as a runaway loop.
-            If tLocals.Error_count >= 20 Or uError.Count >= 20 Then Infinite_loop(tLocals)
+            If tLocals.Error_count >= udtError.Infinite_loop_limit Or uError.Count >= udtError.Infinite_loop_limit Then Infinite_loop(tLocals)
         End If
 
     End Sub
@@ -249,7 +249,7 @@ Finally_:
                 uOp.Success = False
             End If
 
-            If tLocals.Error_count >= 20 Or uError.Count >= 20 Then Infinite_loop(tLocals)
+            If tLocals.Error_count >= udtError.Infinite_loop_limit Or uError.Count >= udtError.Infinite_loop_limit Then Infinite_loop(tLocals)
         End If
 
     End Sub
