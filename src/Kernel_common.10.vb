@@ -423,6 +423,7 @@ Error_handler:
                         Error_display(uLocals)
                 End Select
             End If
+            If uFile.Open_file <> "" Then FileClose(uFile.Free_file)
         End If
 
         Success_check(uLocals, True)

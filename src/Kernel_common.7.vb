@@ -438,6 +438,7 @@ Err_:
         End If
 
 Final_path:
+        If uFile.Open_file <> "" Then FileClose(uFile.Free_file)
         Call Success_check(uLocal, True)
 
         uOp.Subr = ""
