@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.Diagnostics
 
 Partial Module Database_common
 

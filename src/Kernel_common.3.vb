@@ -215,8 +215,7 @@ Check_success:
                     If sCountry_short = "" Then sCountry_short = tCountry
                     sCurrency_name = "Euro"
                     sCurrency_name_native = sCurrency_name
-                    ' The euro keeps the ISO code that RegionInfo gives.
-                    sCurrency_tla = System.Globalization.RegionInfo.CurrentRegion.ISOCurrencySymbol
+                    ' The euro keeps the ISO code that RegionInfo gave above.
                     If sCurrency_format = "" Then sCurrency_format = "##,###,###,##0.00"
 
                 Case "JP"

@@ -136,16 +136,10 @@ Partial Module Kernel_common
         If bInstalled And iChecked = iCheck_total Then
         Else
             Debugger.Break()
-            If tRecheck Then
-                uLocal.Error_count += 1
-                uLocal.Error_description = uLocal.Step_ & " failed."
-                uLocal.Status = enumStatus.Failed
-                uLocal.Success = enumBoolean_extended.False_
-                GoTo Process_error
-            End If
-            Installed_check(True)
+            ' The nested re-check does not run itself again; it fails here.
+            If Not tRecheck Then Installed_check(True)
             uOp.Subr = uLocal.Subr
-            If Not uOp.Success Then
+            If tRecheck Or Not uOp.Success Then
                 Debugger.Break()
                 uLocal.Error_count += 1
                 uLocal.Error_description = uLocal.Step_ & " failed."

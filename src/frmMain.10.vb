@@ -940,15 +940,9 @@ Partial Public Class frmMain
             If Dir(uMachine.Environment_dump_loc) = "" Then
                 'not populated.
                 '--------------
-                If uOp.Form_initialising Then
-                    'add on.
-                    '-------
-                    uApp.Progressbar_steps_total += 1
-                Else
-                    'add on to the fresh progress bar.
-                    '-------------------
-                    uApp.Progressbar_steps_total += 1
-                End If
+                'add on.
+                '-------
+                uApp.Progressbar_steps_total += 1
                 Environment_dump(False)
                 ToolStripProgressBar1_set(True)
             End If
