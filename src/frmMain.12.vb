@@ -205,10 +205,10 @@ AllDone:
         lblFP_Choose_existing.Visible = Not gFp.Fp_new_fp
 
         DateTimePicker_FP.Visible = gFp.Fp_new_fp
-        ' Only the new-plan button takes its date from Week_ending_highest; every other caller
-        ' shows Fp_date.
+        ' Only the new-plan button takes its date from Week_ending_highest, the week after it; every
+        ' other caller shows Fp_date. With no plan loaded (no date after 1904) the picker is left as is.
         If tCalled_from = "btnFp_new_fp_Click" Then
-            If gFp.Week_ending_highest = #1/1/1904# Then DateTimePicker_FP.Value = DateAdd(DateInterval.Day, 7#, gFp.Week_ending_highest)
+            If gFp.Week_ending_highest > #1/1/1904# Then DateTimePicker_FP.Value = DateAdd(DateInterval.Day, 7#, gFp.Week_ending_highest)
         Else
             DateTimePicker_FP.Value = gFp.Fp_date
         End If

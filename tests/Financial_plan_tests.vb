@@ -95,6 +95,9 @@ Public Class Financial_plan_tests
         Dim tId As Integer = P.Read(Function() gFp.Fp_id)
         Assert.Equal(P.Read(Function() gBas.Account_id), CInt(Scalar("SELECT Bank_accountId FROM Financier_Fp WHERE Date_='" & Format(#4/5/2026#, "yyyy-MM-dd") & "'")))
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Financier_Fp_line WHERE FP_Id=" & tId & " AND Description='Reserve' AND Payment_Type='Set-aside'")))
+        ' The next new plan is offered the week after it.
+        P.Answer_dialogue(Sub() P.Main.btnFp_new_fp.PerformClick(), "Yes")
+        Assert.Equal(#4/12/2026#, P.Read(Function() P.Main.DateTimePicker_FP.Value.Date))
     End Sub
 
     <Fact>
