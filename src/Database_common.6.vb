@@ -8,7 +8,7 @@ Partial Module Database_common
 
         Dim uLocal As Declarations_common.udtLocals = Nothing
 
-        Stop
+        If Debugger.IsAttached Then Stop
         With uLocal
             .Subr = "Sql builder delete one"
             .Status = Declarations_common.enumStatus.Initiation
@@ -35,7 +35,7 @@ Partial Module Database_common
             tDb.Cmd_str = "DELETE FROM " & tDb.Table_name & vbCrLf
             tDb.Cmd_str &= " WHERE "
 
-            Stop
+            If Debugger.IsAttached Then Stop
             If IsNumeric(tCondition) Or tCondition.GetType Is GetType(Boolean) Then
                 tDb.Cmd_str &= tField & tOperator & tCondition                                          ' Condition field has a numeric or boolean value
             ElseIf tCondition.GetType Is GetType(Date) Then
@@ -104,7 +104,7 @@ Partial Module Database_common
                         ElseIf tTable_definition.Field_value(tField_count).GetType Is GetType(Date) Then
                             tDb.Cmd_str &= "'" & Format(tTable_definition.Field_value(tField_count), uApp.Sql_date_format_for_insert) & "'"
                         ElseIf IsNumeric(tTable_definition.Field_value(tField_count)) Then
-                            tDb.Cmd_str &= CDec(tTable_definition.Field_value(tField_count))
+                            tDb.Cmd_str &= CDec(tTable_definition.Field_value(tField_count)).ToString(Globalization.CultureInfo.InvariantCulture)
                         Else
                             tDb.Cmd_str &= "'" & Replace(CStr(tTable_definition.Field_value(tField_count)), "'", "''") & "'"
                         End If
@@ -125,7 +125,7 @@ Partial Module Database_common
 
         Dim uLocal As Declarations_common.udtLocals = Nothing
 
-        Stop
+        If Debugger.IsAttached Then Stop
         With uLocal
             .Subr = "Sql builder select one"
             .Step_ = "Sql build select"
@@ -145,7 +145,7 @@ Partial Module Database_common
                 tDb.Cmd_str = "SELECT " & tCondition_field & " FROM " & tDb.Table_name & vbCrLf
                 tDb.Cmd_str &= " WHERE "
 
-                Stop
+                If Debugger.IsAttached Then Stop
                 If IsNumeric(tCondition_value) Or tCondition_value.GetType Is GetType(Boolean) Then
                     tDb.Cmd_str &= tCondition_field & tCondition_operator & tCondition_value            ' Condition field has a numeric or boolean value
                 ElseIf tCondition_value.GetType Is GetType(Date) Then

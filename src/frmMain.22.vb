@@ -358,7 +358,7 @@ CaptureError:
                     .Cmd_str = "INSERT INTO " & .Table_name & " (Bank_accountId, [Name], Amount, [Note], Updated, Reserve) VALUES (" & vbCr
                     .Cmd_str &= gBas.Account_id & ", " & vbCr
                     .Cmd_str &= "'Reserve', " & vbCr
-                    .Cmd_str &= gBas.Account_balance & ", " & vbCr
+                    .Cmd_str &= gBas.Account_balance.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & vbCr
                     .Cmd_str &= "'This is the default set-aside.', " & vbCr
                     .Cmd_str &= "'" & Format(DateTime.Today, uApp.Sql_date_format_for_insert) & "'" & vbCr
                     .Cmd_str &= ", True)"
@@ -416,13 +416,13 @@ CaptureError:
                 dgvSas.DataSource = FinancierSetasideBindingSource
                 udtLocals.Msg = "Number of rows found: " & j.ToString & "."
                 If gSas.Sas_reserve_id = -1 Then
-                    Stop
+                    If Debugger.IsAttached Then Stop
                     udtLocals.Step_ = "Reserve set-aside not found"
                     udtLocals.Msg = UBound(gSas.Sas_id).ToString
                     ' A single row that is not flagged is made the reserve in the database.
                     If UBound(gSas.Sas_id) = 0 Then
                         uMemory.Table_name = gSas.Db.Table_name
-                        Stop
+                        If Debugger.IsAttached Then Stop
                         uMemory.Cmd_str = "UPDATE " & uMemory.Table_name & " SET Reserve=true WHERE Bank_accountId=" & gBas.Account_id
                         Call Database_general(uMemory)
                         gSas.Sas_reserve_id = 0

@@ -95,7 +95,7 @@ Stop
                     Local.Msg = cboSas_bank_accounts.Text
                     Local.Msg = cboSas_bank_accounts.SelectedIndex
                     gSas.Sas_reserve_id = Array.IndexOf(gSas.Sas_name, "Reserve")
-Stop
+                    If Debugger.IsAttached Then Stop
                     uOp.Called_from = ""
                     gSas.Sas_changed = True
                 End If
@@ -138,6 +138,10 @@ Stop
                         Catch ex As Exception
                             Local.Error_description = ex.Message
 Stop
+                            Local.Error_count = Local.Error_count + 1
+                            Local.Status = enumStatus.Failed
+                            Local.Success = enumBoolean_extended.False_
+                            GoTo end_without_do
                         End Try
                         If Val(Local.Response) = 0 Then
                             Local.Msg = OBTELIO_memoryDataSet.HasChanges()
@@ -191,7 +195,7 @@ Stop
                                 Else
                                     uMemory.Cmd_str = "UPDATE " & uMemory.Table_name & " SET " & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "Name   ='" & Replace(gSas.Sas_name(Idx), "'", "''") & "', " & vbCr
-                                    uMemory.Cmd_str = uMemory.Cmd_str & "Amount =" & gSas.Sas_balance(Idx) & ", " & vbCr
+                                    uMemory.Cmd_str = uMemory.Cmd_str & "Amount =" & gSas.Sas_balance(Idx).ToString(InvariantCulture) & ", " & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "[Note] ='" & Replace(gSas.Sas_note(Idx), "'", "''") & "', " & vbCr
                                     uMemory.Cmd_str = uMemory.Cmd_str & "Updated='" & Format(Today, uApp.Sql_date_format_for_insert) & "'," & vbCrLf
                                     If Idx = gSas.Sas_reserve_id Then
@@ -281,7 +285,7 @@ Stop
         End If
 
         If uOp.Called_from = "Set asides load" Then
-Stop
+            If Debugger.IsAttached Then Stop
             Bank_accounts_list_load(tabSas.Name, cboSas_bank_accounts.Text)
             If uOp.Success = False Then
 Stop

@@ -105,6 +105,18 @@ Public Class Set_asides_tests
         Assert.False(String.IsNullOrEmpty(tId))
         Assert.Equal("Reserve", Db_one("SELECT [Name] FROM Financier_Setaside WHERE Reserve=true AND Bank_accountId=" & tId))
         Assert.Equal(1, P.Read(Function() P.Main.FinancierSetasideBindingSource.Count))
+        ' With its set-asides gone (removed by the program open a second time), choosing the account
+        ' gives it a Reserve of its balance again, also where a comma is the decimal separator.
+        Type_balance("1234.56")
+        P.Run(Sub() P.Main.btnSas_save.PerformClick())
+        Db_one("DELETE FROM Financier_Setaside WHERE Bank_accountId=" & tId)
+        ' The culture is set within the one call: a call to the program's thread does not keep it.
+        P.Run(Sub()
+                  Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                  P.Main.cboSas_bank_accounts.SelectedItem = "Everyday account"
+                  P.Main.cboSas_bank_accounts.SelectedItem = "Cheque account"
+              End Sub)
+        Assert.Equal(1234.56, CDbl(Db_one("SELECT Amount FROM Financier_Setaside WHERE Reserve=true AND Bank_accountId=" & tId)), 2)
     End Sub
 
     <Fact>
@@ -117,6 +129,12 @@ Public Class Set_asides_tests
         Assert.Equal(1000D, CDec(Db_one("SELECT Balance FROM Financier_Bank_account WHERE Id=" & tId)))
         Assert.Equal(300D, CDec(Db_one("SELECT Amount FROM Financier_Setaside WHERE [Name]='Holiday' AND Bank_accountId=" & tId)))
         Assert.Equal(700D, CDec(Db_one("SELECT Amount FROM Financier_Setaside WHERE Reserve=true AND Bank_accountId=" & tId)))
+        ' A save that the database refuses (the set-aside was removed by the program open a second
+        ' time) fails and keeps the edit unsaved.
+        P.Run(Sub() Type_cell(Row_of("Holiday"), P.Main.Sas_AmountDataGridViewColumn, "350"))
+        Db_one("DELETE FROM Financier_Setaside WHERE [Name]='Holiday' AND Bank_accountId=" & tId)
+        P.Run(Sub() P.Main.btnSas_save.PerformClick())
+        Assert.True(P.Read(Function() gSas.Sas_changed))
     End Sub
 
     ' The Reserve absorbs each change, gets a deleted set-aside's amount back, and is not deleted.
