@@ -557,7 +557,7 @@ Exit_point:
         ' uOp.Event_ is claimed only when it is empty, and released at the end only if this
         ' handler claimed it, so an event name set by the caller is left in place.
         If uOp.Event_ = "" Then
-            Stop
+            If Debugger.IsAttached Then Stop
             uOp.Event_ = utlLocals.Subr
         End If
 
@@ -624,7 +624,7 @@ Exit_point:
 
 
         If uOp.Event_ = "" Then
-            Stop
+            If Debugger.IsAttached Then Stop
             uOp.Event_ = utlLocals.Subr
         End If
 

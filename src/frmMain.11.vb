@@ -218,7 +218,7 @@ Finished:
                     If CStr(gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Name")) <> "Sample bank account" Then
                         gBas.Account_id = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Id")
                         gBas.Account_name = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Name")
-                        gBas.Account_balance = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Balance")
+                        If Not IsDBNull(gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Balance")) Then gBas.Account_balance = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i)("Balance")
                         uUser.Preferences_changed = True
                         Exit For
                     End If
@@ -230,7 +230,7 @@ Finished:
                 If gBas.Account_id = 0 Or gBas.Account_name = "" Then
                     gBas.Account_id = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i - 1)("Id")
                     gBas.Account_name = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i - 1)("Name")
-                    gBas.Account_balance = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i - 1)("Balance")
+                    If Not IsDBNull(gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i - 1)("Balance")) Then gBas.Account_balance = gBas.Db.Dataset.Tables(gBas.Db.Table_name).Rows(i - 1)("Balance")
                 End If
             End If
 

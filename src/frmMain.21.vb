@@ -94,7 +94,7 @@ Partial Public Class frmMain
             ' display.
             If Locals.Response = "" Then
                 '-- Cancel button was pressed.
-                Stop
+                If Debugger.IsAttached Then Stop
                 Name_bas_new = gBas.Account_name '-- Restore the name so the date validation 'Restore_data_page_dates()' doesn't trigger.
                 cboSas_bank_accounts.Text = gBas.Account_name
                 uOp.Called_from = Locals.Subr
@@ -377,7 +377,7 @@ Finish_no_console_append:
     '-- Prevent the sound the ENTER key makes.
         If e.KeyChar = ChrW(Keys.Enter) Or _
            e.KeyChar = ChrW(Keys.Return) Then
-            Stop
+            If Debugger.IsAttached Then Stop
             ' The LostFocus handler ignores its arguments, so Nothing is passed.
             txtSas_bank_account_balance_LostFocus(Nothing, Nothing) '-- To process the new value.
             txtSas_bank_account_balance.SelectAll()

@@ -202,7 +202,7 @@ Partial Public Class frmMain
                     ElseIf s = tabSas.Name Then
                         ' Up leaves the set-aside grid for the balance box only from the first
                         ' row.
-                        If dgvSas.CurrentRow.Index = 0 Then
+                        If dgvSas.CurrentRow IsNot Nothing AndAlso dgvSas.CurrentRow.Index = 0 Then
                             txtSas_bank_account_balance.Focus()
                         End If
                     End If

@@ -164,6 +164,7 @@ Module Web_common
 			l.Msg = "Please enter your email address."
 			Stop
 			Inputbox_OBTELIO_top(l.Msg, "", uOp.Subr)
+			tEmail = uDialogue.Response_str
 			If tEmail = "" Or uDialogue.Dialogue_result = DialogResult.Cancel Then
 				Stop 'User cancelled Inputbox
 			End If
